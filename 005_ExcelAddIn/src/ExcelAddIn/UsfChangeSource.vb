@@ -1,0 +1,156 @@
+Imports Microsoft.Office.Interop.Excel
+
+Namespace ExcelAddIn
+Public Class UsfChangeSource
+    Private Function AllSheets() As String()
+        On Error Resume Next
+        Dim Plains() As String
+        Dim i As Integer
+        Dim jk As Worksheet
+        For Each jk In XL.Worksheets
+            ReDim Preserve Plains(i)
+            Plains(i) = jk.Name
+            i = i + 1
+        Next
+        Return Plains
+    End Function
+    Private Sub UsfChangeSource_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If audit_links.Hold = "" Then
+            Exit Sub
+        Else
+            audit_links.PressTheListViewInternal = True
+            load_AllSheets()
+        End If
+    End Sub
+    Sub load_AllSheets()
+        Dim jk As Workbook
+        Dim i As Integer
+        Dim Finish As Integer
+        jk = XL.ActiveWorkbook
+        For i = 1 To jk.Sheets.Count
+            ListBox1.Items.Add(jk.Sheets(i).name)
+            ListBox2.Items.Add(jk.Sheets(i).name)
+        Next
+        ListBox1.SelectedIndex = 0
+        ListBox2.SelectedIndex = 0
+    End Sub
+
+    Private Sub btn_cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_cancel.Click
+        Me.Close()
+    End Sub
+
+    Private Sub btn_ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_ok.Click
+        ' This runs first, so ContinueReplace is already set when Continuess is called.
+        Call ChangeSheet_Click()
+        audit_links.TheLinkForm.Continuess()
+        Me.Close()
+    End Sub
+    Private Sub ChangeSheet_Click()
+        On Error Resume Next
+
+        On Error Resume Next
+
+        Dim jk As Workbook
+        Dim SheetInitial As String
+        Dim SheetFinal As String
+
+        ' Any early exit below leaves this False, and it is set True only after a replace.
+        audit_links.ContinueReplace = False
+
+        If audit_links.Hold = "" Then
+            Exit Sub
+        End If
+
+        Dim yuiop As String
+        Dim TheOption As Byte
+
+        If rbt_item.Checked = True Then
+            TheOption = 1
+        Else
+            If rbt_wb.Checked = True Then
+                TheOption = 3
+            Else
+                If rbt_sheet.Checked = True Then
+                    TheOption = 2
+                Else
+                    If rbt_range.Checked = True Then
+                        TheOption = 4
+                    End If
+                End If
+            End If
+        End If
+
+        If TheOption = 1 Then
+            If audit_links.PressTheListViewInternal = False Then
+                MsgBox("Select an Internal links list's item.", MsgBoxStyle.Exclamation)
+                Exit Sub
+            End If
+        End If
+
+        SheetInitial = ListBox1.Text
+        SheetFinal = ListBox2.Text
+        ' When both names match there is nothing to replace, so no prompt is shown.
+        If SheetInitial = SheetFinal Then
+            Exit Sub
+        Else
+            Dim uljk As MsgBoxResult
+            uljk = MsgBox("Are you sure to want to change the internal link(s)?", MsgBoxStyle.YesNo + MsgBoxStyle.Question)
+            If uljk = MsgBoxResult.No Then
+                Exit Sub
+            End If
+        End If
+
+        ' The option codes are 1 item, 2 active sheet, 3 workbook and 4 range, and ReplaceFormulas
+        ' depends on these numbers.
+        Call ReplaceFormulas(SheetInitial, SheetFinal, TheOption)
+
+        audit_links.ContinueReplace = True
+
+    End Sub
+
+    Public Sub ReplaceFormulas(ByVal SheetInitial As String, ByVal SheetFinal As String, ByVal TheOption As Byte)
+        On Error Resume Next
+        Dim Theform As String
+        Dim xcvcv As String
+        Dim bnmbmn As Integer
+        Dim lolog As Range
+        ' Excel writes a sheet name that contains spaces in quotes, so "Q1 Data" becomes "'Q1
+        ' Data'" to match the formula text, such as 'Q1 Data'!A1.
+        If InStr(SheetInitial, " ") <> 0 Then
+            SheetInitial = "'" & SheetInitial & "'"
+        End If
+        If InStr(SheetFinal, " ") <> 0 Then
+            SheetFinal = "'" & SheetFinal & "'"
+        End If
+        Dim CellRange As String
+        If TheOption = 1 Then
+            CellRange = audit_links.Hold
+            If CellRange = "" Then
+                Exit Sub
+            End If
+            ' Hold is an address string, and its parent sheet decides which sheet gets the
+            ' rewritten formula.
+            xcvcv = XL.Range(CellRange).Parent.Name
+            CellRange = XL.Range(CellRange).Address
+            Theform = XL.Sheets(xcvcv).Range(CellRange).Formula
+            XL.Sheets(xcvcv).Range(CellRange).Formula = Replace(Theform, SheetInitial, SheetFinal)
+        Else
+            If TheOption = 2 Then
+                ' SpecialCells limits the replace to formula cells, so constants holding the same
+                ' text stay as they are.
+                lolog = XL.ActiveSheet.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
+                ' Lookat 2 is xlPart, so the sheet name is replaced wherever it appears inside the
+                ' formula text, not only when it is the whole cell.
+                lolog.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
+                Exit Sub
+            End If
+            If TheOption = 3 Then
+                XL.Cells.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
+            ElseIf TheOption = 4 Then
+                lolog = XL.Selection.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
+                lolog.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
+            End If
+        End If
+    End Sub
+End Class
+End Namespace

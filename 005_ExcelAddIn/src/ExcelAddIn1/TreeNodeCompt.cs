@@ -1,0 +1,6 @@
+namespace ExcelAddIn1
+{
+    public class TreeNodeCompt : DataSourceControl.TreeNodeL
+    {
+    }
+}

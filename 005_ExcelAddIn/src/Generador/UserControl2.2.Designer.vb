@@ -1,0 +1,75 @@
+Namespace Generador
+Partial Class UserControl2
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents btn_images As System.Windows.Forms.Button
+    Friend WithEvents Btn_title As System.Windows.Forms.Button
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents grp_image As System.Windows.Forms.GroupBox
+    Friend WithEvents btn_help1 As System.Windows.Forms.Button
+    Friend WithEvents Btn_ImgUpd As System.Windows.Forms.Button
+    Friend WithEvents Frame2 As System.Windows.Forms.GroupBox
+    Friend WithEvents lbl_arrows_num As System.Windows.Forms.Label
+    Friend WithEvents btn_next As System.Windows.Forms.Button
+    Friend WithEvents H24 As System.Windows.Forms.PictureBox
+    Friend WithEvents H23 As System.Windows.Forms.PictureBox
+    Friend WithEvents H22 As System.Windows.Forms.PictureBox
+    Friend WithEvents H21 As System.Windows.Forms.PictureBox
+    Friend WithEvents H20 As System.Windows.Forms.PictureBox
+    Friend WithEvents H19 As System.Windows.Forms.PictureBox
+    Friend WithEvents H18 As System.Windows.Forms.PictureBox
+    Friend WithEvents H17 As System.Windows.Forms.PictureBox
+    Friend WithEvents H16 As System.Windows.Forms.PictureBox
+    Friend WithEvents H15 As System.Windows.Forms.PictureBox
+    Friend WithEvents H14 As System.Windows.Forms.PictureBox
+    Friend WithEvents H13 As System.Windows.Forms.PictureBox
+    Friend WithEvents H12 As System.Windows.Forms.PictureBox
+    Friend WithEvents H11 As System.Windows.Forms.PictureBox
+    Friend WithEvents H10 As System.Windows.Forms.PictureBox
+    Friend WithEvents H9 As System.Windows.Forms.PictureBox
+    Friend WithEvents H8 As System.Windows.Forms.PictureBox
+    Friend WithEvents H7 As System.Windows.Forms.PictureBox
+    Friend WithEvents H6 As System.Windows.Forms.PictureBox
+    Friend WithEvents H5 As System.Windows.Forms.PictureBox
+    Friend WithEvents H4 As System.Windows.Forms.PictureBox
+    Friend WithEvents H3 As System.Windows.Forms.PictureBox
+    Friend WithEvents H2 As System.Windows.Forms.PictureBox
+    Friend WithEvents H1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Preview As System.Windows.Forms.GroupBox
+    Friend WithEvents P3 As System.Windows.Forms.PictureBox
+    Friend WithEvents P8 As System.Windows.Forms.PictureBox
+    Friend WithEvents P9 As System.Windows.Forms.PictureBox
+    Friend WithEvents P7 As System.Windows.Forms.PictureBox
+    Friend WithEvents P6 As System.Windows.Forms.PictureBox
+    Friend WithEvents P5 As System.Windows.Forms.PictureBox
+    Friend WithEvents P2 As System.Windows.Forms.PictureBox
+    Friend WithEvents P1 As System.Windows.Forms.PictureBox
+    Friend WithEvents P4 As System.Windows.Forms.PictureBox
+    Friend WithEvents btn_ballons As System.Windows.Forms.Button
+    Friend WithEvents comments As System.Windows.Forms.Button
+    Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
+    Friend WithEvents btn_numbers As System.Windows.Forms.Button
+    Friend WithEvents btn_signs As System.Windows.Forms.Button
+    Friend WithEvents btn_misc As System.Windows.Forms.Button
+    Friend WithEvents btn_bullets As System.Windows.Forms.Button
+    Friend WithEvents btn_highlights As System.Windows.Forms.Button
+    Friend WithEvents btn_arrows As System.Windows.Forms.Button
+    Friend WithEvents btn_undo As System.Windows.Forms.Button
+    Friend WithEvents cmd_refresh As System.Windows.Forms.Button
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Pct_theme As System.Windows.Forms.PictureBox
+    Friend WithEvents cbo_colors As System.Windows.Forms.ComboBox
+    Friend WithEvents TIT As System.Windows.Forms.GroupBox
+    Friend WithEvents btn_help As System.Windows.Forms.Button
+    Friend WithEvents btn_edit10 As System.Windows.Forms.Button
+    Friend WithEvents btn_10 As System.Windows.Forms.Button
+    Friend WithEvents T10 As System.Windows.Forms.PictureBox
+    Friend WithEvents btn_edit9 As System.Windows.Forms.Button
+End Class
+End Namespace

@@ -1,0 +1,132 @@
+Option Explicit
+
+Imports Excel = Microsoft.Office.Interop.Excel
+
+Namespace Generador
+Public Class UsfChangeSource
+
+    Private Function AllSheets() As String()
+
+        On Error Resume Next
+        Dim NumSht As Integer, S() As String, sh As Excel.Worksheet
+
+        For Each sh In m_utilidades.XL.Worksheets
+            ReDim Preserve S(NumSht)
+            S(NumSht) = sh.Name
+            NumSht = NumSht + 1
+        Next
+
+        AllSheets = S
+    End Function
+
+    Private Sub UsfChangeSource_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' With no held link the lists stay empty.
+        If audit_links.Hold = "" Then Exit Sub
+        audit_links.PressTheListViewInternal = True
+        Me.load_AllSheets()
+    End Sub
+
+
+    Public Sub load_AllSheets()
+        Dim i As Integer, Wb As Excel.Workbook
+        Wb = m_utilidades.XL.ActiveWorkbook
+
+        For i = 1 To Wb.Sheets.Count
+            ListBox1.Items.Add(Wb.Sheets(i).name)
+            ListBox2.Items.Add(Wb.Sheets(i).name)
+        Next
+
+        ListBox1.SelectedIndex = 0
+        ListBox2.SelectedIndex = 0
+    End Sub
+
+    Private Sub btn_cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_cancel.Click
+        Me.Close()
+    End Sub
+
+    Private Sub btn_ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_ok.Click
+        ChangeSheet_Click()
+        audit_links.TheLinkForm.Continuess()
+        Me.Close()
+    End Sub
+
+    Private Sub ChangeSheet_Click()
+
+        On Error Resume Next
+
+        On Error Resume Next
+
+        ' Reset first so every early exit below leaves ContinueReplace False. It becomes True only
+        ' after ReplaceFormulas runs.
+        audit_links.ContinueReplace = False
+        If audit_links.Hold = "" Then Exit Sub
+
+        Dim SheetInitial As String, SheetFinal As String, opt As Byte
+        ' These codes must match the TheOption branches in ReplaceFormulas. If no button is
+        ' checked, opt stays 0 and nothing is replaced.
+        If Me.rbt_item.Checked Then
+            opt = 1
+        ElseIf Me.rbt_wb.Checked Then
+            opt = 3
+        ElseIf Me.rbt_sheet.Checked Then
+            opt = 2
+        ElseIf Me.rbt_range.Checked Then
+            opt = 4
+        End If
+
+        If opt = 1 Then
+            If Not audit_links.PressTheListViewInternal Then
+                MsgBox("Select an Internal links list's item.", vbExclamation)
+                Exit Sub
+            End If
+
+        End If
+
+        SheetInitial = Me.ListBox1.Text
+
+        SheetFinal = Me.ListBox2.Text
+
+        ' Old and new sheets are the same, so there is nothing to rewrite and no prompt is shown.
+        If SheetInitial = SheetFinal Then Exit Sub
+
+        If MsgBox("Are you sure to want to change the internal link(s)?", vbQuestion + vbYesNo) = vbNo Then Exit Sub
+
+        ReplaceFormulas(SheetInitial, SheetFinal, opt)
+
+        audit_links.ContinueReplace = True
+    End Sub
+
+    Public Sub ReplaceFormulas(ByVal SheetInitial As String, ByVal SheetFinal As String, ByVal TheOption As Byte)
+
+        On Error Resume Next
+
+        ' Sheet names with a space appear quoted in formulas, so the quotes are added before
+        ' matching. For example, Sheet 2 becomes 'Sheet 2'.
+        If InStr(SheetInitial, " ") Then SheetInitial = "'" & SheetInitial & "'"
+        If InStr(SheetFinal, " ") Then SheetFinal = "'" & SheetFinal & "'"
+
+        Dim rngf As Excel.Range, a1 As String, fm As String, sheetn As String, rFormulas As String
+        If TheOption = 1 Then 'OPCION por Hipervinculo
+            rFormulas = audit_links.Hold
+            If rFormulas = "" Then Exit Sub
+            sheetn = m_utilidades.XL.Range(rFormulas).Parent.Name 'Hoja que contiene la formula
+            a1 = m_utilidades.XL.Range(rFormulas).Address
+            fm = m_utilidades.XL.Sheets(sheetn).Range(a1).Formula
+            ' A plain substring replace rewrites every occurrence of the old name in this one
+            ' cell's formula.
+            m_utilidades.XL.Sheets(sheetn).Range(a1).Formula = Replace(fm, SheetInitial, SheetFinal)
+        ElseIf TheOption = 2 Then ' Hoja activa
+            ' SpecialCells limits the replace to formula cells. When there are none it raises an
+            ' error, On Error Resume Next skips it, and nothing changes.
+            rngf = m_utilidades.XL.ActiveSheet.Cells.SpecialCells(Excel.XlCellType.xlCellTypeFormulas)
+            rngf.Replace(SheetInitial, SheetFinal, Excel.XlLookAt.xlPart, Excel.XlSearchOrder.xlByRows, False)
+        ElseIf TheOption = 3 Then ' Libro activo
+            m_utilidades.XL.Cells.Replace(SheetInitial, SheetFinal, Excel.XlLookAt.xlPart, Excel.XlSearchOrder.xlByRows, False)
+        ElseIf TheOption = 4 Then
+            rngf = m_utilidades.XL.Selection.Cells.SpecialCells(Excel.XlCellType.xlCellTypeFormulas)
+            rngf.Replace(SheetInitial, SheetFinal, Excel.XlLookAt.xlPart, Excel.XlSearchOrder.xlByRows, False)
+        End If
+    End Sub
+
+End Class
+End Namespace
