@@ -10,6 +10,13 @@ case "$1" in
   Xad64)
     build 006_Xad64/example/Xad64Example.vbproj
     mono 006_Xad64/example/bin/Debug/net48/Xad64Example.exe ;;
+  installV)
+    build 004_installV/src/installV.vbproj; build stubs/RegServer/RegServer.vbproj
+    # registration stand-in (always refuses) on the port that installV.exe.config's RegHost names
+    d=$(mktemp -d); mono stubs/RegServer/bin/Debug/net48/RegServer.exe 8720 "$d" & srv=$!
+    trap 'kill $srv' EXIT
+    if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
+    $x mono 004_installV/src/bin/Debug/net48/installV.exe ;;
   *)
     echo "usage: ./run.sh NAME   (NAME: see README.md)" >&2; exit 2 ;;
 esac

@@ -36,7 +36,7 @@ Public Class frm_register
         Enabled = False
 
         ' The order number goes out with its dashes; opt2.Checked selects the suite.
-        retorno = m_reg.WebRegister(RTrim(txtmail.Text), RTrim(txtorder.Text), opt2.Checked)
+        retorno = m_reg_new.WebRegister(RTrim(txtmail.Text), RTrim(txtorder.Text), opt2.Checked)
 
         Enabled = True
 
@@ -111,7 +111,7 @@ Public Class frm_register
 
         Dim lcla As String
 
-        lcla = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & CKey, m_reg.claveL, Nothing)
+        lcla = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & CKey, m_reg_new.claveL, Nothing)
 
         ' An empty stored value compares equal to Nothing here, so it counts as unregistered.
         If lcla <> Nothing Then

@@ -43,9 +43,9 @@ Module m_reg_new
         End If
     End Function
 
-    Public Function WebRegister(ByVal FullNam As String) As Boolean
+    Public Function WebRegister(ByVal FullNam As String, Optional ByVal NumOrden As String = "", Optional ByVal Suite As Boolean = False) As Boolean
         On Error Resume Next
-        Dim urlAddress As String = "http://vendor.example/ocx/Main/" & FullNam
+        Dim urlAddress As String = My.Settings.RegHost & "/ocx/Main/" & Uri.EscapeDataString(FullNam) & "/" & Uri.EscapeDataString(NumOrden) & "/" & Suite
         Dim data As String
 
         Dim objNewWebClient As New System.Net.WebClient()

@@ -32,7 +32,7 @@ Public Class frm_register
 		' The form stays disabled during the online call so Ok can't send a second request.
 		Me.Enabled = False
 
-		existe = m_reg.WebRegister(RTrim(txtmail.Text), RTrim(txtorder.Text))
+		existe = m_reg_new.WebRegister(RTrim(txtmail.Text), RTrim(txtorder.Text))
 
 		Me.Enabled = True
 
@@ -85,7 +85,7 @@ Public Class frm_register
 
 		' A missing key, a missing value or a read error all leave valor as Nothing, which counts
 		' as unregistered.
-		valor = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & mod_run.CKey, m_reg.claveL, Nothing)
+		valor = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & m_reg_new.CKey, m_reg_new.claveL, Nothing)
 		If valor = Nothing Then Exit Function
 		hayReg = True
 		MsgBox("This product is already registered", MsgBoxStyle.Information)
