@@ -17,6 +17,13 @@ case "$1" in
     trap 'kill $srv' EXIT
     if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
     $x mono 004_installV/src/bin/Debug/net48/installV.exe ;;
+  ImagesWin)
+    build 002_ImagesWin/src/ImagesWin.vbproj; build stubs/ImagesService/ImagesService.csproj
+    # image service stand-in on the address that ImagesWin.exe.config's ImagesWin_ImagesWS_cImages names
+    mono stubs/ImagesService/bin/Debug/net48/ImagesService.exe http://127.0.0.1:8712/ & imgsrv=$!
+    trap 'kill $imgsrv' EXIT
+    if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
+    $x mono 002_ImagesWin/src/bin/Debug/net48/ImagesWin.exe ;;
   *)
     echo "usage: ./run.sh NAME   (NAME: see README.md)" >&2; exit 2 ;;
 esac
