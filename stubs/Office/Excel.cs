@@ -177,8 +177,8 @@ namespace Microsoft.Office.Interop.Excel
             object Origin = null, object Delimiter = null, object Editable = null, object Notify = null,
             object Converter = null, object AddToMru = null, object Local = null, object CorruptLoad = null)
         {
-            string full = Path.GetFullPath(Filename);
-            var wb = new Workbook(Application, new XLWorkbook(full), full, Path.GetFileName(full));
+            string full = Path.GetFullPath(LocalPath(Filename));
+            var wb = new Workbook(Application, Load(full), full, Path.GetFileName(full));
             books.Add(wb);
             Application.OnWorkbookOpen(wb, false);
             return wb;

@@ -1,0 +1,33 @@
+// Stands in for how Excel's Workbooks.Open (Microsoft.Office.Interop.Excel) takes the name of the file to open, as the
+// SIT ribbon of the VB Excel add-in (005_ExcelAddIn/src/ExcelAddIn/Ribbon3.vb, m_utils.OpenXlFile) hands it over:
+// a path built from the add-in's CodeBase ("file:\dir\SIT.OCX" under Windows, "file:/dir\SIT.OCX" under Mono) and a
+// workbook whose extension is not a workbook's (.OCX). Not Excel.
+using System;
+using System.IO;
+using ClosedXML.Excel;
+
+namespace Microsoft.Office.Interop.Excel
+{
+    public partial class Workbooks
+    {
+        /// <summary>The local path a file: URI names, as Excel opens it; any other name as it is.</summary>
+        private static string LocalPath(string name)
+        {
+            if (!name.StartsWith("file:", StringComparison.OrdinalIgnoreCase)) return name;
+            string p = name.Substring(5).Replace('\\', '/').TrimStart('/');
+            return Path.DirectorySeparatorChar == '/' ? "/" + p : p;
+        }
+
+        /// <summary>Excel reads a workbook by its content whatever its extension; ClosedXML reads other extensions from a stream.</summary>
+        private static XLWorkbook Load(string full)
+        {
+            switch (Path.GetExtension(full).ToLowerInvariant())
+            {
+                case ".xlsx": case ".xlsm": case ".xltx": case ".xltm":
+                    return new XLWorkbook(full);
+            }
+            using (FileStream s = File.OpenRead(full))
+                return new XLWorkbook(s);
+        }
+    }
+}
