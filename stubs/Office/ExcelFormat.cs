@@ -15,25 +15,25 @@ namespace Microsoft.Office.Interop.Excel
         public dynamic Name
         {
             get { return F.FontName; }
-            set { string v = Convert.ToString(value); range.Style(s => s.Font.FontName = v); }
+            set { string v = Convert.ToString(value); range.ApplyStyle(s => s.Font.FontName = v); }
         }
 
         public dynamic Size
         {
             get { return F.FontSize; }
-            set { double v = Convert.ToDouble(value); range.Style(s => s.Font.FontSize = v); }
+            set { double v = Convert.ToDouble(value); range.ApplyStyle(s => s.Font.FontSize = v); }
         }
 
         public dynamic Bold
         {
             get { return F.Bold; }
-            set { bool v = Convert.ToBoolean(value); range.Style(s => s.Font.Bold = v); }
+            set { bool v = Convert.ToBoolean(value); range.ApplyStyle(s => s.Font.Bold = v); }
         }
 
         public dynamic Italic
         {
             get { return F.Italic; }
-            set { bool v = Convert.ToBoolean(value); range.Style(s => s.Font.Italic = v); }
+            set { bool v = Convert.ToBoolean(value); range.ApplyStyle(s => s.Font.Italic = v); }
         }
 
         /// <summary>true/false or an XlUnderlineStyle.</summary>
@@ -63,20 +63,20 @@ namespace Microsoft.Office.Interop.Excel
                         case XlUnderlineStyle.xlUnderlineStyleDoubleAccounting: u = XLFontUnderlineValues.DoubleAccounting; break;
                         default: u = XLFontUnderlineValues.None; break;
                     }
-                range.Style(s => s.Font.Underline = u);
+                range.ApplyStyle(s => s.Font.Underline = u);
             }
         }
 
         public dynamic ColorIndex
         {
             get { return ExcelStyles.ToColorIndex(F.FontColor); }
-            set { var c = ExcelStyles.FromColorIndex(Convert.ToInt32(value)); range.Style(s => s.Font.FontColor = c ?? XLColor.Black); }
+            set { var c = ExcelStyles.FromColorIndex(Convert.ToInt32(value)); range.ApplyStyle(s => s.Font.FontColor = c ?? XLColor.Black); }
         }
 
         public dynamic Color
         {
             get { return ExcelStyles.ToRgb(F.FontColor); }
-            set { var c = ExcelStyles.FromRgb(Convert.ToInt32(value)); range.Style(s => s.Font.FontColor = c); }
+            set { var c = ExcelStyles.FromRgb(Convert.ToInt32(value)); range.ApplyStyle(s => s.Font.FontColor = c); }
         }
     }
 
@@ -92,14 +92,14 @@ namespace Microsoft.Office.Interop.Excel
             set
             {
                 var c = ExcelStyles.FromColorIndex(Convert.ToInt32(value));
-                range.Style(s => { if (c == null) s.Fill.PatternType = XLFillPatternValues.None; else s.Fill.BackgroundColor = c; });
+                range.ApplyStyle(s => { if (c == null) s.Fill.PatternType = XLFillPatternValues.None; else s.Fill.BackgroundColor = c; });
             }
         }
 
         public dynamic Color
         {
             get { return F.PatternType == XLFillPatternValues.None ? 16777215 : ExcelStyles.ToRgb(F.BackgroundColor); }
-            set { var c = ExcelStyles.FromRgb(Convert.ToInt32(value)); range.Style(s => s.Fill.BackgroundColor = c); }
+            set { var c = ExcelStyles.FromRgb(Convert.ToInt32(value)); range.ApplyStyle(s => s.Fill.BackgroundColor = c); }
         }
     }
 

@@ -344,7 +344,7 @@ namespace Microsoft.Office.Interop.Excel
 
         // ---- formats ----
         /// <summary>Applies a style change to the cells, through the sheet, column or row styles for whole rows/columns.</summary>
-        internal void Style(Action<IXLStyle> f)
+        internal void ApplyStyle(Action<IXLStyle> f)
         {
             if (AllRows && AllColumns) f(Ws.Style);
             else if (AllRows) f(Ws.Columns(C1, C2).Style);
@@ -361,25 +361,25 @@ namespace Microsoft.Office.Interop.Excel
         public dynamic HorizontalAlignment
         {
             get { return (int)ExcelStyles.FromH(FirstStyle.Alignment.Horizontal); }
-            set { var h = ExcelStyles.ToH((XlHAlign)Convert.ToInt32(value)); Style(s => s.Alignment.Horizontal = h); }
+            set { var h = ExcelStyles.ToH((XlHAlign)Convert.ToInt32(value)); ApplyStyle(s => s.Alignment.Horizontal = h); }
         }
 
         public dynamic VerticalAlignment
         {
             get { return (int)ExcelStyles.FromV(FirstStyle.Alignment.Vertical); }
-            set { var v = ExcelStyles.ToV((XlVAlign)Convert.ToInt32(value)); Style(s => s.Alignment.Vertical = v); }
+            set { var v = ExcelStyles.ToV((XlVAlign)Convert.ToInt32(value)); ApplyStyle(s => s.Alignment.Vertical = v); }
         }
 
         public dynamic IndentLevel
         {
             get { return FirstStyle.Alignment.Indent; }
-            set { int i = Convert.ToInt32(value); Style(s => s.Alignment.Indent = i); }
+            set { int i = Convert.ToInt32(value); ApplyStyle(s => s.Alignment.Indent = i); }
         }
 
         public dynamic WrapText
         {
             get { return FirstStyle.Alignment.WrapText; }
-            set { bool b = Convert.ToBoolean(value); Style(s => s.Alignment.WrapText = b); }
+            set { bool b = Convert.ToBoolean(value); ApplyStyle(s => s.Alignment.WrapText = b); }
         }
 
         public dynamic NumberFormat
@@ -390,7 +390,7 @@ namespace Microsoft.Office.Interop.Excel
                 if (!string.IsNullOrEmpty(nf.Format)) return nf.Format;
                 return nf.NumberFormatId == 49 ? "@" : "General";
             }
-            set { string f = Convert.ToString(value); Style(s => s.NumberFormat.Format = f); }
+            set { string f = Convert.ToString(value); ApplyStyle(s => s.NumberFormat.Format = f); }
         }
 
         public dynamic NumberFormatLocal
