@@ -345,7 +345,7 @@ namespace ExcelAddIn1
         /// <returns></returns>
         private List<IChart.Chart> XmlToChart(string id)
         {
-            List<IChart.Chart> result = new List<Chart>();
+            List<IChart.Chart> result = new List<IChart.Chart>();
             if (Globals.ThisAddIn.ComopentCollection.ContainsKey(id))
             {
                 Globals.ThisAddIn.ComopentCollection.TryGetValue(id, out xml);
@@ -367,12 +367,12 @@ namespace ExcelAddIn1
         {
             try
             {
-                List<IChart.Chart> result = new List<Chart>();
+                List<IChart.Chart> result = new List<IChart.Chart>();
                 IChart.Chart chart = null;
                 IEnumerable<XElement> chartnodes = (from el in chartxml.Element("Element").Elements() select el);
                 foreach (XElement cn in chartnodes)
                 {
-                    chart = new Chart();
+                    chart = new IChart.Chart();
                     string tjt_id = ((from el in cn.Elements("Values") where el.Attribute("Name").Value == "TJTID" select el.Attribute("Value").Value).First().ToString());
                     chart.TJTID = tjt_id;
                     string zjsl_id = ((from el in cn.Elements("Values") where el.Attribute("Name").Value == "ZJSLID" select el.Attribute("Value").Value).First().ToString());

@@ -1911,7 +1911,7 @@ namespace ExcelAddIn1
             {
                 string currentWorksheetName = ((Microsoft.Office.Interop.Excel._Worksheet)((Microsoft.Office.Interop.Excel._Application)Globals.ThisAddIn.Application).ActiveSheet).Name;
 
-                foreach (var gridArea in vGridAreaCollection)
+                foreach (GridArea gridArea in vGridAreaCollection)
                 {
                     string[] data = gridArea.ID.Split(',');
                     string sheetName = data[0];

@@ -387,8 +387,8 @@ namespace ExcelAddIn1
             w.hang = Globals.ThisAddIn.sRow;
             w.lie = Globals.ThisAddIn.sCol;
             vAttributeEditor.DsAttribute.WeiZhi = w;
-            vAttributeEditor.propertyGridExRep.Item[1].DisplayMember = w.lie.ExcelColumnConvert() + w.hang.ToString();
-            vAttributeEditor.propertyGridExRep.Item[1].Value = w.lie.ExcelColumnConvert() + w.hang.ToString();
+            vAttributeEditor.propertyGridExRep.Item[1].DisplayMember = GongNengHanshu.ExcelColumnConvert(w.lie) + w.hang.ToString();
+            vAttributeEditor.propertyGridExRep.Item[1].Value = GongNengHanshu.ExcelColumnConvert(w.lie) + w.hang.ToString();
 
             vAttributeEditor.propertyGridExRep.Refresh();
             SelectedNode.ImageIndex = 1;

@@ -11,7 +11,7 @@ namespace ExcelAddIn1
     /// <summary>
     /// 功能函数集
     /// </summary>
-    public static class GongNengHanshu
+    public static partial class GongNengHanshu
     {
 
         //列序号转换

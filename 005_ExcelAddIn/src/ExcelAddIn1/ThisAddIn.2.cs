@@ -1,0 +1,19 @@
+using System;
+using Excel = Microsoft.Office.Interop.Excel;
+
+namespace ExcelAddIn1
+{
+    public sealed partial class ThisAddIn
+    {
+        /// <summary>
+        /// 启动：读取连接参数，挂上Excel的事件
+        /// </summary>
+        private void ThisAddIn_Startup(object sender, EventArgs e)
+        {
+            InitConnect();
+            Application.SheetSelectionChange += new Excel.AppEvents_SheetSelectionChangeEventHandler(Worksheet_DYLHSelectionChange);
+            Application.WorkbookBeforeClose += new Excel.AppEvents_WorkbookBeforeCloseEventHandler(eventInterface_WorkbookBeforeClose);
+            Application.WorkbookOpen += new Excel.AppEvents_WorkbookOpenEventHandler(eventInterface_WorkbookOpen);
+        }
+    }
+}
