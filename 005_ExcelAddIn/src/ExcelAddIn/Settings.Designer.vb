@@ -41,6 +41,15 @@ Partial Friend NotInheritable Class MySettings
             Return defaultInstance
         End Get
     End Property
+
+    <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8720")> _
+    Public ReadOnly Property RegHost() As String
+        Get
+            Return CType(Me("RegHost"), String)
+        End Get
+    End Property
 End Class
 End Namespace
 

@@ -15,7 +15,7 @@ Partial Public Class UserControl1
         objectsExcel()
 
         'open templates
-        RunProcedureVBA _
+        mod_run.RunProcedureVBA _
            (SemipathMAIN, "open_emb_panel")
 
         'create the menu templates

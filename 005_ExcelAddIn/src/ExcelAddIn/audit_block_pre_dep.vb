@@ -269,7 +269,7 @@ Module audit_block_pre_dep
 
         RangeLap = True
     End Function
-    Private Function NewDrawColorLine(ByVal X As Integer, ByVal Y As Long, ByVal xx As Integer, ByVal yy As Long, ByVal thickness As Integer, ByVal Thing) As Object
+    Private Function NewDrawColorLine(ByVal X As Integer, ByVal Y As Long, ByVal xx As Integer, ByVal yy As Long, ByVal thickness As Integer, ByVal Thing As Object) As Object
 
         Dim startx As Long
         Dim starty As Long

@@ -9,7 +9,7 @@ Module audit_general
     ''' Module fields are initialised once, on first use of the module, so the add-in application
     ''' must already be available.
     ''' </summary>
-    Public XL As Excel.Application = Globals.ThisAddIn.Application
+    Public XL As Excel.Application = Generador.Globals.ThisAddIn.Application
     ''' <summary>
     ''' Captured once at initialisation; it does not follow later selection changes.
     ''' </summary>
@@ -47,7 +47,7 @@ Module audit_general
     Sub create_panel()
         On Error Resume Next
         ' Each call adds another pane built on the shared cu control.
-        tp = Globals.ThisAddIn.CustomTaskPanes.Add(cu, "Audit - Panel DT")
+        tp = Generador.Globals.ThisAddIn.CustomTaskPanes.Add(cu, "Audit - Panel DT")
         Dim opt1 As String
         opt1 = GetSetting("opt", "opt", "opt1", "")
         If opt1 = "on" Then

@@ -24,7 +24,7 @@ Partial Class frmConsWiz2
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.Label8 = New System.Windows.Forms.Label()
-        Me.refCellOrRangeToConsolidate = New VS.NET_RefeditControl.refedit()
+        Me.refCellOrRangeToConsolidate = New System.Windows.Forms.TextBox()
         Me.cmdHelpRange = New System.Windows.Forms.Button()
         Me.CheckBox2 = New System.Windows.Forms.CheckBox()
         Me.CheckBox1 = New System.Windows.Forms.CheckBox()
@@ -35,7 +35,7 @@ Partial Class frmConsWiz2
         Me.optFormula = New System.Windows.Forms.RadioButton()
         Me.optLink = New System.Windows.Forms.RadioButton()
         Me.Label16 = New System.Windows.Forms.Label()
-        Me.refPasteTheResults = New VS.NET_RefeditControl.refedit()
+        Me.refPasteTheResults = New System.Windows.Forms.TextBox()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.cmdSave = New System.Windows.Forms.Button()
         Me.txtDescription = New System.Windows.Forms.TextBox()
@@ -69,8 +69,6 @@ Partial Class frmConsWiz2
         '
         'refCellOrRangeToConsolidate
         '
-        Me.refCellOrRangeToConsolidate._Excel = Nothing
-        Me.refCellOrRangeToConsolidate.AllowCollapsedFormResize = False
         Me.refCellOrRangeToConsolidate.Location = New System.Drawing.Point(12, 93)
         Me.refCellOrRangeToConsolidate.Name = "refCellOrRangeToConsolidate"
         Me.refCellOrRangeToConsolidate.Size = New System.Drawing.Size(233, 20)
@@ -175,8 +173,6 @@ Partial Class frmConsWiz2
         '
         'refPasteTheResults
         '
-        Me.refPasteTheResults._Excel = Nothing
-        Me.refPasteTheResults.AllowCollapsedFormResize = False
         Me.refPasteTheResults.Location = New System.Drawing.Point(10, 30)
         Me.refPasteTheResults.Name = "refPasteTheResults"
         Me.refPasteTheResults.Size = New System.Drawing.Size(230, 20)
@@ -374,7 +370,7 @@ Partial Class frmConsWiz2
 
     End Sub
     Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents refCellOrRangeToConsolidate As VS.NET_RefeditControl.refedit
+    Friend WithEvents refCellOrRangeToConsolidate As System.Windows.Forms.TextBox
     Friend WithEvents cmdHelpRange As System.Windows.Forms.Button
     Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
     Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
@@ -385,7 +381,7 @@ Partial Class frmConsWiz2
     Friend WithEvents optFormula As System.Windows.Forms.RadioButton
     Friend WithEvents optLink As System.Windows.Forms.RadioButton
     Friend WithEvents Label16 As System.Windows.Forms.Label
-    Friend WithEvents refPasteTheResults As VS.NET_RefeditControl.refedit
+    Friend WithEvents refPasteTheResults As System.Windows.Forms.TextBox
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents cmdSave As System.Windows.Forms.Button
     Friend WithEvents txtDescription As System.Windows.Forms.TextBox

@@ -27,7 +27,7 @@ Partial Class frmConsWiz5
         Me.TabPage1 = New System.Windows.Forms.TabPage
         Me.cmdSave = New System.Windows.Forms.Button
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
-        Me.refPasteTheResults = New VS.NET_RefeditControl.refedit
+        Me.refPasteTheResults = New System.Windows.Forms.TextBox
         Me.Label6 = New System.Windows.Forms.Label
         Me.optLink = New System.Windows.Forms.RadioButton
         Me.optFormula = New System.Windows.Forms.RadioButton
@@ -37,7 +37,7 @@ Partial Class frmConsWiz5
         Me.Panel2 = New System.Windows.Forms.Panel
         Me.CheckBox2 = New System.Windows.Forms.CheckBox
         Me.CheckBox1 = New System.Windows.Forms.CheckBox
-        Me.refCellOrRangeToConsolidate = New VS.NET_RefeditControl.refedit
+        Me.refCellOrRangeToConsolidate = New System.Windows.Forms.TextBox
         Me.Label4 = New System.Windows.Forms.Label
         Me.Panel1 = New System.Windows.Forms.Panel
         Me.cboBooks = New System.Windows.Forms.ComboBox
@@ -121,8 +121,6 @@ Partial Class frmConsWiz5
         '
         'refPasteTheResults
         '
-        Me.refPasteTheResults._Excel = Nothing
-        Me.refPasteTheResults.AllowCollapsedFormResize = False
         Me.refPasteTheResults.Location = New System.Drawing.Point(59, 57)
         Me.refPasteTheResults.Name = "refPasteTheResults"
         Me.refPasteTheResults.Size = New System.Drawing.Size(128, 20)
@@ -220,8 +218,6 @@ Partial Class frmConsWiz5
         '
         'refCellOrRangeToConsolidate
         '
-        Me.refCellOrRangeToConsolidate._Excel = Nothing
-        Me.refCellOrRangeToConsolidate.AllowCollapsedFormResize = False
         Me.refCellOrRangeToConsolidate.Location = New System.Drawing.Point(15, 32)
         Me.refCellOrRangeToConsolidate.Name = "refCellOrRangeToConsolidate"
         Me.refCellOrRangeToConsolidate.Size = New System.Drawing.Size(172, 20)
@@ -496,8 +492,8 @@ Partial Class frmConsWiz5
     Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
     Friend WithEvents lstAll As System.Windows.Forms.ListBox
     Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents refCellOrRangeToConsolidate As VS.NET_RefeditControl.refedit
-    Friend WithEvents refPasteTheResults As VS.NET_RefeditControl.refedit
+    Friend WithEvents refCellOrRangeToConsolidate As System.Windows.Forms.TextBox
+    Friend WithEvents refPasteTheResults As System.Windows.Forms.TextBox
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents optLink As System.Windows.Forms.RadioButton
     Friend WithEvents optFormula As System.Windows.Forms.RadioButton

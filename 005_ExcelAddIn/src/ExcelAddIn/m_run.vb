@@ -4,7 +4,7 @@ Namespace ExcelAddIn
 Module m_run
 
     Sub ShowFormulario()
-        Dim FRM As New usf_reg
+        Dim FRM As New Generador.frm_register
         FRM.ShowDialog()
     End Sub
 

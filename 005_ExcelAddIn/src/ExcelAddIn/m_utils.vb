@@ -4,7 +4,6 @@ Imports System.IO
 Namespace ExcelAddIn
 Module m_utils
 
-    Public XL As Excel.Application = Globals.ThisAddIn.Application
 #Region "Office Version "
 
     Private Function fxIsWorkbookOpen(ByVal Filename As String) As Boolean

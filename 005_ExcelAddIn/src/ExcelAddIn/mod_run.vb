@@ -4,7 +4,6 @@ Imports System.Math
 Namespace ExcelAddIn
 Module mod_run
     Public clave As String = "<CLAVE>"
-    Public CKey As String = "<CKEY>"
 
     ''' <summary>
     ''' Picks the 64-bit settings workbook only when the stored XAD value is exactly "Win64"; a

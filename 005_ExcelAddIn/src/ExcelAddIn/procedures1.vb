@@ -16,7 +16,7 @@ Module procedures1
     ''' </summary>
     Public Sub objectsExcel()
         On Error Resume Next
-        oxl = Globals.ThisAddIn.Application
+        oxl = Generador.Globals.ThisAddIn.Application
         wbl = oxl.Workbooks
         Err.Clear()
     End Sub

@@ -17,7 +17,6 @@ Public Class usfLinksWizard
     Private Signo() As Object
     Private ArrayValues() As String
     Private PressTheListViewExternal As Boolean
-    Private PressTheListViewInternal As Boolean
     Private ZeroFormulasExternal As Boolean
     Private ZeroFormulasInternal As Boolean
     Private BookName() As String
@@ -54,7 +53,7 @@ Public Class usfLinksWizard
             ' Index 0 is "All workbooks", so this picks the first linked file.
             cboBooks.SelectedIndex = 1
         End If
-        XL.Calculation = my_calculation
+        XL.Calculation = calculations_link
         lst_sht.SelectedIndex = 1
 
         lst_sht.SelectedIndex = 0

@@ -9,14 +9,11 @@ Partial Public Class usfReferenceAnalyzer
     Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
-    ''' InitializeComponent must run before the two refedit controls get the Excel application,
-    ''' because it is what creates them.
+    ''' Keeps the Excel application for the panel, then builds its controls.
     ''' </summary>
     Sub New(ByVal excel As Microsoft.Office.Interop.Excel.Application)
         _excel = excel
         Me.InitializeComponent()
-        Me.refSelectCell._Excel = _excel
-        refSelectCell1._Excel = _excel
     End Sub
 
     Private Sub propertyGrid_PropertyValueChanged(ByVal s As Object, ByVal e As PropertyValueChangedEventArgs)

@@ -5,14 +5,16 @@ Partial Class usfReferenceAnalyzer
     Friend WithEvents ColumnHeader10 As System.Windows.Forms.ColumnHeader
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents Comments As System.Windows.Forms.CheckBox
-    Friend WithEvents refSelectCell As VS.NET_RefeditControl.refedit
+    Friend WithEvents refSelectCell As System.Windows.Forms.TextBox
+    Friend WithEvents refSelectCell_Button As System.Windows.Forms.Button
     Friend WithEvents txtcomments As System.Windows.Forms.TextBox
     Friend WithEvents lbl_comm As System.Windows.Forms.Label
     Friend WithEvents lbl_des As System.Windows.Forms.Label
     Friend WithEvents cmdAddCell As System.Windows.Forms.Button
     Friend WithEvents cmdHelp As System.Windows.Forms.Button
     Friend WithEvents lbl_des1 As System.Windows.Forms.Label
-    Friend WithEvents refSelectCell1 As VS.NET_RefeditControl.refedit
+    Friend WithEvents refSelectCell1 As System.Windows.Forms.TextBox
+    Friend WithEvents refSelectCell1_Button As System.Windows.Forms.Button
     Friend WithEvents lbl_cell1 As System.Windows.Forms.Label
     Friend WithEvents chk_disable As System.Windows.Forms.CheckBox
     Friend WithEvents chk_disable1 As System.Windows.Forms.CheckBox

@@ -185,7 +185,7 @@ Partial Public Class usfReferenceAnalyzer
         Dim Resultado As String
 
         formu = Trim(txtFormula.SelectedText)
-        If Isrange(formu) Then
+        If audit_general.Isrange(formu) Then
             formu = "+" & formu
         Else
             Resultado = XL.Evaluate(formu)
@@ -349,11 +349,11 @@ Partial Public Class usfReferenceAnalyzer
 
     End Sub
 
-    Private Sub refSelectCell_AutoValidateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles refSelectCell.AutoValidateChanged
+    Private Sub refSelectCell_AutoValidateChanged(ByVal sender As Object, ByVal e As System.EventArgs) 
 
     End Sub
 
-    Private Sub refSelectCell_CellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles refSelectCell.CellChanged
+    Private Sub refSelectCell_CellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles refSelectCell.TextChanged
 
     End Sub
     Sub ModelNavIni()
@@ -512,6 +512,18 @@ Partial Public Class usfReferenceAnalyzer
 L0:
         Exit Function
     End Function
+    ''' <summary>
+    ''' The first row of the sheet whose column A is empty; the entries fill the rows above it.
+    ''' </summary>
+    Public Function prcFindEmptyCell(ByVal NombreHoja As String) As Integer
+
+        On Error GoTo L0
+        prcFindEmptyCell = 1
+        Do While XL.Sheets(NombreHoja).Cells(prcFindEmptyCell, 1).Formula <> ""
+            prcFindEmptyCell = prcFindEmptyCell + 1
+        Loop
+L0:
+    End Function
     Private Sub txtShortDescription_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         txtShortDescription.Text = UCase(txtShortDescription.Text)
     End Sub
@@ -539,7 +551,7 @@ L0:
         lstAddresses.Items.Clear()
         PosFila = prcFindEmptyCell("Model Navigator")
         If PosFila > 1 Then
-            LlenoListaMN(PosFila)
+            LlenoListaMN1(PosFila)
         End If
         txtShowValueCell.Enabled = False
         chkShowAddresses.Checked = False

@@ -291,7 +291,7 @@ L0:
 
         Dim a As Integer
         a = prcFindEmptyCell("CellWatcher")
-        If a > 1 Then LlenoLista(a, ArrayPuto1, ArrayPuto2, ArrayPuto11, ArrayPuto22, a1, a2)
+        If a > 1 Then LlenoLista_CW(a, ArrayPuto1, ArrayPuto2, ArrayPuto11, ArrayPuto22, a1, a2)
 
         If a1 = 10 Then
             lstInput.Items.Add(ArrayPuto1)

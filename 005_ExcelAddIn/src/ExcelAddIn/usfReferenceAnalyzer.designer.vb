@@ -96,7 +96,8 @@ Partial Class usfReferenceAnalyzer
         Me.sbPlusLess = New System.Windows.Forms.NumericUpDown()
         Me.txtIncrementCell = New System.Windows.Forms.TextBox()
         Me.lbl_cw_inp1 = New System.Windows.Forms.Label()
-        Me.refSelectCell1 = New VS.NET_RefeditControl.refedit()
+        Me.refSelectCell1 = New System.Windows.Forms.TextBox()
+        Me.refSelectCell1_Button = New System.Windows.Forms.Button()
         Me.lbl_cell1 = New System.Windows.Forms.Label()
         Me.lbl_des1 = New System.Windows.Forms.Label()
         Me.lbl_cw_inp = New System.Windows.Forms.Label()
@@ -106,7 +107,8 @@ Partial Class usfReferenceAnalyzer
         Me.txtShortDescription = New System.Windows.Forms.TextBox()
         Me.txtcomments = New System.Windows.Forms.TextBox()
         Me.lbl_cell = New System.Windows.Forms.Label()
-        Me.refSelectCell = New VS.NET_RefeditControl.refedit()
+        Me.refSelectCell = New System.Windows.Forms.TextBox()
+        Me.refSelectCell_Button = New System.Windows.Forms.Button()
         Me.lbl_des = New System.Windows.Forms.Label()
         Me.lbl_address = New System.Windows.Forms.Label()
         Me.lbl_comm = New System.Windows.Forms.Label()
@@ -738,6 +740,7 @@ Partial Class usfReferenceAnalyzer
         Me.TabPage3.Controls.Add(Me.txtIncrementCell)
         Me.TabPage3.Controls.Add(Me.lbl_cw_inp1)
         Me.TabPage3.Controls.Add(Me.refSelectCell1)
+        Me.TabPage3.Controls.Add(Me.refSelectCell1_Button)
         Me.TabPage3.Controls.Add(Me.lbl_cell1)
         Me.TabPage3.Controls.Add(Me.lbl_des1)
         Me.TabPage3.Controls.Add(Me.lbl_cw_inp)
@@ -1053,11 +1056,13 @@ Partial Class usfReferenceAnalyzer
         '
         'refSelectCell1
         '
-        Me.refSelectCell1._Excel = Nothing
-        Me.refSelectCell1.AllowCollapsedFormResize = False
+        Me.refSelectCell1_Button.Location = New System.Drawing.Point(174, 9)
+        Me.refSelectCell1_Button.Name = "refSelectCell1_Button"
+        Me.refSelectCell1_Button.Size = New System.Drawing.Size(20, 21)
+        Me.refSelectCell1_Button.Text = "..."
         Me.refSelectCell1.Location = New System.Drawing.Point(92, 10)
         Me.refSelectCell1.Name = "refSelectCell1"
-        Me.refSelectCell1.Size = New System.Drawing.Size(102, 20)
+        Me.refSelectCell1.Size = New System.Drawing.Size(82, 20)
         Me.refSelectCell1.TabIndex = 7
         '
         'lbl_cell1
@@ -1122,6 +1127,7 @@ Partial Class usfReferenceAnalyzer
         Me.TabPage2.Controls.Add(Me.txtcomments)
         Me.TabPage2.Controls.Add(Me.lbl_cell)
         Me.TabPage2.Controls.Add(Me.refSelectCell)
+        Me.TabPage2.Controls.Add(Me.refSelectCell_Button)
         Me.TabPage2.Controls.Add(Me.lbl_des)
         Me.TabPage2.Controls.Add(Me.lbl_address)
         Me.TabPage2.Controls.Add(Me.lbl_comm)
@@ -1178,11 +1184,13 @@ Partial Class usfReferenceAnalyzer
         '
         'refSelectCell
         '
-        Me.refSelectCell._Excel = Nothing
-        Me.refSelectCell.AllowCollapsedFormResize = False
+        Me.refSelectCell_Button.Location = New System.Drawing.Point(168, 17)
+        Me.refSelectCell_Button.Name = "refSelectCell_Button"
+        Me.refSelectCell_Button.Size = New System.Drawing.Size(20, 21)
+        Me.refSelectCell_Button.Text = "..."
         Me.refSelectCell.Location = New System.Drawing.Point(95, 18)
         Me.refSelectCell.Name = "refSelectCell"
-        Me.refSelectCell.Size = New System.Drawing.Size(93, 20)
+        Me.refSelectCell.Size = New System.Drawing.Size(73, 20)
         Me.refSelectCell.TabIndex = 3
         '
         'lbl_des
