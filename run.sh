@@ -24,6 +24,11 @@ case "$1" in
     trap 'kill $imgsrv' EXIT
     if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
     $x mono 002_ImagesWin/src/bin/Debug/net48/ImagesWin.exe ;;
+  excel-stamp)
+    build 005_ExcelAddIn/src/ExcelAddIn.csproj; build stubs/OfficeHost/OfficeHost.csproj
+    # the Office host stand-in with the stamp add-in, on a new workbook
+    if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
+    $x mono stubs/OfficeHost/bin/Debug/net48/OfficeHost.exe excel 005_ExcelAddIn/src/bin/Debug/net48/ExcelAddIn.dll ;;
   *)
     echo "usage: ./run.sh NAME   (NAME: see README.md)" >&2; exit 2 ;;
 esac

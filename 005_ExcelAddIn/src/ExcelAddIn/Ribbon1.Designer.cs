@@ -143,6 +143,11 @@ namespace ExcelAddIn
 
         internal Microsoft.Office.Tools.Ribbon.RibbonTab tab_shutamp;
         internal Microsoft.Office.Tools.Ribbon.RibbonGroup group_title;
+        internal Microsoft.Office.Tools.Ribbon.RibbonButton button_seal;
+        internal Microsoft.Office.Tools.Ribbon.RibbonButton button_sign;
+        internal Microsoft.Office.Tools.Ribbon.RibbonButton button_protect;
+        internal Microsoft.Office.Tools.Ribbon.RibbonButton button_unprotect;
+        internal Microsoft.Office.Tools.Ribbon.RibbonButton button_sheetPDF;
         internal Microsoft.Office.Tools.Ribbon.RibbonMenu menu_protect;
         internal Microsoft.Office.Tools.Ribbon.RibbonToggleButton toggleButton_shutamp;
     }

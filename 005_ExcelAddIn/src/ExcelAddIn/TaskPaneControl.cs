@@ -10,21 +10,6 @@ namespace ExcelAddIn
 {
     public partial class TaskPaneControl : UserControl
     {
-        private System.ComponentModel.IContainer components;
-        private PictureBox pictureBox_shutamp;
-        private Button button_open;
-        private ToolTip toolTip_shutamp;
-        private RadioButton radioButton_estimate;
-        private RadioButton radioButton_order;
-        private RadioButton radioButton_invoice;
-        private Button button_makeform;
-        private PictureBox pictureBox_indai1;
-        private PictureBox pictureBox_indai2;
-        private PictureBox pictureBox_seal;
-        private PictureBox pictureBox_sign;
-        private Label label1;
-        private Label label2;
-
         /// <summary>
         /// UIコンポーネントの初期化を行う
         /// </summary>
@@ -38,7 +23,7 @@ namespace ExcelAddIn
 
         private void LoadKoinIcon()
         {
-            string filePath = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + @"\Necocaplan\Shutamp\Image\koin.png";
+            string filePath = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + @"\Dallalio\Shutamp\Image\koin.png";
 
             if(File.Exists(filePath))
             {
@@ -65,7 +50,7 @@ namespace ExcelAddIn
 
         private void LoadHikkiIcon()
         {
-            string filePath = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + @"\Necocaplan\Shutamp\Image\hikki.png";
+            string filePath = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + @"\Dallalio\Shutamp\Image\hikki.png";
 
             if (File.Exists(filePath))
             {
@@ -115,7 +100,7 @@ namespace ExcelAddIn
 
         private void button_open_Click(object sender, EventArgs e)
         {
-            string folderPath = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + @"\Necocaplan\Shutamp\Image";
+            string folderPath = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + @"\Dallalio\Shutamp\Image";
             System.Diagnostics.Process.Start("explorer.exe", folderPath);
         }
     }
