@@ -24,6 +24,11 @@ case "$1" in
     trap 'kill $imgsrv' EXIT
     if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
     $x mono 002_ImagesWin/src/bin/Debug/net48/ImagesWin.exe ;;
+  word)
+    build stubs/OfficeHost/OfficeHost.csproj; build 003_WordAddIn/src/WordAddIn.csproj
+    # Word stand-in with the add-in, on a new document
+    if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
+    $x mono stubs/OfficeHost/bin/Debug/net48/OfficeHost.exe word 003_WordAddIn/src/bin/Debug/net48/WordAddIn.dll ;;
   excel-stamp)
     build 005_ExcelAddIn/src/ExcelAddIn.csproj; build stubs/OfficeHost/OfficeHost.csproj
     # the Office host stand-in with the stamp add-in, on a new workbook

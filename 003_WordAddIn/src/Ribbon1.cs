@@ -20,6 +20,11 @@ namespace WordAddIn
         internal Microsoft.Office.Tools.Ribbon.RibbonGroup group_title;
         internal Microsoft.Office.Tools.Ribbon.RibbonMenu menu_protect;
         internal Microsoft.Office.Tools.Ribbon.RibbonToggleButton toggleButton_shutamp;
+        internal Microsoft.Office.Tools.Ribbon.RibbonButton button_seal;
+        internal Microsoft.Office.Tools.Ribbon.RibbonButton button_sign;
+        internal Microsoft.Office.Tools.Ribbon.RibbonButton button_protect;
+        internal Microsoft.Office.Tools.Ribbon.RibbonButton button_unprotect;
+        internal Microsoft.Office.Tools.Ribbon.RibbonButton button_sheetPDF;
 
         public Ribbon1()
             : base(Globals.Factory.GetRibbonFactory())
@@ -324,9 +329,9 @@ namespace WordAddIn
             }
             // ファイルパスの取得
             string appDataPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData);
-            string inputFile = appDataPath + @"\Necocaplan\Shutamp\Image\hikki.emf";
-            string inputFile2 = appDataPath + @"\Necocaplan\Shutamp\Image\hikki.png";
-            string logFile = appDataPath + @"\Necocaplan\Shutamp\Image\word.log";
+            string inputFile = appDataPath + @"\Dallalio\Shutamp\Image\hikki.emf";
+            string inputFile2 = appDataPath + @"\Dallalio\Shutamp\Image\hikki.png";
+            string logFile = appDataPath + @"\Dallalio\Shutamp\Image\word.log";
             // ファイルの存在チェック
             if (System.IO.File.Exists(inputFile))
             {

@@ -10,6 +10,7 @@ namespace WordAddIn
         private void ThisAddIn_Startup(object sender, System.EventArgs e)
         {
             ApplicationSettings.ApplicationDataInit();
+            TaskPane = CustomTaskPanes.Add(new TaskPaneControl(), "スタンプはん");
         }
 
         private void ThisAddIn_Shutdown(object sender, System.EventArgs e)

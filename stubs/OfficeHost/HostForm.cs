@@ -95,7 +95,8 @@ namespace OfficeHost
                 item = new ToolStripButton();
                 item.Click += (s, e) => ClickControl(control);
             }
-            item.TextImageRelation = TextImageRelation.ImageAboveText;
+            item.TextImageRelation = TextImageRelation.ImageBeforeText;
+            item.ImageScaling = ToolStripItemImageScaling.SizeToFit;
             controls[item] = control;
             return item;
         }
