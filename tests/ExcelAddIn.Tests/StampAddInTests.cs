@@ -60,6 +60,22 @@ namespace ExcelAddIn.Tests
             Assert.True(((ThisAddIn)host.AddIn).TaskPane.Visible);
         }
 
+        [Fact]
+        public void PicturesInTheImageFolderShowOnTheRibbonAndThePane()
+        {
+            SavePng(Path.Combine(ImageFolder, "koin.png"));
+            SavePng(Path.Combine(ImageFolder, "hikki.png"));
+            var second = AddInLoader.Load(AddInLoader.CreateApplication("excel", null), typeof(ThisAddIn).Assembly);
+            try
+            {
+                Assert.Equal(30, ((Microsoft.Office.Tools.Ribbon.RibbonButton)second.FindControl("button_seal")).Image.Width);
+                var pane = (TaskPaneControl)((ThisAddIn)second.AddIn).TaskPane.Control;
+                Assert.Equal(24, ((PictureBox)pane.Controls.Find("pictureBox_seal", true).Single()).Image.Width);
+                Assert.Equal(BorderStyle.None, ((PictureBox)pane.Controls.Find("pictureBox_sign", true).Single()).BorderStyle);
+            }
+            finally { second.Shutdown(); }
+        }
+
         [Theory]
         [InlineData("button_seal", "koin.png")]
         [InlineData("button_sign", "hikki.png")]
