@@ -14,6 +14,7 @@ Public Class RegisterTests
     Private ReadOnly dataDir As String = Path.Combine(Path.GetTempPath(), "regserver-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly listener As HttpListener
     Private ReadOnly messages As New List(Of String)
+    Private ReadOnly RegHost As String
 
     Public Sub New()
         Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
@@ -21,7 +22,8 @@ Public Class RegisterTests
         Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
         listener = Global.RegServer.RegServer.Start(port, dataDir)
-        Global.install_V.My.MySettings.Default("RegHost") = "http://127.0.0.1:" & port
+        RegHost = "http://127.0.0.1:" & port
+        Global.install_V.My.MySettings.Default("RegHost") = RegHost
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -88,13 +90,23 @@ Public Class RegisterTests
 
     <Fact>
     Public Sub ValidEntryReachesServerAndIsRefused()
-        ' Spaces around the address are allowed; the order number goes out with its dashes.
-        Dim f As frm_register = Register(" ann.lee@mail.example ", "ORD-12/34#5")
+        ' The program as started by hand, in a child process since Ok ends it with End. Spaces
+        ' around the address are allowed; the order number goes out with its dashes.
+        Dim start As New Diagnostics.ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" "" ann.lee@mail.example "" ""ORD-12/34#5""",
+            Path.Combine(Path.GetDirectoryName(GetType(RegisterTests).Assembly.Location), "installV.Child.exe"), RegHost)) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim output As String
+        Using child = Diagnostics.Process.Start(start)
+            Dim ended As Boolean = child.WaitForExit(60000)
+            If Not ended Then child.Kill()
+            output = child.StandardOutput.ReadToEnd()
+            Assert.True(ended, output)
+            Assert.Equal(0, child.ExitCode)
+        End Using
         Dim req As String() = Requests
         Assert.Single(req)
         Assert.Equal({" ann.lee@mail.example", "ORD-12/34#5", "False"}, req(0).Split(ControlChars.Tab).Skip(1).Take(3))
-        Assert.Equal({"Please check your data and communicate with - Support"}, messages)
-        Assert.True(f.IsDisposed)
+        Assert.Equal("MSGBOX Please check your data and communicate with - Support", output.Trim())
         Assert.Null(Microsoft.Win32.Registry.CurrentUser.OpenSubKey(m_reg_new.CKey))
     End Sub
 
