@@ -46,8 +46,8 @@ namespace OfficeHost
                 TextBox log = new TextBox { Dock = DockStyle.Bottom, Height = 90, Multiline = true, ReadOnly = true, ScrollBars = ScrollBars.Vertical };
                 log.Text = string.Join(Environment.NewLine, excel.MacroLog);
                 excel.MacroLogged += line => log.AppendText((log.TextLength > 0 ? Environment.NewLine : "") + line);
-                Controls.Add(log);
                 Controls.Add(new Label { Dock = DockStyle.Bottom, Text = "マクロ呼び出し (Application.Run)", Height = 18 });
+                Controls.Add(log);
             }
             Controls.Add(ribbonStrip);
             BuildRibbons();
