@@ -34,6 +34,11 @@ case "$1" in
     # the Office host stand-in with the stamp add-in, on a new workbook
     if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
     $x mono stubs/OfficeHost/bin/Debug/net48/OfficeHost.exe excel 005_ExcelAddIn/src/bin/Debug/net48/ExcelAddIn.dll ;;
+  excel-vb)
+    build 005_ExcelAddIn/src/App.vbproj; build stubs/OfficeHost/OfficeHost.csproj
+    # the Office host stand-in with the VB add-in (SIT ribbon, audit and styles panes), on the workbook FILE or a new one
+    if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
+    $x mono stubs/OfficeHost/bin/Debug/net48/OfficeHost.exe excel 005_ExcelAddIn/src/bin/App/Debug/net48/ExcelAddInVb.dll $2 ;;
   *)
     echo "usage: ./run.sh NAME   (NAME: see README.md)" >&2; exit 2 ;;
 esac
