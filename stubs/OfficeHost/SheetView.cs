@@ -126,6 +126,7 @@ namespace OfficeHost
             int c1 = cells.Min(c => c.ColumnIndex) + 1, c2 = cells.Max(c => c.ColumnIndex) + 1;
             Excel.Worksheet sheet = Sheet;
             application.RaiseSheetSelectionChange(sheet.Range[sheet.Cells[r1, c1], sheet.Cells[r2, c2]]);
+            grid.Invalidate();
         }
 
         private void Grid_Paint(object sender, PaintEventArgs e)
