@@ -110,7 +110,7 @@ namespace ExcelAddIn1
             this.SetParemeter.ScreenTip = "配置参数";
             this.SetParemeter.ShowImage = true;
             this.SetParemeter.SuperTip = "为报表配置服务参数，如：服务地址、服务名、服务端口、FTP服务器等";
-            this.SetParemeter.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.SetParemeter_Click);
+            this.SetParemeter.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.SetParemeter_Click);
             // 
             // NewReport
             // 
@@ -121,7 +121,7 @@ namespace ExcelAddIn1
             this.NewReport.ScreenTip = "新建报表";
             this.NewReport.ShowImage = true;
             this.NewReport.SuperTip = "新建报表";
-            this.NewReport.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.NewReport_Click);
+            this.NewReport.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.NewReport_Click);
             // 
             // galleryOpen
             // 
@@ -134,7 +134,7 @@ namespace ExcelAddIn1
             this.galleryOpen.ScreenTip = "组件集合";
             this.galleryOpen.ShowImage = true;
             this.galleryOpen.SuperTip = "打开报表";
-            this.galleryOpen.ButtonClick += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.galleryOpen_ButtonClick);
+            this.galleryOpen.ButtonClick += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.galleryOpen_ButtonClick);
             // 
             // BtnOpenLocalReport
             // 
@@ -177,7 +177,7 @@ namespace ExcelAddIn1
             this.addDataSourcebutton.ScreenTip = "增加数据源";
             this.addDataSourcebutton.ShowImage = true;
             this.addDataSourcebutton.SuperTip = "为报表添加数据源";
-            this.addDataSourcebutton.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.addDataSourcebutton_Click);
+            this.addDataSourcebutton.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.addDataSourcebutton_Click);
             // 
             // button2
             // 
@@ -186,7 +186,7 @@ namespace ExcelAddIn1
             this.button2.Label = "删除数据源";
             this.button2.Name = "button2";
             this.button2.ShowImage = true;
-            this.button2.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.button2_Click);
+            this.button2.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.button2_Click);
             // 
             // separator1
             // 
@@ -199,7 +199,7 @@ namespace ExcelAddIn1
             this.BtnDelFeild.Label = "删除字段";
             this.BtnDelFeild.Name = "BtnDelFeild";
             this.BtnDelFeild.ShowImage = true;
-            this.BtnDelFeild.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.BtnDelFeild_Click);
+            this.BtnDelFeild.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.BtnDelFeild_Click);
             // 
             // separator4
             // 
@@ -226,13 +226,13 @@ namespace ExcelAddIn1
             // 
             this.DragOverlay.Label = "覆  盖";
             this.DragOverlay.Name = "DragOverlay";
-            this.DragOverlay.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.DragOverlay_Click);
+            this.DragOverlay.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.DragOverlay_Click);
             // 
             // NewDataSource
             // 
             this.NewDataSource.Label = "不覆盖";
             this.NewDataSource.Name = "NewDataSource";
-            this.NewDataSource.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.NewDataSource_Click);
+            this.NewDataSource.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.NewDataSource_Click);
             // 
             // separator8
             // 
@@ -254,7 +254,7 @@ namespace ExcelAddIn1
             this.PrptPanel.ScreenTip = "属性容器";
             this.PrptPanel.ShowImage = true;
             this.PrptPanel.SuperTip = "控制属性编辑器的可见性，显示或者隐藏";
-            this.PrptPanel.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.PrptPanel_Click);
+            this.PrptPanel.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.PrptPanel_Click);
             // 
             // button1
             // 
@@ -269,7 +269,7 @@ namespace ExcelAddIn1
             this.ReportPanel.Name = "ReportPanel";
             this.ReportPanel.ShowImage = true;
             this.ReportPanel.SuperTip = "控制报表数据源盛载控件的可见性";
-            this.ReportPanel.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.ReportPanel_Click);
+            this.ReportPanel.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.ReportPanel_Click);
             // 
             // ChartPanel
             // 
@@ -284,7 +284,7 @@ namespace ExcelAddIn1
             this.BtnChart.Label = "统计图";
             this.BtnChart.Name = "BtnChart";
             this.BtnChart.ShowImage = true;
-            this.BtnChart.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.BtnChart_Click);
+            this.BtnChart.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.BtnChart_Click);
             // 
             // grpirephead
             // 
@@ -300,7 +300,7 @@ namespace ExcelAddIn1
             this.SpBntErcha.Items.Add(this.BntSancha);
             this.SpBntErcha.Label = "斜表头";
             this.SpBntErcha.Name = "SpBntErcha";
-            this.SpBntErcha.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.SpBntErcha_Click);
+            this.SpBntErcha.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.SpBntErcha_Click);
             // 
             // Bntercha
             // 
@@ -308,7 +308,7 @@ namespace ExcelAddIn1
             this.Bntercha.Label = "二叉表";
             this.Bntercha.Name = "Bntercha";
             this.Bntercha.ShowImage = true;
-            this.Bntercha.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.SpBntErcha_Click);
+            this.Bntercha.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.SpBntErcha_Click);
             // 
             // BntSancha
             // 
@@ -316,7 +316,7 @@ namespace ExcelAddIn1
             this.BntSancha.Label = "三叉表";
             this.BntSancha.Name = "BntSancha";
             this.BntSancha.ShowImage = true;
-            this.BntSancha.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.BntSancha_Click);
+            this.BntSancha.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.BntSancha_Click);
             // 
             // GroupIco
             // 
@@ -331,7 +331,7 @@ namespace ExcelAddIn1
             this.BtnInsertIcon.Label = "报表图标";
             this.BtnInsertIcon.Name = "BtnInsertIcon";
             this.BtnInsertIcon.ShowImage = true;
-            this.BtnInsertIcon.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.BtnInsertIcon_Click);
+            this.BtnInsertIcon.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.BtnInsertIcon_Click);
             // 
             // thirdGroup
             // 
@@ -351,7 +351,7 @@ namespace ExcelAddIn1
             this.saveInfoButton.Name = "saveInfoButton";
             this.saveInfoButton.ScreenTip = "保存报表发布组件";
             this.saveInfoButton.SuperTip = "保存报表发布组件";
-            this.saveInfoButton.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.BtnSaveReportXml_Click);
+            this.saveInfoButton.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.BtnSaveReportXml_Click);
             // 
             // ComopentPanel
             // 
@@ -383,7 +383,7 @@ namespace ExcelAddIn1
             this.gallery1.ScreenTip = "组件集合";
             this.gallery1.ShowImage = true;
             this.gallery1.SuperTip = "选取要在报表中插入的组件";
-            this.gallery1.ButtonClick += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.gallery1_ButtonClick);
+            this.gallery1.ButtonClick += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.gallery1_ButtonClick);
             // 
             // Chart
             // 
@@ -427,7 +427,7 @@ namespace ExcelAddIn1
             this.DeleteComopent.Label = "删除组件";
             this.DeleteComopent.Name = "DeleteComopent";
             this.DeleteComopent.ShowImage = true;
-            this.DeleteComopent.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.DeleteComopent_Click);
+            this.DeleteComopent.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.DeleteComopent_Click);
             // 
             // group2
             // 
@@ -455,7 +455,7 @@ namespace ExcelAddIn1
             this.SetHead.Label = "设置表头";
             this.SetHead.Name = "SetHead";
             this.SetHead.ShowImage = true;
-            this.SetHead.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.SetHead_Click);
+            this.SetHead.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.SetHead_Click);
             // 
             // SetFiled
             // 
@@ -463,7 +463,7 @@ namespace ExcelAddIn1
             this.SetFiled.Label = "设置字段显示区";
             this.SetFiled.Name = "SetFiled";
             this.SetFiled.ShowImage = true;
-            this.SetFiled.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.SetFiled_Click);
+            this.SetFiled.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.SetFiled_Click);
             // 
             // SetFoot
             // 
@@ -471,7 +471,7 @@ namespace ExcelAddIn1
             this.SetFoot.Label = "设置表尾";
             this.SetFoot.Name = "SetFoot";
             this.SetFoot.ShowImage = true;
-            this.SetFoot.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.SetFoot_Click);
+            this.SetFoot.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.SetFoot_Click);
             // 
             // SetFerrze
             // 
@@ -479,7 +479,7 @@ namespace ExcelAddIn1
             this.SetFerrze.Label = "设置冻结列";
             this.SetFerrze.Name = "SetFerrze";
             this.SetFerrze.ShowImage = true;
-            this.SetFerrze.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.SetFerrze_Click);
+            this.SetFerrze.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.SetFerrze_Click);
             // 
             // FillWay
             // 
@@ -490,7 +490,7 @@ namespace ExcelAddIn1
             this.FillWay.ScreenTip = "数据集的填充方向，有两种：第一、向右填充；第二、向下填充，默认为向下填充";
             this.FillWay.ShowImage = true;
             this.FillWay.SuperTip = "数据集的填充方向，有两种：第一、向右填充；第二、向下填充，默认为向下填充";
-            this.FillWay.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.FillWay_Click);
+            this.FillWay.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.FillWay_Click);
             // 
             // AutoFill
             // 
@@ -501,7 +501,7 @@ namespace ExcelAddIn1
             this.AutoFill.ScreenTip = "填充方式：数据集的填充方式分两种：第一、自动填充；第二、分页填充，默认为分页填充";
             this.AutoFill.ShowImage = true;
             this.AutoFill.SuperTip = "填充方式：数据集的填充方式分两种：第一、自动填充；第二、分页填充，默认为分页填充";
-            this.AutoFill.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.AutoFill_Click);
+            this.AutoFill.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.AutoFill_Click);
             // 
             // BtnSaveXml
             // 
@@ -510,7 +510,7 @@ namespace ExcelAddIn1
             this.BtnSaveXml.Label = "保存为自定义录入XML";
             this.BtnSaveXml.Name = "BtnSaveXml";
             this.BtnSaveXml.ShowImage = true;
-            this.BtnSaveXml.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.BtnSaveXml_Click);
+            this.BtnSaveXml.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.BtnSaveXml_Click);
             // 
             // BtnSaveReportXml
             // 
@@ -518,7 +518,7 @@ namespace ExcelAddIn1
             this.BtnSaveReportXml.Label = "保存为报表发布XML";
             this.BtnSaveReportXml.Name = "BtnSaveReportXml";
             this.BtnSaveReportXml.ShowImage = true;
-            this.BtnSaveReportXml.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.BtnSaveReportXml_Click);
+            this.BtnSaveReportXml.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.BtnSaveReportXml_Click);
             // 
             // BtnSaveFile
             // 
@@ -527,7 +527,7 @@ namespace ExcelAddIn1
             this.BtnSaveFile.Name = "BtnSaveFile";
             this.BtnSaveFile.ShowImage = true;
             this.BtnSaveFile.Visible = false;
-            this.BtnSaveFile.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.saveInfoButton_Click);
+            this.BtnSaveFile.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.saveInfoButton_Click);
             // 
             // BtnLocalXml
             // 
@@ -535,14 +535,14 @@ namespace ExcelAddIn1
             this.BtnLocalXml.Label = "报表发布XML保存本地";
             this.BtnLocalXml.Name = "BtnLocalXml";
             this.BtnLocalXml.ShowImage = true;
-            this.BtnLocalXml.Click += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs>(this.BtnLocalXml_Click);
+            this.BtnLocalXml.Click += new Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler(this.BtnLocalXml_Click);
             // 
             // MyRibbon
             // 
             this.Name = "MyRibbon";
             this.RibbonType = "Microsoft.Excel.Workbook";
             this.Tabs.Add(this.tab);
-            this.Load += new System.EventHandler<Microsoft.Office.Tools.Ribbon.RibbonUIEventArgs>(this.MyRibbon_Load);
+            this.Load += new Microsoft.Office.Tools.Ribbon.RibbonUIEventHandler(this.MyRibbon_Load);
             this.tab.ResumeLayout(false);
             this.tab.PerformLayout();
             this.firstGroup.ResumeLayout(false);

@@ -15,5 +15,13 @@ namespace ExcelAddIn1
             Application.WorkbookBeforeClose += new Excel.AppEvents_WorkbookBeforeCloseEventHandler(eventInterface_WorkbookBeforeClose);
             Application.WorkbookOpen += new Excel.AppEvents_WorkbookOpenEventHandler(eventInterface_WorkbookOpen);
         }
+
+        /// <summary>
+        /// 插件的功能区
+        /// </summary>
+        protected override Microsoft.Office.Tools.Ribbon.IRibbonExtension[] CreateRibbonObjects()
+        {
+            return new Microsoft.Office.Tools.Ribbon.IRibbonExtension[] { new MyRibbon() };
+        }
     }
 }
