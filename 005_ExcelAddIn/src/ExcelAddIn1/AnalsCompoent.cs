@@ -33,7 +33,7 @@ namespace ExcelAddIn1
 
                 XElement root = new XElement("Components");
                 ArrayList collecttable = new ArrayList();
-                string dir2 = @"C:\Program Files\Common Files\WEB SHARED\NEW_FILE\COMPONENTS\NewSzzm\ComponentsDir\Model";
+                string dir2 = Path.Combine(ThisAddIn.ComponentsDir, "Model");
                 if (Directory.Exists(dir2))
                 {
                     collecttable.AddRange(Directory.GetDirectories(dir2));

@@ -46,7 +46,7 @@ namespace ExcelAddIn1
         private int kColCnt;
         private CustomizeForm cForm = null;
         private DateSourceSelector dSelector = null;
-        private ImportXml import = null;
+        private ImportXml import = new ImportXml();
 
         private string templateFile;
         private string strRange = "";

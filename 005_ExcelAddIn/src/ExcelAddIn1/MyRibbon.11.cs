@@ -50,10 +50,7 @@ namespace ExcelAddIn1
                     //没有指定报表时先从报表选择器中选择
                     if (Globals.ThisAddIn.repId == "")
                     {
-                        openrep = new OpenRep();
-                        openrep.ShowDialog();
-                        Globals.ThisAddIn.repId = openrep.newSelBBIDControl.BBID ?? "";
-                        openrep.Dispose();
+                        Globals.ThisAddIn.repId = SelectServerReport();
                     }
                     if (Globals.ThisAddIn.repId != "")
                     {
@@ -61,6 +58,28 @@ namespace ExcelAddIn1
                     }
                     break;
             }
+        }
+
+        /// <summary>
+        /// 配置参数窗体（其界面为WPF控件，单独成一个方法，调用它的方法编译时不必加载WPF）
+        /// </summary>
+        private void ShowSettingParm()
+        {
+            sp = new SettingParm();
+            sp.ShowDialog();
+            sp.Dispose();
+        }
+
+        /// <summary>
+        /// 报表选择器（WPF界面）中选择的报表ID，未选时为空
+        /// </summary>
+        private string SelectServerReport()
+        {
+            openrep = new OpenRep();
+            openrep.ShowDialog();
+            string bbid = openrep.newSelBBIDControl.BBID ?? "";
+            openrep.Dispose();
+            return bbid;
         }
 
         /// <summary>

@@ -140,7 +140,7 @@ namespace ExcelAddIn1
                     Globals.ThisAddIn.vAttributeCustomTaskPane.VisibleChanged += new EventHandler(vAttributeCustomTaskPane_VisibleChanged);
 
                     //清空BBID
-                    string xmlpath = @"C:\Program Files\Common Files\WEB SHARED\NEW_FILE\COMPONENTS\NewSzzm\ComponentsDir\InitParameter.xml";
+                    string xmlpath = ThisAddIn.InitParameterPath;
                     XElement xe = XElement.Load(xmlpath);
                     xe.Element("BBID").Value = "";
                     xe.Save(xmlpath);
@@ -212,9 +212,7 @@ namespace ExcelAddIn1
                 {
                     if (Globals.ThisAddIn.IP == "")
                     {
-                        sp = new SettingParm();
-                        sp.ShowDialog();
-                        sp.Dispose();
+                        ShowSettingParm();
                     }
                   
                     Globals.ThisAddIn.vDataUserControl = new DataSourceControl();

@@ -69,7 +69,7 @@ namespace ExcelAddIn1
         //删除BBID
         public void CleanConfigMessage()
         {
-            string filepath = @"C:\Program Files\Common Files\WEB SHARED\NEW_FILE\COMPONENTS\NewSzzm\ComponentsDir\InitParameter.xml";
+            string filepath = ThisAddIn.InitParameterPath;
             if (System.IO.File.Exists(filepath))
             {
                 XElement Config = XElement.Load(filepath);
@@ -169,21 +169,21 @@ namespace ExcelAddIn1
         public void WirteBbidToFile(string bbid)
         {
 
-            if (System.IO.File.Exists(@"C:\Program Files\Microsoft Office\Office12\InitParameter.xml"))
+            if (System.IO.File.Exists(ThisAddIn.InitParameterPath))
             {
 
-                XElement Config = XElement.Load(@"C:\Program Files\Microsoft Office\Office12\InitParameter.xml");
+                XElement Config = XElement.Load(ThisAddIn.InitParameterPath);
                 Config.Element("BBID").Value = Globals.ThisAddIn.repId;
 
-                Config.Save(@"C:\Program Files\Microsoft Office\Office12\InitParameter.xml");
+                Config.Save(ThisAddIn.InitParameterPath);
 
             }
             else
             {
                 string NewDocData = "<InitString>\r\n<XTID />\r\n<BBID />\r\n<ServeIP />\r\n<ServeID />\r\n<ServePort />\r\n<FtpIP />\r\n<FtpUser />\r\n<FtpPwd />\r\n</InitString>";
-                File.AppendAllText(@"C:\Program Files\Microsoft Office\Office12\InitParameter.xml", NewDocData.ToString(), System.Text.Encoding.UTF8);
+                File.AppendAllText(ThisAddIn.InitParameterPath, NewDocData.ToString(), System.Text.Encoding.UTF8);
 
-                XElement Config = XElement.Load(@"C:\Program Files\Microsoft Office\Office12\InitParameter.xml");
+                XElement Config = XElement.Load(ThisAddIn.InitParameterPath);
 
 
                 Config.Element("XTID").Value = Globals.ThisAddIn.XTID;
@@ -194,7 +194,7 @@ namespace ExcelAddIn1
                 Config.Element("FtpIP").Value = Globals.ThisAddIn.FtpIP;
                 Config.Element("FtpUser").Value = Globals.ThisAddIn.FtpUser;
                 Config.Element("FtpPwd").Value = Globals.ThisAddIn.FtpPwd;
-                Config.Save(@"C:\Program Files\Microsoft Office\Office12\InitParameter.xml");
+                Config.Save(ThisAddIn.InitParameterPath);
 
             }
 

@@ -140,7 +140,7 @@ namespace ExcelAddIn1
 
         public string InitParameter(string XTID, string BBID, string SevIP, string Sevices, string Port, string FtpIP, string FtpUser, string FtpPwd, string DataSource)
         {
-            string filename = @"C:\Program Files\Common Files\WEB SHARED\NEW_FILE\COMPONENTS\NewAldeto\ComponentsDir\InitParameter.xml";
+            string filename = ThisAddIn.InitParameterPath;
 
             if (BBID == "")
             {

@@ -1,10 +1,21 @@
 using System;
+using System.IO;
 using Excel = Microsoft.Office.Interop.Excel;
 
 namespace ExcelAddIn1
 {
     public sealed partial class ThisAddIn
     {
+        /// <summary>
+        /// 组件目录：插件所在目录下的ComponentsDir（参数文件和组件模型）
+        /// </summary>
+        public static readonly string ComponentsDir = Path.Combine(Path.GetDirectoryName(typeof(ThisAddIn).Assembly.Location), "ComponentsDir");
+
+        /// <summary>
+        /// 报表参数文件
+        /// </summary>
+        public static readonly string InitParameterPath = Path.Combine(ComponentsDir, "InitParameter.xml");
+
         /// <summary>
         /// 启动：读取连接参数，挂上Excel的事件
         /// </summary>

@@ -61,7 +61,7 @@ namespace ExcelAddIn1
             bool isLoaded = false;
             try
             {
-                string path = @"C:\Program Files\Common Files\WEB SHARED\NEW_FILE\COMPONENTS\NewAldeto\ComponentsDir\InitParameter.xml";
+                string path = ThisAddIn.InitParameterPath;
                 if (File.Exists(path))
                 {
                     XElement elementinfo = XElement.Load(path);

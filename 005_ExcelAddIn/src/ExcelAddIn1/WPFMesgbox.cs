@@ -25,9 +25,12 @@ namespace ExcelAddIn1
             HostMessageBox(message);
         }
 
-        public WPFMessageBox Wpf_MessageBox
+        /// <summary>
+        /// 承载的WPFMessageBox（dynamic：调用方编译时不必加载WPF程序集）
+        /// </summary>
+        public dynamic Wpf_MessageBox
         {
-            get { return (WPFMessageBox)wpfMessageBox; }
+            get { return wpfMessageBox; }
         }
 
         private void HostMessageBox(string message)

@@ -1,0 +1,199 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Threading;
+using System.Xml.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Timer = System.Windows.Forms.Timer;
+using Microsoft.Office.Tools.Ribbon;
+using Microsoft.VisualStudio.Tools.Applications.Runtime;
+using Microsoft.VisualStudio.Tools.Office;
+using OfficeHost;
+using Xunit;
+using Excel = Microsoft.Office.Interop.Excel;
+
+namespace ExcelAddIn1.Tests
+{
+    /// <summary>The report designer loaded once, as the Office host loads it (its Globals can be set only once a process).</summary>
+    public sealed class AddInFixture : IDisposable
+    {
+        private readonly List<Process> servers = new List<Process>();
+
+        /// <summary>The run folder (current folder), the report server's data and the FTP server's files.</summary>
+        public string RunDir { get; } = Path.Combine(Path.GetTempPath(), "report-designer-" + Guid.NewGuid().ToString("N"));
+        public string DataDir { get { return Path.Combine(RunDir, "server"); } }
+        public string FtpDir { get { return Path.Combine(RunDir, "ftp"); } }
+
+        private static int FreePort()
+        {
+            TcpListener l = new TcpListener(IPAddress.Loopback, 0);
+            l.Start();
+            int port = ((IPEndPoint)l.LocalEndpoint).Port;
+            l.Stop();
+            return port;
+        }
+
+        private void Start(string exe, string args, int port)
+        {
+            Process p = Process.Start(new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe) + "\" " + args)
+            {
+                UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true
+            });
+            p.OutputDataReceived += (s, e) => { };
+            p.BeginOutputReadLine();
+            servers.Add(p);
+            for (int i = 0; i < 100; i++)
+            {
+                try { using (new TcpClient("127.0.0.1", port)) return; }
+                catch (SocketException) { Thread.Sleep(100); }
+            }
+            throw new InvalidOperationException(exe + " did not start");
+        }
+
+        private void StartServers()
+        {
+            Directory.CreateDirectory(Path.Combine(DataDir, "dataobjects"));
+            File.WriteAllText(Path.Combine(DataDir, "dataobjects", "SJY01.xml"),
+                "<dataObject><model-info><title>产品销售</title></model-info><attributions><field SXID=\"CPMC\" MC=\"产品名称\" /><field SXID=\"XSSL\" MC=\"销售数量\" /><field SXID=\"XSJE\" MC=\"销售金额\" /></attributions></dataObject>");
+            File.WriteAllText(Path.Combine(DataDir, "dataobjects", "SJY02.xml"),
+                "<dataObject><model-info><title>部门人员</title></model-info><attributions><field SXID=\"BMMC\" MC=\"部门名称\" /><field SXID=\"RS\" MC=\"人数\" /></attributions></dataObject>");
+            int http = FreePort(), ftp = FreePort();
+            Start("ReportServer.exe", http + " \"" + DataDir + "\"", http);
+            Start("FtpServer.exe", ftp + " \"" + FtpDir + "\" report report", ftp);
+
+            // the add-in's parameter file as shipped, with the stand-ins' ports of this run
+            string shipped = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ComponentsDir", "InitParameter.xml");
+            XElement init = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "005_ExcelAddIn", "src", "ExcelAddIn1", "ComponentsDir", "InitParameter.xml"));
+            init.Element("ServePort").Value = http.ToString();
+            init.Element("FtpIP").Value = "127.0.0.1:" + ftp;
+            init.Save(shipped);
+            Directory.CreateDirectory(Path.Combine(RunDir, "D:"));
+            Environment.CurrentDirectory = RunDir;
+        }
+
+        public void Dispose()
+        {
+            foreach (Process p in servers)
+            {
+                try { p.Kill(); } catch (InvalidOperationException) { }
+            }
+        }
+
+        /// <summary>
+        /// Loads the add-in in the host's order (OfficeHost's AddInLoader lists every type of the add-in's assembly,
+        /// which its WPF classes stop under Mono).
+        /// </summary>
+        public AddInFixture()
+        {
+            StartServers();
+            Excel = (Excel.Application)AddInLoader.CreateApplication("excel", null);
+            AddIn = new ThisAddIn();
+            IEntryPoint entry = AddIn;
+            entry.Initialize(new HostServices(Excel));
+            entry.InitializeDataBindings();
+            ((IOfficeEntryPoint)AddIn).CreateRibbonObjects();
+            entry.FinishInitialization();
+            foreach (RibbonBase ribbon in AddIn.Ribbons)
+                ribbon.OnLoad();
+        }
+
+        /// <summary>Clicks a ribbon control as the host does, answering the dialogs the job opens.</summary>
+        public Dialogs Click(string name, params Action<Form>[] answers)
+        {
+            using (Dialogs dialogs = new Dialogs(answers))
+            {
+                Control(name).PerformClick();
+                return dialogs;
+            }
+        }
+
+        public Excel.Application Excel { get; }
+        public ThisAddIn AddIn { get; }
+        public MyRibbon Ribbon { get { return AddIn.Ribbons.OfType<MyRibbon>().Single(); } }
+
+        /// <summary>The ribbon control of this name.</summary>
+        public RibbonControl Control(string name)
+        {
+            return AddIn.Ribbons.SelectMany(r => r.Tabs).SelectMany(t => t.Groups).SelectMany(g => g.Items)
+                .SelectMany(c => new[] { c }.Concat(HostedAddIn.ChildItems(c))).First(c => c.Name == name);
+        }
+
+        private sealed class HostServices : IServiceProvider, IHostItemProvider
+        {
+            private readonly object application;
+            public HostServices(object application) { this.application = application; }
+            public object GetService(Type serviceType) { return serviceType == typeof(IHostItemProvider) ? this : null; }
+            public object GetHostObject(Type primaryType, string primaryCookie) { return application; }
+        }
+
+        /// <summary>A new empty workbook and no cell attributes.</summary>
+        public Excel.Worksheet NewSheet()
+        {
+            AddIn.vCellsAttributeCollection = new ExcelAddIn1.单元格属性类.CellsAttributeCollection();
+            Excel.Workbook book = Excel.Workbooks.Add();
+            return (Excel.Worksheet)book.ActiveSheet;
+        }
+
+        /// <summary>Calls a private member of the add-in's classes.</summary>
+        public static object Call(object target, string method, params object[] args)
+        {
+            Type type = target as Type ?? target.GetType();
+            MethodInfo m = type.GetMethod(method, BindingFlags.Instance | BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic);
+            return m.Invoke(target is Type ? null : target, args);
+        }
+    }
+
+    [CollectionDefinition("add-in")]
+    public sealed class AddInCollection : ICollectionFixture<AddInFixture> { }
+
+    /// <summary>Answers the modal windows a job opens, in order (one with no answer left is closed), and keeps their texts.</summary>
+    public sealed class Dialogs : IDisposable
+    {
+        private readonly Timer timer = new Timer { Interval = 100 };
+        private readonly Queue<Action<Form>> answers;
+        private readonly HashSet<Form> seen = new HashSet<Form>();
+
+        public Dialogs(params Action<Form>[] answers)
+        {
+            this.answers = new Queue<Action<Form>>(answers);
+            timer.Tick += (s, e) =>
+            {
+                foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible && !seen.Contains(f)).ToList())
+                {
+                    seen.Add(form);
+                    // Mono's message box draws its text (field msgbox_text) instead of a label
+                    FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
+                    Texts.Add(form.Text + ": " + (text != null ? text.GetValue(form) : string.Join(" ", form.Controls.Cast<Control>().Select(c => c.Text))));
+                    if (this.answers.Count > 0)
+                        this.answers.Dequeue()(form);
+                    else
+                        form.Close();
+                }
+            };
+            timer.Start();
+        }
+
+        public List<string> Texts { get; } = new List<string>();
+
+        /// <summary>Presses the button with this text.</summary>
+        public static Action<Form> Press(string text)
+        {
+            return form => All(form).OfType<Button>().First(b => b.Text == text).PerformClick();
+        }
+
+        public static IEnumerable<Control> All(Control parent)
+        {
+            return parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
+        }
+
+        public void Dispose()
+        {
+            timer.Dispose();
+        }
+    }
+}
