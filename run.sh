@@ -39,6 +39,18 @@ case "$1" in
     # the Office host stand-in with the VB add-in (SIT ribbon, audit and styles panes), on the workbook FILE or a new one
     if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
     $x mono stubs/OfficeHost/bin/Debug/net48/OfficeHost.exe excel 005_ExcelAddIn/src/bin/App/Debug/net48/ExcelAddInVb.dll $2 ;;
+  excel-report)
+    build 005_ExcelAddIn/src/ExcelAddIn1/ExcelAddIn1.csproj; build stubs/OfficeHost/OfficeHost.csproj
+    build stubs/ReportServer/ReportServer.csproj; build stubs/FtpServer/FtpServer.csproj
+    # report server (8731) and FTP (8732, user/password report) stand-ins on the ports that the add-in's
+    # ComponentsDir/InitParameter.xml names, each on a fresh copy of its data; the parameter file as shipped
+    d=$(mktemp -d); cp -r stubs/ReportServer/data "$d/server"; mkdir -p "$d/ftp" "$d/D:"
+    cp 005_ExcelAddIn/src/ExcelAddIn1/ComponentsDir/InitParameter.xml 005_ExcelAddIn/src/ExcelAddIn1/bin/Debug/net48/ComponentsDir/
+    mono stubs/ReportServer/bin/Debug/net48/ReportServer.exe 8731 "$d/server" & rsrv=$!
+    mono stubs/FtpServer/bin/Debug/net48/FtpServer.exe 8732 "$d/ftp" report report & fsrv=$!
+    trap 'kill $rsrv $fsrv' EXIT
+    if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
+    a=$PWD; cd "$d" && $x mono "$a/stubs/OfficeHost/bin/Debug/net48/OfficeHost.exe" excel "$a/005_ExcelAddIn/src/ExcelAddIn1/bin/Debug/net48/ExcelAddIn1.dll" ;;
   *)
     echo "usage: ./run.sh NAME   (NAME: see README.md)" >&2; exit 2 ;;
 esac

@@ -139,11 +139,78 @@ namespace ExcelAddIn1.Tests
             return (Excel.Worksheet)book.ActiveSheet;
         }
 
+        /// <summary>
+        /// A new report through the ribbon, as after the last one was saved (an unsaved one asks through a WPF box).
+        /// </summary>
+        public Dialogs NewReport()
+        {
+            AddIn.IsComplete = AddIn.vDataSourceCustomTaskPane != null;
+            Dialogs dialogs = Click("NewReport");
+            ShowPanes();
+            return dialogs;
+        }
+
+        private readonly Form window = new Form { Width = 900, Height = 700 };
+
+        /// <summary>Docks the visible task panes in a shown window, as the host does.</summary>
+        public void ShowPanes()
+        {
+            window.Controls.Clear();
+            foreach (Microsoft.Office.Tools.CustomTaskPane pane in AddIn.TaskPanes.Where(p => p.Visible))
+            {
+                pane.Control.Dock = pane.DockPosition == Microsoft.Office.Core.MsoCTPDockPosition.msoCTPDockPositionLeft ? DockStyle.Left : DockStyle.Right;
+                window.Controls.Add(pane.Control);
+            }
+            window.Show();
+            Application.DoEvents();
+        }
+
+        public Excel.Worksheet Sheet { get { return (Excel.Worksheet)Excel.ActiveSheet; } }
+
+        /// <summary>Selects cells as the host does when the user selects them.</summary>
+        public void Select(string address)
+        {
+            Excel.RaiseSheetSelectionChange(Sheet.get_Range(address));
+        }
+
+        /// <summary>
+        /// Drops a field node of the data source tree on a cell: a click on the node, then what the tree's drag sets
+        /// (its drag loop needs a mouse), then the sheet's selection of the cell.
+        /// </summary>
+        public void Drop(string dataSource, string field, string address)
+        {
+            DataSourceControl pane = AddIn.vDataUserControl;
+            TreeNode node = pane.treeViewRep.Nodes[0].Nodes.Cast<TreeNode>().First(n => n.Text == dataSource).Nodes.Cast<TreeNode>().First(n => n.Text == field);
+            Call(pane, "treeViewRep_NodeMouseClick", pane.treeViewRep, new TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0));
+            pane.SelectedNode = (DataSourceControl.TreeNodeL)node;
+            pane.IsDrap = true;
+            Select(address);
+        }
+
+        /// <summary>Changes a property in a property grid as the user does (the grid raises PropertyValueChanged).</summary>
+        public static void SetProperty(PropertyGrid grid, string label, object value)
+        {
+            GridItem root = grid.SelectedGridItem;
+            while (root.Parent != null) root = root.Parent;
+            GridItem item = Items(root).First(i => i.Label == label);
+            object old = item.Value;
+            item.PropertyDescriptor.SetValue(grid.SelectedObject, value);
+            grid.SelectedGridItem = item;
+            Call(grid, "OnPropertyValueChanged", new PropertyValueChangedEventArgs(item, old));
+        }
+
+        private static IEnumerable<GridItem> Items(GridItem item)
+        {
+            return item.GridItems.Cast<GridItem>().SelectMany(i => new[] { i }.Concat(Items(i)));
+        }
+
         /// <summary>Calls a private member of the add-in's classes.</summary>
         public static object Call(object target, string method, params object[] args)
         {
             Type type = target as Type ?? target.GetType();
-            MethodInfo m = type.GetMethod(method, BindingFlags.Instance | BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic);
+            MethodInfo m = null;
+            for (Type t = type; m == null && t != null; t = t.BaseType)
+                m = t.GetMethod(method, BindingFlags.Instance | BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.DeclaredOnly);
             return m.Invoke(target is Type ? null : target, args);
         }
     }

@@ -138,6 +138,7 @@ namespace ExcelAddIn1
             this.propertyGridExRep.ToolStrip.TabStop = true;
             this.propertyGridExRep.ToolStrip.Text = "PropertyGridToolBar";
             this.propertyGridExRep.Visible = false;
+            this.propertyGridExRep.PropertyValueChanged += new System.Windows.Forms.PropertyValueChangedEventHandler(this.propertyGridExRep_PropertyValueChanged);
             // 
             // AttributeEditor
             // 
