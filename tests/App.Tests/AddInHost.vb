@@ -1,3 +1,5 @@
+Imports System.Reflection
+Imports System.Windows.Forms
 Imports OfficeHost
 Imports Excel = Microsoft.Office.Interop.Excel
 
@@ -8,6 +10,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 Public Class AddInHost
     Public ReadOnly Host As HostedAddIn
     Public ReadOnly App As Excel.Application
+    Public ReadOnly Messages As New List(Of String)
 
     Public Sub New()
         SaveSetting("opt", "opt", "opt1", "on")
@@ -18,6 +21,36 @@ Public Class AddInHost
     Public Function Pane(title As String) As Microsoft.Office.Tools.CustomTaskPane
         Return Host.TaskPanes.Single(Function(p) p.Title = title)
     End Function
+
+    ''' <summary>
+    ''' Runs the action while the dialogs it opens are answered: each message box is read into
+    ''' Messages and closed, any other form is handed to onForm.
+    ''' </summary>
+    Public Sub Answering(action As Action, Optional onForm As Action(Of Form) = Nothing)
+        Dim t As New Timer() With {.Interval = 50}
+        AddHandler t.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                    If f.GetType().Name = "MessageBoxForm" Then
+                        Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                        f.Close()
+                        Exit Sub
+                    ElseIf onForm IsNot Nothing AndAlso f.Modal Then
+                        onForm(f)
+                    End If
+                Next
+            End Sub
+        t.Start()
+        Try
+            action()
+        Finally
+            t.Dispose()
+        End Try
+    End Sub
+
+    Public Sub Click(name As String)
+        Host.FindControl(name).PerformClick()
+    End Sub
 End Class
 
 <CollectionDefinition("host")>
