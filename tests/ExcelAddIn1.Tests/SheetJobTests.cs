@@ -11,7 +11,7 @@ using Excel = Microsoft.Office.Interop.Excel;
 
 namespace ExcelAddIn1.Tests
 {
-    /// <summary>Jobs on the sheet (slanted headers, delete field, charts) and ReportInfo's opening of a server report.</summary>
+    /// <summary>Jobs on the sheet (attribute editor, slanted headers, delete field, charts) and ReportInfo's opening of a server report.</summary>
     [Collection("add-in")]
     public class SheetJobTests
     {
@@ -44,6 +44,56 @@ namespace ExcelAddIn1.Tests
         {
             object editor = fixture.AddIn.vAttributeCustomTaskPane.Control;
             return (PropertyGridEx.PropertyGridEx)editor.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(editor);
+        }
+
+        private static string Value(PropertyGridEx.PropertyGridEx grid, string label)
+        {
+            return Enumerable.Range(0, grid.Item.Count).Select(i => grid.Item[i]).Single(p => p.DisplayName == label).Value.ToString();
+        }
+
+        [Fact]
+        public void TheAttributeEditorShowsACellAndMakesAGridAreaWithItsPartsAndFilling()
+        {
+            NewReportWithTwoFields();
+            PropertyGridEx.PropertyGridEx cell = Grid("propertyGECell");
+            fixture.Select("B3");
+            Assert.Equal("SJY01.CPMC", Value(cell, "数据源字段"));
+
+            using (Dialogs dialogs = new Dialogs())
+            {
+                fixture.Select("B2:C4");
+                Type editType = typeof(AttributeEditor).GetNestedType("edittype", BindingFlags.NonPublic);
+                AddInFixture.SetProperty(cell, "编辑类型", Enum.Parse(editType, "GridArea"));
+                AddInFixture.SetProperty(cell, "数据源", "产品销售");
+                Assert.Empty(dialogs.Texts);
+            }
+            GridArea area = ((AttributeEditor)fixture.AddIn.vAttributeCustomTaskPane.Control).vGridAreaCollection.Cast<GridArea>().Single();
+            Assert.Equal("Sheet1,2,2", area.ID);
+            Assert.Equal("SJY01", area.DatasourceID);
+
+            string[] answers = { "设置表头成功", "设置表单数据显示区成功", "设置表尾成功", "冻结列设置成功" };
+            string[] buttons = { "SetHead", "SetFiled", "SetFoot", "SetFerrze" };
+            string[] ranges = { "B2:C2", "B3:C3", "B4:C4", "B3" };
+            for (int i = 0; i < buttons.Length; i++)
+            {
+                fixture.Select(ranges[i]);
+                Assert.Equal(new[] { "交互信息: " + answers[i] }, fixture.Click(buttons[i]).Texts);
+            }
+            fixture.Select("B2");
+            fixture.Click("FillWay");
+            fixture.Click("AutoFill");
+
+            Assert.Equal(new[] { 2, 3, 4 }, new[] { area.ComplexHead.Starthang, area.Fields.Starthang, area.Foot.Starthang });
+            Assert.Equal("SJY01.CPMC", area.FreezeFields);
+            Assert.True(fixture.Excel.ActiveWindow.FreezePanes);
+            Assert.Equal("H", area.Fillway);
+            Assert.True(area.Autofill);
+            // the editor reads the fill way and filling back when the area's cell is selected again
+            dynamic fillWay = fixture.Control("FillWay"), autoFill = fixture.Control("AutoFill");
+            fixture.Select("E6");
+            Assert.False(fillWay.Checked || autoFill.Checked);
+            fixture.Select("B2");
+            Assert.True(fillWay.Checked && autoFill.Checked);
         }
 
         [Theory]
