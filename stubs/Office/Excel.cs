@@ -72,7 +72,7 @@ namespace Microsoft.Office.Interop.Excel
                 Worksheet sh = ActiveSheet;
                 if (sh == null) return null;
                 if (selection == null || selection.Worksheet != sh) selection = sh.Cells[1, 1];
-                return selection;
+                return (object)SelectedPicture() ?? selection;
             }
         }
 
@@ -80,7 +80,7 @@ namespace Microsoft.Office.Interop.Excel
         {
             get
             {
-                Range sel = Selection;
+                Range sel = Selection as Range ?? selection;
                 return sel == null ? null : sel.Cells[1, 1];
             }
         }
@@ -241,7 +241,7 @@ namespace Microsoft.Office.Interop.Excel
         public void Save()
         {
             if (FullName == Name) SaveAs(System.IO.Path.Combine(Environment.CurrentDirectory, System.IO.Path.ChangeExtension(Name, ".xlsx")));
-            else { Book.Save(); Saved = true; }
+            else { SaveBook(); Saved = true; }
         }
 
         public void SaveAs(object Filename = null, object FileFormat = null, object Password = null, object WriteResPassword = null,

@@ -26,8 +26,8 @@ namespace Microsoft.Office.Interop.Excel
                 case ".xlsx": case ".xlsm": case ".xltx": case ".xltm":
                     return new XLWorkbook(full);
             }
-            using (FileStream s = File.OpenRead(full))
-                return new XLWorkbook(s);
+            // ClosedXML saves a workbook read from a stream on top of that stream: it stays open in memory.
+            return new XLWorkbook(new MemoryStream(File.ReadAllBytes(full)));
         }
     }
 }

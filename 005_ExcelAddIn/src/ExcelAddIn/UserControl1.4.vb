@@ -262,11 +262,11 @@ Partial Public Class UserControl1
         Dim v As Integer
         Dim m1 As Integer
 
-        ' Assigning the Double quotient to an Integer rounds to nearest, ties to even: numFarrows
-        ' 61 gives 2.54, so 3 pages.
+        ' Assigning the Double quotient to an Integer rounds to nearest, ties to even; a quotient
+        ' above the rounded count adds the last, partial page: numFarrows 31 gives 1.29, so 2 pages.
         v = (numFarrows / 24)
 
-        If v > v Then
+        If numFarrows / 24 > v Then
             v = v + 1
         Else
             v = v
@@ -289,8 +289,7 @@ Partial Public Class UserControl1
         ' Page 1 always restarts final, so functionNewFinal maps slots to indexes 1 to 24 again.
         If g = 1 Then final = 0
 
-        ' With fewer than about 12 entries the quotient rounds to 0; the label still reports one
-        ' page.
+        ' With no entries the quotient is 0; the label still reports one page.
         If v = 0 Then v = 1
 
         lbl_arrows_num.Text = "Showing Pag " & g & " of " & v

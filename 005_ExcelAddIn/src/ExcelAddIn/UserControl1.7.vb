@@ -310,5 +310,201 @@ Partial Public Class UserControl1
         control.Left = 4
     End Sub
 
+    Private Sub btn_1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_1.Click
+        If protect_sht() = False Then
+            ' applys = 1 marks a single-style replacement. The T buttons set 2 for a full apply.
+            applys = 1
+            ' The macro receives "<category>-<slot>", for example "3-1" for the first style of
+            ' category 3.
+            oxl.run("replaceAstyle", indexSelected & "-" & 1)
+            recharge_one(indexSelected)
+        End If
+    End Sub
+    Private Sub btn2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_2.Click
+        If protect_sht() = False Then
+            applys = 1
+            If controlx = "t10" Then
+                ' In t10 mode the alternate path replaces the table style with the one from the
+                ' selected template. The table preview is then reloaded here and again by
+                ' recharge_one.
+                open_SP_alternate()
+                oxl.run("alternatexxx", ComboBox1.Text)
+                charge_formatTable()
+                what_shadding()
+            Else
+                oxl.run("replaceAstyle", indexSelected & "-" & 2)
+            End If
+
+            recharge_one(indexSelected)
+
+        End If
+    End Sub
+    Private Sub btn3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_3.Click
+        If protect_sht() = False Then
+            applys = 1
+            If controlx = "t10" Then
+                ' In t10 mode this button targets slot 4, so category 6 sends "6-4" rather than
+                ' "6-3".
+                oxl.run("replaceAstyle", indexSelected & "-" & 4)
+            Else
+                oxl.run("replaceAstyle", indexSelected & "-" & 3)
+            End If
+            recharge_one(indexSelected)
+        End If
+    End Sub
+
+    Private Sub btn4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_4.Click
+        If protect_sht() = False Then
+            applys = 1
+            oxl.run("replaceAstyle", indexSelected & "-" & 4)
+            recharge_one(indexSelected)
+        End If
+    End Sub
+
+    Private Sub btn_5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_5.Click
+        If protect_sht() = False Then
+            applys = 1
+            oxl.run("replaceAstyle", indexSelected & "-" & 5)
+            recharge_one(indexSelected)
+        End If
+    End Sub
+
+    Private Sub btn_6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_6.Click
+        If protect_sht() = False Then
+            applys = 1
+            oxl.run("replaceAstyle", indexSelected & "-" & 6)
+            recharge_one(indexSelected)
+        End If
+    End Sub
+
+    Private Sub btn_7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_7.Click
+        If protect_sht("") Then Exit Sub
+        applys = 1
+        ' The macro gets one argument, the selected index and button number joined by a dash, e.g.
+        ' index 2 gives "2-7".
+        oxl.run("replaceAstyle", indexSelected & "-" & 7)
+        recharge_one(indexSelected)
+    End Sub
+
+    Private Sub btn_8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_8.Click
+        If protect_sht("") Then Exit Sub
+        applys = 1
+        oxl.run("replaceAstyle", indexSelected & "-" & 8)
+        recharge_one(indexSelected)
+    End Sub
+
+    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_edit4.Click
+        If protect_sht("") Then Exit Sub
+        applys = 1
+        oxl.run("select_controlPanel", controlx, 4, ComboBox1.Text, True)
+        ReviewImages()
+    End Sub
+
+    Private Sub btn_edit1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_edit1.Click
+        If protect_sht("") Then Exit Sub
+        applys = 1
+        oxl.run("select_controlPanel", controlx, 1, ComboBox1.Text, True)
+        ReviewImages()
+    End Sub
+
+    Private Sub btn_edit2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_edit2.Click
+        If protect_sht("") Then Exit Sub
+        applys = 1
+        ' "t10" is set only by Button6, so after that this button runs alternate row shading
+        ' instead of the control panel macro.
+        If controlx = "t10" Then
+            ' Undo is switched off for shading, and the formatting and preview are reloaded so
+            ' they show the result.
+            btn_undo.Enabled = False
+            open_SP_alternate()
+            oxl.run("alternatexxx", ComboBox1.Text)
+            charge_formatTable()
+            what_shadding()
+        Else
+            oxl.run("select_controlPanel", controlx, 2, ComboBox1.Text, True)
+        End If
+        ReviewImages()
+    End Sub
+
+    Private Sub btn_edit3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_edit3.Click
+        If protect_sht("") Then Exit Sub
+        applys = 1
+        oxl.run("select_controlPanel", controlx, 3, ComboBox1.Text, True)
+        ReviewImages()
+    End Sub
+
+    Private Sub btn_edit5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_edit5.Click
+        If protect_sht("") Then Exit Sub
+        applys = 1
+        oxl.run("select_controlPanel", controlx, 5, ComboBox1.Text, True)
+        ReviewImages()
+    End Sub
+
+    Private Sub btn_edit6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_edit6.Click
+        If protect_sht("") Then Exit Sub
+        applys = 1
+        oxl.run("select_controlPanel", controlx, 6, ComboBox1.Text, True)
+        ReviewImages()
+    End Sub
+
+    Private Sub btn_edit7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_edit7.Click
+        If protect_sht("") Then Exit Sub
+        applys = 1
+        oxl.run("select_controlPanel", controlx, 7, ComboBox1.Text, True)
+        ReviewImages()
+    End Sub
+
+    Private Sub btn_edit8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_edit8.Click
+        If protect_sht("") Then Exit Sub
+        applys = 1
+        oxl.run("select_controlPanel", controlx, 8, ComboBox1.Text, True)
+        ReviewImages()
+    End Sub
+
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+        ' This is a shared setting, so it turns off the cross-thread check for every control in
+        ' the process, not just this panel.
+        Control.CheckForIllegalCrossThreadCalls = False
+        controlx = "t10"
+        open_SP_alternate()
+        oxl.run("update_panelx")
+        charge_formatTable()
+        ' The index is set before replace_style, which runs right after.
+        indexSelected = 6
+        replace_style()
+        hide_unhide()
+        what_shadding()
+        btn_2.Enabled = False
+    End Sub
+
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_save.Click
+        On Error Resume Next
+        ' The add-in workbook name is the combo text plus ".xlam"; if no open workbook has that
+        ' name the save is silently skipped.
+        wbl(ComboBox1.Text & ".xlam").save()
+    End Sub
+
+    Private Sub btn_undo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_undo.Click
+        If protect_sht("") Then Exit Sub
+        what_undo()
+    End Sub
+
+    Private Sub GroupBox2_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupBox2.Enter
+        recharge_Only()
+    End Sub
+
+    Private Sub btn_alternate_Click(sender As System.Object, e As System.EventArgs) Handles btn_alternate.Click
+        On Error Resume Next
+        oxl.run("Emb_Alternate")
+    End Sub
+
+    Private Sub btn_images_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_images.Click
+        Control.CheckForIllegalCrossThreadCalls = False
+        Btn = 1
+        main_charge_arrows("arrows")
+        Nextload24Images()
+        move_panel(grp_image)
+    End Sub
+
 End Class
 End Namespace
