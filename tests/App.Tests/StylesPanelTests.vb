@@ -157,7 +157,8 @@ Public Class StylesPanelTests
 
     <Fact>
     Public Sub PreviewInsertsItsPictureAtTheActiveCellAndResizesIt()
-        Click("btn_arrows")
+        Click("btn_images")
+        Assert.Equal(4, Find(Of GroupBox)("grp_image").Left)
         Assert.Equal("Showing Pag 1 of 1", Page)
         ' A 64 px (48 pt) arrow keeps 43% of its height, its width in proportion.
         Dim pic = Insert("C3", "H2")
