@@ -204,6 +204,16 @@ namespace ExcelAddIn1.Tests
             return item.GridItems.Cast<GridItem>().SelectMany(i => new[] { i }.Concat(Items(i)));
         }
 
+        /// <summary>The attribute editor pane and its two property grids (internal members of the add-in).</summary>
+        public AttributeEditor Editor { get { return (AttributeEditor)Field(AddIn.vDataUserControl, "vAttributeEditor"); } }
+        public PropertyGrid CellGrid { get { return (PropertyGrid)Field(Editor, "propertyGECell"); } }
+        public PropertyGrid ReportGrid { get { return (PropertyGrid)Field(Editor, "propertyGridExRep"); } }
+
+        public static object Field(object target, string name)
+        {
+            return target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic).GetValue(target);
+        }
+
         /// <summary>Calls a private member of the add-in's classes.</summary>
         public static object Call(object target, string method, params object[] args)
         {

@@ -80,6 +80,107 @@ namespace ExcelAddIn1.Tests
             Assert.False(fixture.AddIn.vDataUserControl.IsDrap);
         }
 
+        [Fact]
+        public void TheAttributeEditorAndRibbonMakeAGridAreaWithItsParts()
+        {
+            fixture.NewReport();
+            AttributeEditor editor = fixture.Editor;
+            using (Dialogs dialogs = new Dialogs())
+            {
+                fixture.Select("A5:C8");
+                AddInFixture.SetProperty(fixture.CellGrid, "编辑类型", "GridArea");
+                AddInFixture.SetProperty(fixture.CellGrid, "数据源", "产品销售");
+                fixture.Select("A5:C6");
+                fixture.Control("SetHead").PerformClick();
+                fixture.Drop("产品销售", "产品名称", "A7");
+                fixture.Drop("产品销售", "销售数量", "B7");
+                fixture.Select("A7:C7");
+                fixture.Control("SetFiled").PerformClick();
+                fixture.Select("A8:C8");
+                fixture.Control("SetFoot").PerformClick();
+                fixture.Select("A7");
+                fixture.Control("SetFerrze").PerformClick();
+                fixture.Select("A5");
+                fixture.Control("FillWay").PerformClick();
+                fixture.Control("AutoFill").PerformClick();
+                Assert.DoesNotContain(dialogs.Texts, t => !t.Contains("成功"));
+            }
+
+            GridArea area = editor.vGridAreaCollection.Cast<GridArea>().Single();
+            Assert.Equal(fixture.Sheet.Name + ",5,1", area.ID);
+            Assert.Equal(new[] { 4, 3 }, new[] { area.Hangcount, area.Liecount });
+            Assert.Equal("SJY01", area.DatasourceID);
+            Assert.Equal(new[] { 5, 2 }, new[] { area.ComplexHead.Starthang, area.ComplexHead.Hangcount });
+            Assert.Equal(new[] { 7, 1 }, new[] { area.Fields.Starthang, area.Fields.Hangcount });
+            Assert.Equal(8, area.Foot.Starthang);
+            Assert.Equal("SJY01.CPMC", area.FreezeFields);
+            Assert.Equal("H", area.Fillway);
+            Assert.True(area.Autofill);
+            Assert.Equal("4", Attributes("A5").Single().Type);
+
+            // the editor shows them back on the ribbon when the area is selected again
+            using (new Dialogs())
+            {
+                fixture.Select("D1");
+                Assert.False(((dynamic)fixture.Control("FillWay")).Checked);
+                fixture.Select("A5");
+            }
+            Assert.True(((dynamic)fixture.Control("FillWay")).Checked);
+            Assert.True(((dynamic)fixture.Control("AutoFill")).Checked);
+        }
+
+        [Fact]
+        public void TheDiagonalHeadersDrawTheirLinesAndLabels()
+        {
+            fixture.NewReport();
+            int before = fixture.Sheet.Shapes.Count;
+            fixture.Select("B2:C3");
+            fixture.Control("Bntercha").PerformClick();
+            Assert.Equal(before + 3, fixture.Sheet.Shapes.Count);
+            Assert.True((bool)fixture.Sheet.get_Range("B2").MergeCells);
+            fixture.Select("E2:F4");
+            fixture.Control("BntSancha").PerformClick();
+            Assert.Equal(before + 8, fixture.Sheet.Shapes.Count);
+        }
+
+        [Fact]
+        public void AChartInsertedFromTheSelectionTakesItsTitleFromTheEditor()
+        {
+            fixture.NewReport();
+            fixture.Sheet.get_Range("A1").Value2 = 1;
+            fixture.Sheet.get_Range("A2").Value2 = 2;
+            fixture.Select("A1:A2");
+            using (Dialogs dialogs = new Dialogs())
+            {
+                fixture.Control("BtnChart").PerformClick();
+                AddInFixture.SetProperty(fixture.ReportGrid, "图表标题", "销量");
+                Assert.Empty(dialogs.Texts);
+            }
+            Excel.Chart chart = fixture.Excel.ActiveWorkbook.ActiveChart;
+            Assert.Equal(chart.Name, fixture.Ribbon.LstChartAttr.Last().Name);
+            Assert.Equal("A1:A2", chart.SourceData.get_Address(false, false));
+            Assert.Equal("销量", chart.ChartTitle.Text);
+        }
+
+        [Fact]
+        public void DeleteFieldClearsTheSelectedFieldsAndTheirAttributes()
+        {
+            fixture.NewReport();
+            using (new Dialogs())
+            {
+                RibbonChecked("DragOverlay", false);
+                RibbonChecked("NewDataSource", true);
+                RibbonChecked("TbtnVertMapping", false);
+                fixture.Drop("产品销售", "产品名称", "B2");
+                fixture.Drop("产品销售", "销售数量", "C2");
+                fixture.Select("B2");
+                fixture.Control("BtnDelFeild").PerformClick();
+            }
+            Assert.Equal("", (string)fixture.Sheet.get_Range("B2").Value2 ?? "");
+            Assert.Empty(Attributes("B2"));
+            Assert.Equal("SJY01.XSSL", Attributes("C2").Single().DataSourceField);
+        }
+
         private void RibbonChecked(string name, bool value)
         {
             dynamic control = fixture.Control(name);
