@@ -263,6 +263,16 @@ namespace ExcelAddIn1.Tests
             return form => All(form).OfType<Button>().First(b => b.Text == text).PerformClick();
         }
 
+        /// <summary>Types the path into a file dialog's name box and presses Open.</summary>
+        public static Action<Form> Choose(string path)
+        {
+            return form =>
+            {
+                All(form).OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle != ComboBoxStyle.DropDownList).Text = path;
+                Press("Open")(form);
+            };
+        }
+
         public static IEnumerable<Control> All(Control parent)
         {
             return parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
