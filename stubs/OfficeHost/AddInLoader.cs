@@ -131,11 +131,32 @@ namespace OfficeHost
 
         private static Type FindAddInType(Assembly assembly)
         {
-            Type[] candidates = assembly.GetTypes()
-                .Where(t => typeof(AddInBase).IsAssignableFrom(t) && !t.IsAbstract).ToArray();
+            Type[] types;
+            try
+            {
+                types = assembly.GetTypes();
+            }
+            catch (ReflectionTypeLoadException ex)
+            {
+                // types that need a library this machine lacks (the report designer's WPF windows under Mono) are left out
+                types = ex.Types.Where(t => t != null).ToArray();
+            }
+            Type[] candidates = types.Where(IsAddIn).ToArray();
             return candidates.FirstOrDefault(t => t.GetCustomAttributes(typeof(StartupObjectAttribute), false).Length > 0)
                 ?? candidates.FirstOrDefault(t => t.Name == "ThisAddIn")
                 ?? candidates.First();
+        }
+
+        private static bool IsAddIn(Type t)
+        {
+            try
+            {
+                return typeof(AddInBase).IsAssignableFrom(t) && !t.IsAbstract;
+            }
+            catch (TypeLoadException)
+            {
+                return false; // a type whose fields need such a library
+            }
         }
 
         private static object Argument(ParameterInfo p, HostServices services)

@@ -125,7 +125,15 @@ namespace OfficeHost
             int r1 = cells.Min(c => c.RowIndex) + 1, r2 = cells.Max(c => c.RowIndex) + 1;
             int c1 = cells.Min(c => c.ColumnIndex) + 1, c2 = cells.Max(c => c.ColumnIndex) + 1;
             Excel.Worksheet sheet = Sheet;
-            application.RaiseSheetSelectionChange(sheet.Range[sheet.Cells[r1, c1], sheet.Cells[r2, c2]]);
+            try
+            {
+                application.RaiseSheetSelectionChange(sheet.Range[sheet.Cells[r1, c1], sheet.Cells[r2, c2]]);
+            }
+            catch (Exception ex)
+            {
+                // Excel goes on when an add-in's event handler fails; the error goes to the console
+                Console.Error.WriteLine(ex);
+            }
             grid.Invalidate();
         }
 
