@@ -102,6 +102,13 @@ namespace ExcelAddIn1.Tests
                 ribbon.OnLoad();
         }
 
+        /// <summary>Sets a ribbon check box or toggle button as a click on it does.</summary>
+        public void Check(string name, bool value)
+        {
+            if (((dynamic)Control(name)).Checked != value)
+                Control(name).PerformClick();
+        }
+
         /// <summary>Clicks a ribbon control as the host does, answering the dialogs the job opens.</summary>
         public Dialogs Click(string name, params Action<Form>[] answers)
         {

@@ -61,8 +61,8 @@ namespace ExcelAddIn1.Tests
             fixture.NewReport();
             using (Dialogs dialogs = new Dialogs())
             {
-                RibbonChecked(mode, true);
-                RibbonChecked("TbtnVertMapping", vertical);
+                fixture.Check(mode, true);
+                fixture.Check("TbtnVertMapping", vertical);
                 fixture.Drop("产品销售", "产品名称", dropCell);
                 fixture.Drop("产品销售", "销售数量", dropCell);
                 Assert.Empty(dialogs.Texts);
@@ -87,6 +87,8 @@ namespace ExcelAddIn1.Tests
             AttributeEditor editor = fixture.Editor;
             using (Dialogs dialogs = new Dialogs())
             {
+                fixture.Check("NewDataSource", true);
+                fixture.Check("TbtnVertMapping", false);
                 fixture.Select("A5:C8");
                 AddInFixture.SetProperty(fixture.CellGrid, "编辑类型", "GridArea");
                 AddInFixture.SetProperty(fixture.CellGrid, "数据源", "产品销售");
@@ -168,9 +170,9 @@ namespace ExcelAddIn1.Tests
             fixture.NewReport();
             using (new Dialogs())
             {
-                RibbonChecked("DragOverlay", false);
-                RibbonChecked("NewDataSource", true);
-                RibbonChecked("TbtnVertMapping", false);
+                fixture.Check("DragOverlay", false);
+                fixture.Check("NewDataSource", true);
+                fixture.Check("TbtnVertMapping", false);
                 fixture.Drop("产品销售", "产品名称", "B2");
                 fixture.Drop("产品销售", "销售数量", "C2");
                 fixture.Select("B2");
@@ -181,11 +183,5 @@ namespace ExcelAddIn1.Tests
             Assert.Equal("SJY01.XSSL", Attributes("C2").Single().DataSourceField);
         }
 
-        private void RibbonChecked(string name, bool value)
-        {
-            dynamic control = fixture.Control(name);
-            if (control.Checked != value)
-                fixture.Control(name).PerformClick();
-        }
     }
 }
