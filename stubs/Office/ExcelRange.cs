@@ -89,6 +89,7 @@ namespace Microsoft.Office.Interop.Excel
         {
             get
             {
+                if (areas != null) return areas.Sum(x => x.Count);
                 if (kind == Kind.Rows) return R2 - R1 + 1;
                 if (kind == Kind.Columns) return C2 - C1 + 1;
                 return (int)Math.Min((long)(R2 - R1 + 1) * (C2 - C1 + 1), int.MaxValue);
@@ -158,6 +159,7 @@ namespace Microsoft.Office.Interop.Excel
         public string Address(object RowAbsolute = null, object ColumnAbsolute = null, object ReferenceStyle = null,
             object External = null, object RelativeTo = null)
         {
+            if (areas != null) return string.Join(",", areas.Select(x => x.Address(RowAbsolute, ColumnAbsolute, ReferenceStyle, External, RelativeTo)));
             bool ra = !(RowAbsolute is bool) || (bool)RowAbsolute;
             bool ca = !(ColumnAbsolute is bool) || (bool)ColumnAbsolute;
             bool r1c1 = ReferenceStyle != null && !(ReferenceStyle is Missing) && Convert.ToInt32(ReferenceStyle) == (int)XlReferenceStyle.xlR1C1;
@@ -440,6 +442,7 @@ namespace Microsoft.Office.Interop.Excel
         /// <summary>For Each: the cells (only those in use for whole rows/columns), or the rows/columns.</summary>
         public IEnumerator GetEnumerator()
         {
+            if (areas != null) return areas.SelectMany(x => x.Cast<object>()).ToList().GetEnumerator();
             if (kind == Kind.Rows)
                 return Enumerable.Range(R1, AllRows ? Math.Max(Ws.LastRowUsed() == null ? 0 : Ws.LastRowUsed().RowNumber(), 1) : R2 - R1 + 1)
                     .Select(r => Sub(r, C1, r, C2, Kind.Rows)).GetEnumerator();

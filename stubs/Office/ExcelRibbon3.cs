@@ -10,10 +10,10 @@ namespace Microsoft.Office.Interop.Excel
 {
     public partial class Workbooks
     {
-        /// <summary>The local path a file: URI names, as Excel opens it; any other name as it is.</summary>
+        /// <summary>The local path a file: URI names, as Excel opens it; any other name as it is (its "\" as "/" where that separates folders).</summary>
         private static string LocalPath(string name)
         {
-            if (!name.StartsWith("file:", StringComparison.OrdinalIgnoreCase)) return name;
+            if (!name.StartsWith("file:", StringComparison.OrdinalIgnoreCase)) return Path.DirectorySeparatorChar == '/' ? name.Replace('\\', '/') : name;
             string p = name.Substring(5).Replace('\\', '/').TrimStart('/');
             return Path.DirectorySeparatorChar == '/' ? "/" + p : p;
         }

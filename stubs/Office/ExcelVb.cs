@@ -116,10 +116,20 @@ namespace Microsoft.Office.Interop.Excel
         }
     }
 
-    /// <summary>The add-ins Excel knows, by title (file name without extension) or file name.</summary>
+    /// <summary>
+    /// The add-ins Excel knows, by title (file name without extension) or file name: those its Add-in Manager key
+    /// lists (HKCU\Software\Microsoft\Office\16.0\Excel\Add-in Manager, one value a full file name) and those added.
+    /// </summary>
     public partial class AddIns : IEnumerable
     {
         private readonly List<AddIn> list = new List<AddIn>();
+
+        internal AddIns()
+        {
+            using (var key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(@"Software\Microsoft\Office\16.0\Excel\Add-in Manager"))
+                if (key != null)
+                    foreach (string name in key.GetValueNames()) list.Add(new AddIn(name) { Installed = true });
+        }
 
         public AddIn Add(string Filename, object CopyFile = null)
         {
@@ -253,11 +263,37 @@ namespace Microsoft.Office.Interop.Excel
             set { Sheet.Visibility = value == XlSheetVisibility.xlSheetVisible ? XLWorksheetVisibility.Visible : value == XlSheetVisibility.xlSheetHidden ? XLWorksheetVisibility.Hidden : XLWorksheetVisibility.VeryHidden; }
         }
 
+        private List<Tuple<Range, Range>> arrows;
+
+        /// <summary>The tracer arrows shown (from, to), as ShowPrecedents and ShowDependents draw them.</summary>
+        public List<Tuple<Range, Range>> TracerArrows { get { return arrows ?? (arrows = new List<Tuple<Range, Range>>()); } }
+
+        public void ClearArrows() { TracerArrows.Clear(); }
+
+        /// <summary>Moves the sheet before Before or after After, in its workbook.</summary>
+        public void Move(object Before = null, object After = null)
+        {
+            var list = Parent.Worksheets.List;
+            list.Remove(this);
+            int at = After is Worksheet ? list.IndexOf((Worksheet)After) + 1 : Before is Worksheet ? list.IndexOf((Worksheet)Before) : list.Count;
+            list.Insert(at, this);
+            for (int i = 0; i < list.Count; i++) list[i].Sheet.Position = i + 1;
+        }
+
         /// <summary>The comments of the sheet, row by row.</summary>
         public Comments Comments
         {
             get { return new Comments(Sheet.CellsUsed(XLCellsUsedOptions.Comments).Where(c => c.HasComment).Select(c => new Comment(new Range(this, c.AsRange()))).ToList()); }
         }
+    }
+
+    public partial class Areas : IEnumerable
+    {
+        private readonly List<Range> list;
+        internal Areas(List<Range> list) { this.list = list; }
+        public int Count { get { return list.Count; } }
+        public Range this[object Index] { get { return list[Convert.ToInt32(Index) - 1]; } }
+        public IEnumerator GetEnumerator() { return list.GetEnumerator(); }
     }
 
     public partial class Comments : IEnumerable
@@ -326,11 +362,37 @@ namespace Microsoft.Office.Interop.Excel
             return l;
         }
 
-        /// <summary>The smallest rectangle of the sheet holding the cells.</summary>
+        /// <summary>The areas when the range is more than one rectangle (Union, SpecialCells, precedents); else null.</summary>
+        private List<Range> areas;
+
+        public Areas Areas { get { return new Areas(areas ?? new List<Range> { this }); } }
+
+        /// <summary>The cells as a range of one sheet: runs of cells in a row, joined down where the runs match.</summary>
         internal static Range OfCells(Worksheet sheet, List<Tuple<int, int>> cells)
         {
             if (cells.Count == 0) return null;
-            return new Range(sheet, sheet.Sheet.Range(cells.Min(c => c.Item1), cells.Min(c => c.Item2), cells.Max(c => c.Item1), cells.Max(c => c.Item2)));
+            var runs = new List<int[]>();
+            foreach (var row in cells.Distinct().GroupBy(c => c.Item1).OrderBy(g => g.Key))
+            {
+                int[] run = null;
+                foreach (int col in row.Select(c => c.Item2).OrderBy(c => c))
+                {
+                    if (run != null && col == run[3] + 1) { run[3] = col; continue; }
+                    run = new[] { row.Key, col, row.Key, col };
+                    runs.Add(run);
+                }
+            }
+            var rects = new List<int[]>();
+            foreach (var r in runs)
+            {
+                var above = rects.FirstOrDefault(x => x[2] == r[0] - 1 && x[1] == r[1] && x[3] == r[3]);
+                if (above != null) above[2] = r[0]; else rects.Add(r);
+            }
+            var list = rects.Select(x => new Range(sheet, sheet.Sheet.Range(x[0], x[1], x[2], x[3]))).ToList();
+            if (list.Count == 1) return list[0];
+            var all = new Range(sheet, list[0].Area);
+            all.areas = list;
+            return all;
         }
 
         public string AddressLocal(object RowAbsolute = null, object ColumnAbsolute = null, object ReferenceStyle = null, object External = null, object RelativeTo = null)
@@ -432,6 +494,27 @@ namespace Microsoft.Office.Interop.Excel
         public Range Precedents { get { return Trace(true, false); } }
         public Range DirectDependents { get { return Trace(false, true); } }
         public Range Dependents { get { return Trace(false, false); } }
+
+        /// <summary>Draws arrows from the direct precedents (or to the direct dependents) on this sheet; Remove takes them away.</summary>
+        public dynamic ShowPrecedents(object Remove = null) { return Arrows(true, Remove); }
+        public dynamic ShowDependents(object Remove = null) { return Arrows(false, Remove); }
+
+        private bool Arrows(bool precedents, object Remove)
+        {
+            Range cell = Sub(R1, C1, R1, C1);
+            List<Range> others;
+            try { others = (precedents ? cell.DirectPrecedents : cell.DirectDependents).Cast<Range>().ToList(); }
+            catch (System.Runtime.InteropServices.COMException) { return true; }
+            var list = Worksheet.TracerArrows;
+            foreach (var o in others)
+            {
+                var from = precedents ? o : cell;
+                var to = precedents ? cell : o;
+                list.RemoveAll(a => a.Item1.Address() == from.Address() && a.Item2.Address() == to.Address());
+                if (!(Remove is bool && (bool)Remove)) list.Add(Tuple.Create(from, to));
+            }
+            return true;
+        }
 
         // ---- find, replace, copy, delete ----
         private static bool Matches(string text, string what, bool whole, bool matchCase)

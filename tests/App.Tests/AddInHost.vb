@@ -12,8 +12,14 @@ Public Class AddInHost
     Public ReadOnly App As Excel.Application
     Public ReadOnly Messages As New List(Of String)
 
+    ''' <summary>The install folder of the companion add-in, shipped with this one.</summary>
+    Public Shared ReadOnly Xmb As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(AddInHost).Assembly.Location), "../../../../../005_ExcelAddIn/src/XMB"))
+
     Public Sub New()
         SaveSetting("opt", "opt", "opt1", "on")
+        ' The companion add-in "Model Builder for Excel" is installed: Excel lists it, and the
+        ' audit pane finds its resources beside it.
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Office\16.0\Excel\Add-in Manager", Path.Combine(Xmb, "Model Builder for Excel.xlam"), "")
         App = CType(AddInLoader.CreateApplication("excel", Nothing), Excel.Application)
         Host = AddInLoader.Load(App, GetType(Generador.ThisAddIn).Assembly)
     End Sub

@@ -10,7 +10,7 @@ Public Class clsCellWatcher
     ''' Refreshes the list only while Clickeado is False. Events are re-enabled even when the
     ''' refresh fails.
     ''' </summary>
-    Public Sub CellWatcher_SheetSelectionChange()
+    Public Sub CellWatcher_SheetSelectionChange() Handles CellWatcher.SheetSelectionChange
 
         On Error Resume Next
         If Clickeado = True Then

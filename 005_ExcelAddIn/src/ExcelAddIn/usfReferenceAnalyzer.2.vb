@@ -208,7 +208,7 @@ Partial Public Class usfReferenceAnalyzer
         audit_mdlReferenceAnalizer.BeginTheTool = False
 
     End Sub
-    Private Sub SelectAllPrecedentsButton_Click() Handles SelectAllPrecedentsButton.Click
+    Private Sub SelectAllPrecedentsButton_Click()
         On Error Resume Next
         chkShowArrows.Checked = False
         If Not Seteado Then

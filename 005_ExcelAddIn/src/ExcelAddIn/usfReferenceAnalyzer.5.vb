@@ -4,7 +4,7 @@ Namespace ExcelAddIn
 Partial Public Class usfReferenceAnalyzer
     Inherits System.Windows.Forms.UserControl
 
-    Private Sub PreviousPrecedentButton_Click() Handles PreviousPrecedentButton.Click
+    Private Sub PreviousPrecedentButton_Click()
 
         If lblPreDep.Text = "P" Then
             PreviousInBox(PrecedentListBox)
@@ -524,7 +524,7 @@ L0:
         Loop
 L0:
     End Function
-    Private Sub txtShortDescription_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtShortDescription_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtShortDescription.TextChanged
         txtShortDescription.Text = UCase(txtShortDescription.Text)
     End Sub
 

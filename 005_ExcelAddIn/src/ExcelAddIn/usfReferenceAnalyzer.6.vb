@@ -40,7 +40,7 @@ L0:
 
     End Sub
 
-    Private Sub txtShortDescription1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtShortDescription1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtShortDescription1.TextChanged
         txtShortDescription1.Text = UCase(txtShortDescription1.Text)
     End Sub
 

@@ -1,0 +1,91 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Excel = Microsoft.Office.Interop.Excel
+
+''' <summary>
+''' Issue 9: the audit pane's jobs, each through the pane's own handlers, on a workbook built here.
+''' </summary>
+<Collection("host")>
+Public Class AuditPaneTests
+    Private ReadOnly h As AddInHost
+    Private ReadOnly p As ExcelAddIn.usfReferenceAnalyzer
+    Private ReadOnly sh As Excel.Worksheet
+
+    Public Sub New(h As AddInHost)
+        Me.h = h
+        p = CType(h.Pane("Audit - Panel DT").Control, ExcelAddIn.usfReferenceAnalyzer)
+        h.Messages.Clear()
+        ' Shown once, as the host shows the pane: its Load opens the companion add-in's BLOCK.JAB.
+        p.CreateControl()
+        sh = h.App.Workbooks.Add().Sheets(1)
+        sh.Range("A1").Value = 1
+        sh.Range("A2").Value = 2
+        sh.Range("A3").Value = "=A1+A2"
+        sh.Range("B3").Value = "=A3*2"
+    End Sub
+
+    Private Shared Sub Press(c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Items(c As ComboBox) As String()
+        Return c.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub TraceListsGoesSelectsAndDrawsArrows()
+        Assert.NotNull(h.App.Workbooks("BLOCK.JAB"))
+        sh.Range("A3").Select()
+        Press(p.UseCurrentButton)
+        Assert.Equal({"$A$1", "$A$2"}, Items(p.PrecedentListBox))
+        Assert.Equal({"$B$3"}, Items(p.DependentListBox))
+        Assert.Equal("$A$3 has 2 precedents, 1 dependents.", p.WarningsBox.Text)
+        Assert.Equal({"1", "2"}, p.lwxxx.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
+        Press(p.NextPrecedentButton)
+        Assert.Equal("$A$2", h.App.ActiveCell.Address)
+        Press(p.PreviousPrecedentButton)
+        Assert.Equal("$A$1", h.App.ActiveCell.Address)
+        Press(p.cmdSelectCells)
+        Assert.Equal("$A$1:$A$2", h.App.Selection.Address)
+        p.chkShowArrows.Checked = True
+        Assert.Equal({"$A$1", "$A$2"}, sh.TracerArrows.Select(Function(a) CStr(a.Item1.Address)).ToArray())
+        Press(p.cmdEraseArrows)
+        Assert.Empty(sh.TracerArrows)
+    End Sub
+
+    <Fact>
+    Public Sub FormulaOverwrittenUndoneAndEvaluated()
+        sh.Range("A3").Select()
+        Press(p.UseCurrentButton)
+        p.txtFormula.Text = "=A1*A2+10"
+        h.Answering(Sub() Press(p.cmdOverWriteIt))
+        Assert.Equal({"Do you wish to overwriter the cell's formula?"}, h.Messages)
+        Assert.Equal(12.0, sh.Range("A3").Value)
+        Press(p.cmd_undo)
+        Assert.Equal("=A1+A2", sh.Range("A3").Formula)
+        p.txtFormula.Text = "=A1*A2+10"
+        p.txtFormula.Select(1, 5)
+        Press(p.cmd_tooltip)
+        Assert.Equal("2", p.ToolTip1.GetToolTip(p.txtFormula))
+    End Sub
+    <Fact>
+    Public Sub ModelNavigatorAddsGoesToAndDeletesABookmark()
+        sh.Range("B3").Select()
+        Press(p.refSelectCell_Button)
+        Assert.Equal("Sheet1!$B$3", p.refSelectCell.Text)
+        p.txtShortDescription.Text = "total"
+        Press(p.cmdAddCell)
+        Dim nav As Excel.Worksheet = sh.Parent.Sheets("Model Navigator")
+        Assert.Equal(Excel.XlSheetVisibility.xlSheetVeryHidden, nav.Visible)
+        Assert.Equal("=Sheet1!$B$3", nav.Range("A1").Formula)
+        Assert.Equal({"TOTAL"}, p.lstOutput.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray())
+        Assert.Equal("Sheet1!B3", CStr(p.lstAddresses.Items(0)))
+        sh.Range("A1").Select()
+        p.lstOutput.SelectedIndex = -1
+        p.lstOutput.SelectedIndex = 0
+        Assert.Equal("$B$3", h.App.ActiveCell.Address)
+        h.Answering(Sub() Press(p.cmdQuit))
+        Assert.Empty(p.lstOutput.Items)
+        Assert.Equal("", CStr(nav.Range("A1").Formula))
+    End Sub
+End Class
