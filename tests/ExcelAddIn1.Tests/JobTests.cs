@@ -52,6 +52,26 @@ namespace ExcelAddIn1.Tests
             Assert.Contains(dialogs.Texts, t => t.Contains("1个数据源已经存在") && t.Contains("部门人员"));
         }
 
+        [Fact]
+        public void ADataSourceIsDeletedAndAddedBack()
+        {
+            fixture.NewReport();
+            DataSourceControl pane = fixture.AddIn.vDataUserControl;
+            pane.treeViewRep.SelectedNode = pane.treeViewRep.Nodes[0].Nodes[1];
+            fixture.Click("button2");
+            Assert.Equal(new[] { "产品销售" }, pane.Rep.DataSources.Select(d => d.SJYMC));
+            Assert.Single(pane.treeViewRep.Nodes[0].Nodes);
+
+            fixture.Click("addDataSourcebutton", form =>
+            {
+                DataGridView grid = ((DateSourceSelector)form).DSDataGridView;
+                grid.ClearSelection();
+                grid.Rows[1].Selected = true;
+                Dialogs.Press("确定")(form);
+            });
+            Assert.Equal(new[] { "产品销售", "部门人员" }, pane.treeViewRep.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text));
+        }
+
         [Theory]
         [InlineData("NewDataSource", false, "B2", "B2", null)]
         [InlineData("DragOverlay", false, "B3", "B2", "B2")]
