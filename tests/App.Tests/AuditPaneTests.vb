@@ -88,4 +88,51 @@ Public Class AuditPaneTests
         Assert.Empty(p.lstOutput.Items)
         Assert.Equal("", CStr(nav.Range("A1").Formula))
     End Sub
+    <Fact>
+    Public Sub CellWatcherAddsAWatchedInput()
+        sh.Range("A1").Select()
+        Press(p.refSelectCell1_Button)
+        Assert.Equal("Sheet1!$A$1", p.refSelectCell1.Text)
+        p.txtShortDescription1.Text = "rate"
+        Press(p.cmdAddCell1)
+        Dim cw As Excel.Worksheet = sh.Parent.Sheets("CellWatcher")
+        Assert.Equal({"Input", "=Sheet1!A1", "RATE"}, {CStr(cw.Range("A1").Value), CStr(cw.Range("B1").Formula), CStr(cw.Range("E1").Value)})
+        Assert.Equal("RATE", p.ListView2.Items(0).Text)
+        ' The same description again is refused.
+        h.Answering(Sub() Press(p.cmdAddCell1))
+        Assert.Equal({"The short description already exists. Change the text."}, h.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub CommentsNewFoundOverwrittenHiddenAndDeleted()
+        ' The list keeps its selection once it has a window, as it has on screen.
+        Assert.NotEqual(IntPtr.Zero, p.lwCom.Handle)
+        p.cbo_book.Text = sh.Parent.Name
+        p.cbo_sheet.Text = sh.Name
+        h.Answering(Sub() Press(p.btn_find))
+        Assert.Equal({"Nothing to show"}, h.Messages)
+        sh.Range("C1").Select()
+        Press(p.btn_new)
+        Assert.True(sh.Range("C1").Comment.Visible)
+        Press(p.btn_find)
+        Assert.Equal("C1", p.lwCom.Items(0).Text)
+        p.lwCom.Items(0).Selected = True
+        p.txt_editCommnet.Text = "check the total"
+        Press(p.btn_over)
+        Assert.Equal("check the total", sh.Range("C1").Comment.Text())
+        Press(p.btn_hide)
+        Assert.False(sh.Range("C1").Comment.Visible)
+        p.lwCom.Items(0).Selected = True
+        Press(p.btn_delete)
+        Assert.Null(sh.Range("C1").Comment)
+        Assert.Empty(p.lwCom.Items)
+    End Sub
+
+    <Fact>
+    Public Sub ToolLaunchersRunTheCompanionMacros()
+        Press(p.cmd_troubletest)
+        Press(p.cmd_SpreadsheetMap)
+        Assert.Equal({"'Model Builder for Excel.xlam'!Show_frmAuditorTroubleTest_debug()", "'Model Builder for Excel.xlam'!Show_frmAuditorSpreadsheetMap_debug()"},
+                     h.App.MacroLog.Skip(h.App.MacroLog.Count - 2).Select(Function(l) l.Substring(l.IndexOf(": ") + 2)).ToArray())
+    End Sub
 End Class
