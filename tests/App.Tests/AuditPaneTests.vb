@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Excel = Microsoft.Office.Interop.Excel
@@ -51,6 +52,22 @@ Public Class AuditPaneTests
         Assert.Equal({"$A$1", "$A$2"}, sh.TracerArrows.Select(Function(a) CStr(a.Item1.Address)).ToArray())
         Press(p.cmdEraseArrows)
         Assert.Empty(sh.TracerArrows)
+    End Sub
+
+    <Fact>
+    Public Sub PrecedentsColouredFromThePalette()
+        sh.Range("A3").Select()
+        Press(p.UseCurrentButton)
+        h.Answering(Sub() Press(p.cmdColourCells),
+            Sub(f As Form)
+                Dim c = TryCast(f, ExcelAddIn.usfColor)
+                If c Is Nothing OrElse c.IsDisposed Then Exit Sub
+                Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), c.CB_Red.BackColor.ToArgb())
+                c.ActiveControl = c.CB_Red
+                Press(c.CB_Red)
+                Press(c.cmdApplyColor)
+            End Sub)
+        Assert.Equal({255, 255, 16777215}, {CInt(sh.Range("A1").Interior.Color), CInt(sh.Range("A2").Interior.Color), CInt(sh.Range("A3").Interior.Color)})
     End Sub
 
     <Fact>
