@@ -12,13 +12,13 @@ namespace Microsoft.Office.Interop.Excel
         internal Font(Range range) { this.range = range; }
         private IXLFont F { get { return range.FirstStyle.Font; } }
 
-        public dynamic Name
+        public object Name
         {
             get { return F.FontName; }
             set { string v = Convert.ToString(value); range.ApplyStyle(s => s.Font.FontName = v); }
         }
 
-        public dynamic Size
+        public object Size
         {
             get { return F.FontSize; }
             set { double v = Convert.ToDouble(value); range.ApplyStyle(s => s.Font.FontSize = v); }
@@ -73,7 +73,7 @@ namespace Microsoft.Office.Interop.Excel
             set { var c = ExcelStyles.FromColorIndex(Convert.ToInt32(value)); range.ApplyStyle(s => s.Font.FontColor = c ?? XLColor.Black); }
         }
 
-        public dynamic Color
+        public object Color
         {
             get { return ExcelStyles.ToRgb(F.FontColor); }
             set { var c = ExcelStyles.FromRgb(Convert.ToInt32(value)); range.ApplyStyle(s => s.Font.FontColor = c); }

@@ -5,8 +5,8 @@ namespace ExcelAddIn1
     public class TextStyleClass
     {
         private string id = "";
-        private string _Align;
-        private string _Valign;
+        private string _Align = "";
+        private string _Valign = "";
         private string _WordWrap;
 
         /// <summary>
