@@ -35,7 +35,10 @@ case "$1" in
     if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
     $x mono stubs/OfficeHost/bin/Debug/net48/OfficeHost.exe excel 005_ExcelAddIn/src/bin/Debug/net48/ExcelAddIn.dll ;;
   excel-vb)
-    build 005_ExcelAddIn/src/App.vbproj; build stubs/OfficeHost/OfficeHost.csproj
+    build 005_ExcelAddIn/src/App.vbproj; build stubs/OfficeHost/OfficeHost.csproj; build stubs/RegServer/RegServer.vbproj
+    # registration stand-in (always refuses) on the port that the add-in's RegHost setting names
+    d=$(mktemp -d); mono stubs/RegServer/bin/Debug/net48/RegServer.exe 8720 "$d" & srv=$!
+    trap 'kill $srv' EXIT
     # the add-in's install folder (HKCU\Software\XMB_DIR value DIR), which the styles pane reads: the one shipped with it
     csharp -e 'Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\\Software\\XMB_DIR", "DIR", "'"$PWD/005_ExcelAddIn/src/XMB"'");'
     # the Office host stand-in with the VB add-in (SIT ribbon, audit and styles panes), on the workbook FILE or a new one

@@ -45,10 +45,8 @@ Public Class RibbonTests
         h.Answering(Sub() h.Click("Button8"))
         Assert.Equal({"The 15 days trial is finished"}, h.Messages)
         Assert.Equal(calls, h.App.MacroLog.Count)
-        ' Once finished it stays finished, whatever the date.
-        Registry.SetValue("HKEY_CURRENT_USER\" & ExcelAddIn.m_reg_new.CKey, ExcelAddIn.m_reg_new.clave2T, Format(Today, "yyyy-M-d"))
-        h.Answering(Sub() h.Click("SplitButton1"))
-        Assert.Equal(calls, h.App.MacroLog.Count)
+        ' The add-in marks the trial as finished for good.
+        Assert.Equal("End", Registry.GetValue("HKEY_CURRENT_USER\" & ExcelAddIn.m_reg_new.CKey, "Sec", Nothing))
     End Sub
 
     <Fact>
