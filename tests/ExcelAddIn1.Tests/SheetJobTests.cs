@@ -5,11 +5,12 @@ using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using System.Xml.Linq;
+using ExcelAddIn1.单元格属性类;
 using Xunit;
 
 namespace ExcelAddIn1.Tests
 {
-    /// <summary>The chart designer of a chart component cell, and ReportInfo's refusal of a report the server lacks.</summary>
+    /// <summary>A saved report opened again, the chart designer of a chart component cell, and ReportInfo's refusal of a report the server lacks.</summary>
     [Collection("add-in")]
     public class SheetJobTests
     {
@@ -18,6 +19,50 @@ namespace ExcelAddIn1.Tests
         public SheetJobTests(AddInFixture fixture)
         {
             this.fixture = fixture;
+        }
+
+        /// <summary>The values of A1:B2 and the cell attributes of the active sheet.</summary>
+        private string[] Report()
+        {
+            string sheet = fixture.Sheet.Name + ",";
+            return new[] { "A1", "B1", "A2", "B2" }.Select(a => a + "=" + (string)fixture.Sheet.get_Range(a).Value2)
+                .Concat(fixture.AddIn.vCellsAttributeCollection.Cast<CellsAttribute>().Where(c => c.ID.StartsWith(sheet))
+                    .Select(c => c.ID.Substring(sheet.Length) + ":" + c.Type + ":" + c.DataSourceField).OrderBy(c => c)).ToArray();
+        }
+
+        [Theory]
+        [InlineData(false)]
+        [InlineData(true)]
+        public void AReportSavedThenOpenedAgainHasTheSameCellsAndAttributes(bool local)
+        {
+            string file = System.IO.Path.Combine(fixture.RunDir, "saved.xml");
+            // the save writes the used range's size counted from A1: a report is laid out from A1
+            fixture.NewReport();
+            using (Dialogs dialogs = new Dialogs())
+            {
+                fixture.Check("DragOverlay", true);
+                fixture.Check("TbtnVertMapping", false);
+                fixture.Drop("产品销售", "产品名称", "A1");
+                fixture.Drop("产品销售", "销售数量", "B1");
+                Assert.Empty(dialogs.Texts);
+            }
+            string[] saved = Report();
+            Assert.Contains("2,2:1:SJY01.XSSL", saved);
+
+            // release XML to the report server (then keep the configuration), or saved as a local file
+            Dialogs save = local
+                ? fixture.Click("BtnLocalXml", form => { Dialogs.All(form).OfType<ComboBox>().First(c => c.DropDownStyle != ComboBoxStyle.DropDownList).Text = file; Dialogs.Press("Save")(form); })
+                : fixture.Click("BtnSaveReportXml", Dialogs.Press("No"));
+            Assert.Equal(local ? ": 保存成功" : "交互信息: 报表发布组件XMl格式保存成功\r\n是否需要清除配置文件信息", save.Texts.Last());
+
+            // the report opens in sheets of its own names beside the open ones: the designed one is renamed first
+            string name = fixture.Sheet.Name;
+            fixture.Sheet.Name = "设计稿";
+            fixture.AddIn.IsComplete = true;
+            Dialogs open = local ? fixture.Click("BtnOpenLocalReport", Dialogs.Choose(file)) : fixture.Click("BtnOpenSvericeReprot");
+            Assert.Equal("提示: 打开报表成功", open.Texts.Last());
+            Assert.Equal(name, fixture.Sheet.Name);
+            Assert.Equal(saved, Report());
         }
 
         [Fact]
