@@ -26,9 +26,7 @@ namespace ExcelAddIn1.Tests
             });
         }
 
-        // Waits for the Excel stand-in: the save code compares Font.Name/Size/Color with DBNull.Value (they are dynamic
-        // there, so the comparison fails at run time) and reads column widths through Cells[Missing.Value, n].
-        [Fact(Skip = "Excel stand-in: Font.Name/Size/Color dynamic, Cells[Missing.Value, n]")]
+        [Fact]
         public void TheReleaseXmlTheRibbonSavesIsReadBackCellByCell()
         {
             Excel.Worksheet sheet = fixture.NewSheet();
