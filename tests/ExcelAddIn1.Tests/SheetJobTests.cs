@@ -10,7 +10,7 @@ using Xunit;
 
 namespace ExcelAddIn1.Tests
 {
-    /// <summary>A saved report opened again, the chart designer of a chart component cell, and ReportInfo's refusal of a report the server lacks.</summary>
+    /// <summary>A saved report opened again, the chart designer of a chart component cell, ReportInfo's parameter file and its refusal of a report the server lacks.</summary>
     [Collection("add-in")]
     public class SheetJobTests
     {
@@ -109,6 +109,26 @@ namespace ExcelAddIn1.Tests
             public void OnComponentChanged() { }
             public bool OnComponentChanging() { return true; }
             public object GetService(Type serviceType) { return null; }
+        }
+
+        [Fact]
+        public void ReportInfoWritesTheParameterFileWithANewReportIdThenStartsExcel()
+        {
+            string shipped = System.IO.File.ReadAllText(ThisAddIn.InitParameterPath);
+            try
+            {
+                // EXCEL.exe is not on this machine: the start after the file is written fails
+                Assert.Throws<Win32Exception>(() => new ReportInfo().InitParameter("XT02", "", "127.0.0.1", "ReportService", "8731",
+                    "127.0.0.1:8732", "report", "report", "SJY02"));
+                XElement written = XElement.Load(ThisAddIn.InitParameterPath);
+                Assert.Equal(new[] { "XT02", "127.0.0.1", "ReportService", "8731", "127.0.0.1:8732", "report", "report", "SJY02" },
+                    new[] { "XTID", "ServeIP", "ServeID", "ServePort", "FtpIP", "FtpUser", "FtpPwd", "DataSource" }.Select(n => written.Element(n).Value));
+                Assert.Contains(DateTime.Now.Year.ToString(), written.Element("BBID").Value);
+            }
+            finally
+            {
+                System.IO.File.WriteAllText(ThisAddIn.InitParameterPath, shipped);
+            }
         }
 
         [Fact]
