@@ -11,8 +11,6 @@ using System.Reflection;
 using System.Windows.Forms;
 using Timer = System.Windows.Forms.Timer;
 using Microsoft.Office.Tools.Ribbon;
-using Microsoft.VisualStudio.Tools.Applications.Runtime;
-using Microsoft.VisualStudio.Tools.Office;
 using OfficeHost;
 using Xunit;
 using Excel = Microsoft.Office.Interop.Excel;
@@ -84,22 +82,12 @@ namespace ExcelAddIn1.Tests
             }
         }
 
-        /// <summary>
-        /// Loads the add-in in the host's order (OfficeHost's AddInLoader lists every type of the add-in's assembly,
-        /// which its WPF classes stop under Mono).
-        /// </summary>
+        /// <summary>Loads the add-in as the Office host does.</summary>
         public AddInFixture()
         {
             StartServers();
             Excel = (Excel.Application)AddInLoader.CreateApplication("excel", null);
-            AddIn = new ThisAddIn();
-            IEntryPoint entry = AddIn;
-            entry.Initialize(new HostServices(Excel));
-            entry.InitializeDataBindings();
-            ((IOfficeEntryPoint)AddIn).CreateRibbonObjects();
-            entry.FinishInitialization();
-            foreach (RibbonBase ribbon in AddIn.Ribbons)
-                ribbon.OnLoad();
+            AddIn = (ThisAddIn)AddInLoader.Load(Excel, typeof(ThisAddIn).Assembly).AddIn;
         }
 
         /// <summary>Sets a ribbon check box or toggle button as a click on it does.</summary>
@@ -128,14 +116,6 @@ namespace ExcelAddIn1.Tests
         {
             return AddIn.Ribbons.SelectMany(r => r.Tabs).SelectMany(t => t.Groups).SelectMany(g => g.Items)
                 .SelectMany(c => new[] { c }.Concat(HostedAddIn.ChildItems(c))).First(c => c.Name == name);
-        }
-
-        private sealed class HostServices : IServiceProvider, IHostItemProvider
-        {
-            private readonly object application;
-            public HostServices(object application) { this.application = application; }
-            public object GetService(Type serviceType) { return serviceType == typeof(IHostItemProvider) ? this : null; }
-            public object GetHostObject(Type primaryType, string primaryCookie) { return application; }
         }
 
         /// <summary>A new empty workbook and no cell attributes.</summary>
