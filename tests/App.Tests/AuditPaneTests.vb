@@ -55,6 +55,28 @@ Public Class AuditPaneTests
     End Sub
 
     <Fact>
+    Public Sub TraceOfACellWithoutPrecedents()
+        sh.Range("A1").Select()
+        h.Answering(Sub() Press(p.UseCurrentButton))
+        Assert.Equal({"Select a cell that contains a valid formula or press the 'Set' button to evaluate a cell."}, h.Messages)
+        Assert.Empty(p.PrecedentListBox.Items)
+        Assert.Equal("$A$1 has no precedents, 1 dependents.", p.WarningsBox.Text)
+        Assert.Empty(p.lwxxx.Items)
+    End Sub
+
+    <Fact>
+    Public Sub TraceOfAFormulaOnAnotherSheetListsItsCells()
+        Dim other As Excel.Worksheet = sh.Parent.Worksheets.Add(After:=sh)
+        other.Range("B2").Value = 7
+        sh.Activate()
+        sh.Range("C1").Value = "=" & other.Name & "!B2+A1"
+        sh.Range("C1").Select()
+        Press(p.UseCurrentButton)
+        Assert.Equal({"$A$1"}, Items(p.PrecedentListBox))
+        Assert.Equal({"7|B2|" & other.Name, "1|A1|Sheet1"}, p.lwxxx.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(2).Text & "|" & i.SubItems(3).Text).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub PrecedentsColouredFromThePalette()
         sh.Range("A3").Select()
         Press(p.UseCurrentButton)
