@@ -401,7 +401,11 @@ namespace Microsoft.Office.Interop.Excel
             set { NumberFormat = value; }
         }
 
-        public dynamic MergeCells { get { return Area.IsMerged(); } }
+        public dynamic MergeCells
+        {
+            get { return Area.IsMerged(); }
+            set { if (Convert.ToBoolean(value)) Merge(); else UnMerge(); }
+        }
 
         public void Merge(object Across = null)
         {

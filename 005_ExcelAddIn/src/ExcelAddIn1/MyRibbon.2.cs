@@ -422,7 +422,7 @@ namespace ExcelAddIn1
                 float selTop = Convert.ToSingle(Globals.ThisAddIn.Selection.Top);
                 float selRight = selLeft + Convert.ToSingle(Globals.ThisAddIn.Selection.Width);
                 float selBottom = selTop + Convert.ToSingle(Globals.ThisAddIn.Selection.Height);
-                Globals.ThisAddIn.Selection.Merge();//进行单元格的合并
+                Globals.ThisAddIn.Selection.MergeCells = true;//进行单元格的合并
                 Microsoft.Office.Interop.Excel.Shape shpLine = currTab.Shapes.AddLine(selLeft, selTop, selRight, selBottom);
                 shpLine.Line.ForeColor.RGB = 0;
                 Microsoft.Office.Interop.Excel.Shape shpTxtEffect = currTab.Shapes.AddTextEffect(Microsoft.Office.Core.MsoPresetTextEffect.msoTextEffect1, "字段1", "宋体", 9, MsoTriState.msoFalse, MsoTriState.msoFalse, Math.Abs(selLeft + selRight) / 2 - 5, selTop + 5);
@@ -457,7 +457,7 @@ namespace ExcelAddIn1
                 float selBottom = selTop + Convert.ToSingle(Globals.ThisAddIn.Selection.Height) * 2 / 3;
                 float selRight2 = selLeft + Convert.ToSingle(Globals.ThisAddIn.Selection.Width) * 2 / 3;
                 float selBottom2 = selTop + Convert.ToSingle(Globals.ThisAddIn.Selection.Height);
-                Globals.ThisAddIn.Selection.Merge();//进行单元格的合并
+                Globals.ThisAddIn.Selection.MergeCells = true;//进行单元格的合并
                 Microsoft.Office.Interop.Excel.Shape shpLine = currTab.Shapes.AddLine(selLeft, selTop, selRight, selBottom);
                 Microsoft.Office.Interop.Excel.Shape shpLine2 = currTab.Shapes.AddLine(selLeft, selTop, selRight2, selBottom2);
                 shpLine.Line.ForeColor.RGB = 0;

@@ -109,7 +109,7 @@ namespace ExcelAddIn1
                       Globals.ThisAddIn.vAttributeCustomTaskPane != null &&
                       Globals.ThisAddIn.Selection != null)    //选中当前区域才执行操作
                 {
-                    Globals.ThisAddIn.Selection.Merge();
+                    Globals.ThisAddIn.Selection.MergeCells = true;
                     Globals.ThisAddIn.Selection.Value2 = type;    //当前单元格内赋值组件类型名称
                     int Row = Globals.ThisAddIn.Selection.Row;
                     int Column = Globals.ThisAddIn.Selection.Column;
@@ -184,7 +184,7 @@ namespace ExcelAddIn1
         {
             //清空选中区域
             Globals.ThisAddIn.Selection.Value2 = "";
-            Globals.ThisAddIn.Selection.UnMerge();
+            Globals.ThisAddIn.Selection.MergeCells = false;
             string SheetName = ((Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).Name; //工作表名称
             int Row = Globals.ThisAddIn.Selection.Row;
             int Col = Globals.ThisAddIn.Selection.Column;
