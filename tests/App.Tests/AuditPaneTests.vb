@@ -128,7 +128,7 @@ Public Class AuditPaneTests
         Assert.Equal("", CStr(nav.Range("A1").Formula))
     End Sub
     <Fact>
-    Public Sub CellWatcherAddsAWatchedInput()
+    Public Sub CellWatcherWatchesAnInputStepsItAndUndoes()
         sh.Range("A1").Select()
         Press(p.refSelectCell1_Button)
         Assert.Equal("Sheet1!$A$1", p.refSelectCell1.Text)
@@ -140,6 +140,15 @@ Public Class AuditPaneTests
         ' The same description again is refused.
         h.Answering(Sub() Press(p.cmdAddCell1))
         Assert.Equal({"The short description already exists. Change the text."}, h.Messages)
+        ' The spinner steps the watched value by the increment; undo puts it back.
+        Assert.NotEqual(IntPtr.Zero, p.ListView2.Handle)
+        p.ListView2.Items(0).Selected = True
+        Assert.Equal("1", p.txtShowValueCell1.Text)
+        p.txtIncrementCell.Text = "1"
+        p.sbPlusLess.Value = 2
+        Assert.Equal({2.0, 4.0}, {CDbl(sh.Range("A1").Value), CDbl(sh.Range("A3").Value)})
+        Press(p.cmdUndoChanges)
+        Assert.Equal(1.0, sh.Range("A1").Value)
     End Sub
 
     <Fact>
