@@ -609,8 +609,11 @@ namespace Microsoft.Office.Interop.Excel
         {
             try
             {
-                if (kind == Kind.Rows) Ws.Rows(R1, R2).AdjustToContents();
-                else Ws.Columns(C1, C2).AdjustToContents();
+                // only the rows or columns in use: a whole sheet's are many
+                if (kind == Kind.Rows)
+                    foreach (var r in Ws.RowsUsed().Where(x => x.RowNumber() >= R1 && x.RowNumber() <= R2).ToList()) r.AdjustToContents();
+                else
+                    foreach (var c in Ws.ColumnsUsed().Where(x => x.ColumnNumber() >= C1 && x.ColumnNumber() <= C2).ToList()) c.AdjustToContents();
             }
             catch (Exception) { }
             return true;

@@ -177,6 +177,19 @@ Public Class AuditPaneTests
     End Sub
 
     <Fact>
+    Public Sub CommentsReportListsTheSheetsComments()
+        sh.Range("B2").AddComment(h.App.UserName & ":" & vbLf & "rate used")
+        Press(p.btn_report)
+        Dim report = Application.OpenForms.OfType(Of ExcelAddIn.usf_comm)().Single()
+        report.rbtn_sheet.Checked = True
+        h.Answering(Sub() Press(report.btn_doit))
+        Assert.Empty(h.Messages)
+        Dim rep As Excel.Worksheet = h.App.ActiveSheet
+        Assert.NotEqual(sh.Name, rep.Name)
+        Assert.Equal({"Sheet1", "B2", "rate used"}, {CStr(rep.Range("A7").Value), CStr(rep.Range("B7").Value), CStr(rep.Range("C7").Value)})
+    End Sub
+
+    <Fact>
     Public Sub ToolLaunchersRunTheCompanionMacros()
         Press(p.cmd_troubletest)
         Press(p.cmd_SpreadsheetMap)
