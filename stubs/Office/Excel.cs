@@ -180,6 +180,8 @@ namespace Microsoft.Office.Interop.Excel
             string full = Path.GetFullPath(LocalPath(Filename));
             var wb = new Workbook(Application, Load(full), full, Path.GetFileName(full));
             books.Add(wb);
+            wb.IsAddin = Workbook.IsAddinFile(full);
+            if (wb.IsAddin) return wb; // an add-in opens hidden: it does not become the active workbook
             Application.OnWorkbookOpen(wb, false);
             return wb;
         }

@@ -189,6 +189,19 @@ namespace Microsoft.Office.Interop.Excel
 
     public partial class Workbook
     {
+        /// <summary>True for an add-in (a package whose workbook is an add-in's, whatever the file's extension).</summary>
+        public bool IsAddin { get; internal set; }
+
+        internal static bool IsAddinFile(string full)
+        {
+            try
+            {
+                using (var doc = DocumentFormat.OpenXml.Packaging.SpreadsheetDocument.Open(full, false))
+                    return doc.DocumentType == DocumentFormat.OpenXml.SpreadsheetDocumentType.AddIn;
+            }
+            catch (Exception) { return false; }
+        }
+
         /// <summary>The colour (red + green * 256 + blue * 65536) of the palette entry 1 to 56.</summary>
         public dynamic Colors(object Index = null)
         {
