@@ -149,7 +149,7 @@ namespace Microsoft.Office.Interop.Excel
         internal Workbooks(Application app) { Application = app; }
 
         public Application Application { get; private set; }
-        public int Count { get { return books.Count; } }
+        public int Count { get { return books.Count(w => !w.IsAddin); } } // add-ins are not among the workbooks
 
         public Workbook this[object Index]
         {
@@ -158,7 +158,7 @@ namespace Microsoft.Office.Interop.Excel
                 if (Index is string)
                     return books.First(b => string.Equals(b.Name, (string)Index, StringComparison.OrdinalIgnoreCase)
                         || string.Equals(Path.GetFileNameWithoutExtension(b.Name), (string)Index, StringComparison.OrdinalIgnoreCase));
-                return books[Convert.ToInt32(Index) - 1];
+                return books.Where(w => !w.IsAddin).ToList()[Convert.ToInt32(Index) - 1];
             }
         }
 
@@ -198,7 +198,7 @@ namespace Microsoft.Office.Interop.Excel
                 Application.ActiveWorkbook = books.Count > 0 ? books[books.Count - 1] : null;
         }
 
-        public IEnumerator GetEnumerator() { return books.ToList().GetEnumerator(); }
+        public IEnumerator GetEnumerator() { return books.Where(w => !w.IsAddin).ToList().GetEnumerator(); }
     }
 
     public partial class Workbook
@@ -237,6 +237,7 @@ namespace Microsoft.Office.Interop.Excel
 
         public void Activate()
         {
+            if (IsAddin) return; // an add-in has no window to activate
             Application.OnWorkbookActivate(this);
         }
 

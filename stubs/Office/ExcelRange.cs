@@ -160,8 +160,8 @@ namespace Microsoft.Office.Interop.Excel
             object External = null, object RelativeTo = null)
         {
             if (areas != null) return string.Join(",", areas.Select(x => x.Address(RowAbsolute, ColumnAbsolute, ReferenceStyle, External, RelativeTo)));
-            bool ra = !(RowAbsolute is bool) || (bool)RowAbsolute;
-            bool ca = !(ColumnAbsolute is bool) || (bool)ColumnAbsolute;
+            bool ra = RowAbsolute == null || RowAbsolute is Missing || Convert.ToBoolean(RowAbsolute);
+            bool ca = ColumnAbsolute == null || ColumnAbsolute is Missing || Convert.ToBoolean(ColumnAbsolute);
             bool r1c1 = ReferenceStyle != null && !(ReferenceStyle is Missing) && Convert.ToInt32(ReferenceStyle) == (int)XlReferenceStyle.xlR1C1;
             string rp = ra ? "$" : "", cp = ca ? "$" : "";
             Func<int, int, string> cell = (r, c) => r1c1 ? "R" + r + "C" + c : cp + XLHelper.GetColumnLetterFromNumber(c) + rp + r;

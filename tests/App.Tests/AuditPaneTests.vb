@@ -190,6 +190,30 @@ Public Class AuditPaneTests
     End Sub
 
     <Fact>
+    Public Sub LinkManagerListsGoesToAndBreaksAnInternalLink()
+        Dim other As Excel.Worksheet = sh.Parent.Worksheets.Add(After:=sh)
+        other.Range("A1").Value = 4
+        sh.Activate()
+        sh.Range("C1").Value = "=" & other.Name & "!A1+1"
+        h.Answering(Sub() Press(p.cmd_Linkmanager))
+        Dim w = Application.OpenForms.OfType(Of ExcelAddIn.usfLinksWizard)().Single()
+        Try
+            Assert.Empty(h.Messages)
+            Dim row = Assert.Single(w.DataGridView1.Rows.Cast(Of DataGridViewRow)())
+            Assert.Equal({"'Sheet1'!C1", "5", "=" & other.Name & "!A1+1"}, row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)).ToArray())
+            sh.Range("A1").Select()
+            Press(w.cmdGo)
+            Assert.Equal("$C$1", h.App.ActiveCell.Address)
+            h.Answering(Sub() Press(w.cmdInternalBreak))
+            Assert.Equal({"Are you sure to break the selected link?"}, h.Messages)
+            Assert.False(sh.Range("C1").HasFormula)
+            Assert.Equal(5.0, sh.Range("C1").Value)
+        Finally
+            w.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ToolLaunchersRunTheCompanionMacros()
         Press(p.cmd_troubletest)
         Press(p.cmd_SpreadsheetMap)

@@ -394,7 +394,7 @@ Public Class usfLinksWizard
         Dim sht As Worksheet
         On Error Resume Next
         cboSheet.Items.Clear()
-        ReDim SheetName(XL.Sheets.Count)
+        ReDim SheetName(XL.Sheets.Count - 1)
         For Each sht In XL.Worksheets
             SheetName(h) = sht.Name
             h = h + 1
