@@ -190,7 +190,7 @@ Public Class AuditPaneTests
     End Sub
 
     <Fact>
-    Public Sub LinkManagerListsGoesToAndBreaksAnInternalLink()
+    Public Sub LinkManagerListsGoesToChangesAndBreaksAnInternalLink()
         Dim other As Excel.Worksheet = sh.Parent.Worksheets.Add(After:=sh)
         other.Range("A1").Value = 4
         sh.Activate()
@@ -204,10 +204,22 @@ Public Class AuditPaneTests
             sh.Range("A1").Select()
             Press(w.cmdGo)
             Assert.Equal("$C$1", h.App.ActiveCell.Address)
+            Dim third As Excel.Worksheet = sh.Parent.Worksheets.Add(After:=other)
+            third.Range("A1").Value = 10
+            sh.Activate()
+            Press(w.ChangeSheet)
+            Dim cs = Application.OpenForms.OfType(Of ExcelAddIn.UsfChangeSource)().Single()
+            cs.ListBox1.SelectedItem = other.Name
+            cs.ListBox2.SelectedItem = third.Name
+            cs.rbt_item.Checked = True
+            h.Answering(Sub() Press(cs.btn_ok))
+            Assert.Equal({"Are you sure to want to change the internal link(s)?"}, h.Messages)
+            Assert.Equal("=" & third.Name & "!A1+1", sh.Range("C1").Formula)
+            h.Messages.Clear()
             h.Answering(Sub() Press(w.cmdInternalBreak))
             Assert.Equal({"Are you sure to break the selected link?"}, h.Messages)
             Assert.False(sh.Range("C1").HasFormula)
-            Assert.Equal(5.0, sh.Range("C1").Value)
+            Assert.Equal(11.0, sh.Range("C1").Value)
         Finally
             w.Close()
         End Try
