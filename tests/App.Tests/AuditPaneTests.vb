@@ -149,6 +149,10 @@ Public Class AuditPaneTests
         Assert.Equal({2.0, 4.0}, {CDbl(sh.Range("A1").Value), CDbl(sh.Range("A3").Value)})
         Press(p.cmdUndoChanges)
         Assert.Equal(1.0, sh.Range("A1").Value)
+        ' A change made on the sheet shows in the pane at the next selection.
+        sh.Range("A1").Value = 7
+        h.App.RaiseSheetSelectionChange(sh.Range("B5"))
+        Assert.Equal("7", p.ListView2.Items(0).SubItems(1).Text)
     End Sub
 
     <Fact>
