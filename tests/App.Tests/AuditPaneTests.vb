@@ -156,7 +156,7 @@ Public Class AuditPaneTests
     End Sub
 
     <Fact>
-    Public Sub CommentsNewFoundOverwrittenHiddenAndDeleted()
+    Public Sub CommentsNewFoundOverwrittenGoneToHiddenAndDeleted()
         ' The list keeps its selection once it has a window, as it has on screen.
         Assert.NotEqual(IntPtr.Zero, p.lwCom.Handle)
         p.cbo_book.Text = sh.Parent.Name
@@ -172,6 +172,13 @@ Public Class AuditPaneTests
         p.txt_editCommnet.Text = "check the total"
         Press(p.btn_over)
         Assert.Equal("check the total", sh.Range("C1").Comment.Text())
+        ' With "go to" ticked, choosing a comment in the list goes to its cell.
+        sh.Range("A1").Select()
+        p.chk_comment.Checked = True
+        p.lwCom.Items(0).Selected = False
+        p.lwCom.Items(0).Selected = True
+        Assert.Equal("$C$1", h.App.ActiveCell.Address)
+        p.chk_comment.Checked = False
         Press(p.btn_hide)
         Assert.False(sh.Range("C1").Comment.Visible)
         p.lwCom.Items(0).Selected = True
