@@ -72,7 +72,7 @@ namespace Microsoft.Office.Interop.Excel
                 Worksheet sh = ActiveSheet;
                 if (sh == null) return null;
                 if (selection == null || selection.Worksheet != sh) selection = sh.Cells[1, 1];
-                return (object)SelectedPicture() ?? selection;
+                return (object)SelectedPicture() ?? (object)SelectedComment() ?? selection;
             }
         }
 

@@ -331,8 +331,60 @@ namespace Microsoft.Office.Interop.Excel
 
     public partial class CommentShape
     {
-        /// <summary>Selecting the box shows the comment.</summary>
-        public void Select(object Replace = null) { comment.Visible = true; }
+        /// <summary>Selecting the box shows the comment and makes the box the Selection, until a range is selected.</summary>
+        public void Select(object Replace = null)
+        {
+            comment.Visible = true;
+            Application app = comment.Parent.Application;
+            app.commentOver = app.Selection as Range;
+            app.selectedComment = this;
+        }
+
+        public CommentShape ShapeRange { get { return this; } }
+        public FillFormat Fill { get { return new FillFormat(comment); } }
+    }
+
+    /// <summary>The fill of a comment's box (ClosedXML's comment colours).</summary>
+    public partial class FillFormat
+    {
+        private readonly Comment comment;
+        internal FillFormat(Comment comment) { this.comment = comment; }
+
+        /// <summary>msoTrue (-1) when the box is filled.</summary>
+        public int Visible
+        {
+            get { return comment.Xl.Style.ColorsAndLines.FillTransparency < 1 ? -1 : 0; }
+            set { comment.Xl.Style.ColorsAndLines.FillTransparency = value != 0 ? 0 : 1; }
+        }
+
+        public ColorFormat ForeColor { get { return new ColorFormat(comment); } }
+    }
+
+    public partial class ColorFormat
+    {
+        private readonly Comment comment;
+        internal ColorFormat() { }
+        internal ColorFormat(Comment comment) { this.comment = comment; }
+
+        /// <summary>The fill's entry of the colour scheme: palette entries 8 to 63 (colour index + 7).</summary>
+        public int SchemeColor
+        {
+            get
+            {
+                var c = comment.Xl.Style.ColorsAndLines.FillColor;
+                return c.ColorType == XLColorType.Indexed ? c.Indexed : ExcelStyles.ToColorIndex(c) + 7;
+            }
+            set { comment.Xl.Style.ColorsAndLines.FillColor = XLColor.FromIndex(value); }
+        }
+    }
+
+    public partial class Application
+    {
+        // A comment's box that was selected is the Selection until a range is selected.
+        internal CommentShape selectedComment;
+        internal Range commentOver;
+
+        private CommentShape SelectedComment() { return selectedComment != null && commentOver == selection ? selectedComment : null; }
     }
 
     public partial class Interior

@@ -123,6 +123,11 @@ Public Class AuditPaneTests
         p.lstOutput.SelectedIndex = -1
         p.lstOutput.SelectedIndex = 0
         Assert.Equal("$B$3", h.App.ActiveCell.Address)
+        ' Ticking "upper-left" goes again to the bookmark chosen.
+        sh.Range("A1").Select()
+        p.chkBrowseByTheSheets.Checked = True
+        Assert.Equal("$B$3", h.App.ActiveCell.Address)
+        p.chkBrowseByTheSheets.Checked = False
         h.Answering(Sub() Press(p.cmdQuit))
         Assert.Empty(p.lstOutput.Items)
         Assert.Equal("", CStr(nav.Range("A1").Formula))
@@ -153,6 +158,11 @@ Public Class AuditPaneTests
         sh.Range("A1").Value = 7
         h.App.RaiseSheetSelectionChange(sh.Range("B5"))
         Assert.Equal("7", p.ListView2.Items(0).SubItems(1).Text)
+        ' Ticking "go to reference cell" goes to the watched cell chosen.
+        p.ListView2.Items(0).Selected = True
+        p.chkGoToReferenceCell.Checked = True
+        Assert.Equal("$A$1", h.App.ActiveCell.Address)
+        p.chkGoToReferenceCell.Checked = False
     End Sub
 
     <Fact>
@@ -172,9 +182,12 @@ Public Class AuditPaneTests
         p.txt_editCommnet.Text = "check the total"
         Press(p.btn_over)
         Assert.Equal("check the total", sh.Range("C1").Comment.Text())
-        ' With "go to" ticked, choosing a comment in the list goes to its cell.
+        ' Ticking "go to" goes to the chosen comment's cell, and so does choosing one while it is ticked.
         sh.Range("A1").Select()
+        p.lwCom.Items(0).Selected = True
         p.chk_comment.Checked = True
+        Assert.Equal("$C$1", h.App.ActiveCell.Address)
+        sh.Range("A1").Select()
         p.lwCom.Items(0).Selected = False
         p.lwCom.Items(0).Selected = True
         Assert.Equal("$C$1", h.App.ActiveCell.Address)
@@ -185,6 +198,18 @@ Public Class AuditPaneTests
         Press(p.btn_delete)
         Assert.Null(sh.Range("C1").Comment)
         Assert.Empty(p.lwCom.Items)
+    End Sub
+
+    <Fact>
+    Public Sub CommentsColouredInTurn()
+        h.Answering(Sub() Press(p.btn_Chcolor))
+        Assert.Equal({"The active sheet doesn't contain any comment."}, h.Messages)
+        sh.Range("B2").AddComment("rate")
+        Press(p.btn_Chcolor)
+        Assert.Equal(45, sh.Range("B2").Comment.Shape.Fill.ForeColor.SchemeColor)
+        Assert.False(sh.Range("B2").Comment.Visible)
+        Press(p.btn_Chcolor)
+        Assert.Equal(40, sh.Range("B2").Comment.Shape.Fill.ForeColor.SchemeColor)
     End Sub
 
     <Fact>

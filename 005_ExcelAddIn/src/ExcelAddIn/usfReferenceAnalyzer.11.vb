@@ -17,5 +17,25 @@ Partial Public Class usfReferenceAnalyzer
         txtShowValueCell_Change()
     End Sub
 
+    Private Sub refSelectCell_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles refSelectCell.Click
+        ModelNavIni()
+    End Sub
+
+    ''' <summary>
+    ''' The "upper-left" and "go to" boxes are read when an entry is chosen; ticking one goes again
+    ''' to the entry chosen, the new way.
+    ''' </summary>
+    Private Sub chkBrowseByTheSheets_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkBrowseByTheSheets.CheckedChanged
+        lstOutput_SelectedIndexChanged(sender, e)
+    End Sub
+
+    Private Sub chkGoToReferenceCell_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkGoToReferenceCell.CheckedChanged
+        ListView2_SelectedIndexChanged_1(sender, e)
+    End Sub
+
+    Private Sub chk_comment_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_comment.CheckedChanged
+        lwCom_SelectedIndexChanged(sender, e)
+    End Sub
+
 End Class
 End Namespace
