@@ -242,6 +242,7 @@ namespace Microsoft.Office.Interop.Excel
         private void SetCell(IXLCell c, object v)
         {
             CheckLocked(c);
+            if (Worksheet.SetExternal(c, v)) return;
             if (v == null || v is Missing || v is DBNull) { c.Clear(XLClearOptions.Contents); return; }
             if (v is string)
             {
@@ -303,7 +304,7 @@ namespace Microsoft.Office.Interop.Excel
 
         public dynamic Formula
         {
-            get { return Get(c => c.HasFormula ? "=" + c.FormulaA1 : Convert.ToString(ToCom(c, true), CultureInfo.CurrentCulture) ?? ""); }
+            get { return Get(c => Worksheet.External(c) ?? (c.HasFormula ? "=" + c.FormulaA1 : Convert.ToString(ToCom(c, true), CultureInfo.CurrentCulture) ?? "")); }
             set { Set(value); }
         }
 
@@ -311,8 +312,8 @@ namespace Microsoft.Office.Interop.Excel
         {
             get
             {
-                if (Single) return First.HasFormula;
-                int n = EachCell().Count(c => c.HasFormula);
+                if (Single) return Formulaic(First);
+                int n = EachCell().Count(c => Formulaic(c));
                 if (n == 0) return false;
                 if (n == (long)(R2 - R1 + 1) * (C2 - C1 + 1)) return true;
                 return null;
@@ -440,7 +441,7 @@ namespace Microsoft.Office.Interop.Excel
         public dynamic Activate() { return Select(); }
 
         public dynamic Clear() { Area.Clear(XLClearOptions.All); return true; }
-        public dynamic ClearContents() { Area.Clear(XLClearOptions.Contents); return true; }
+        public dynamic ClearContents() { Area.Clear(XLClearOptions.Contents); Worksheet.DropExternals(Area); return true; }
         public dynamic ClearFormats() { Area.Clear(XLClearOptions.AllFormats); return true; }
 
         /// <summary>For Each: the cells (only those in use for whole rows/columns), or the rows/columns.</summary>

@@ -1,7 +1,7 @@
 // Stands in for the members of Excel's object model (Microsoft.Office.Interop.Excel) and of the Excel add-in
 // runtime (Microsoft.Office.Tools.Excel) that the VB Excel add-in (005_ExcelAddIn/src/App.vbproj) calls, beside
-// the core in Excel*.cs: the constants it reads as members of the Application, comments, links between
-// workbooks, precedents and dependents (from the references in formulas), find/replace, copy/paste. Not Excel.
+// the core in Excel*.cs: the constants it reads as members of the Application, comments (a comment's box
+// selected is the Selection, its fill), precedents and dependents (from the references in formulas), find/replace, copy/paste. Not Excel.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -212,60 +212,6 @@ namespace Microsoft.Office.Interop.Excel
 
         private IEnumerable<Worksheet> All { get { return Worksheets.List; } }
 
-        private static readonly Regex External = new Regex(@"'?\[([^\]]+)\]", RegexOptions.Compiled);
-
-        /// <summary>The full names of the workbooks the formulas link to (Type 1, xlExcelLinks), or Nothing.</summary>
-        public dynamic LinkSources(object Type = null)
-        {
-            var names = All.SelectMany(s => s.Sheet.CellsUsed(c => c.HasFormula))
-                .SelectMany(c => External.Matches(c.FormulaA1).Cast<Match>().Select(m => m.Groups[1].Value))
-                .Distinct(StringComparer.OrdinalIgnoreCase).Select(LinkName).ToArray();
-            if (names.Length == 0) return null;
-            var arr = Array.CreateInstance(typeof(object), new[] { names.Length }, new[] { 1 });
-            for (int i = 0; i < names.Length; i++) arr.SetValue(names[i], i + 1);
-            return arr;
-        }
-
-        /// <summary>A link's book: the full name of an open workbook of that name, else as written.</summary>
-        private string LinkName(string book)
-        {
-            foreach (Workbook w in Application.Workbooks)
-                if (string.Equals(w.Name, System.IO.Path.GetFileName(book), StringComparison.OrdinalIgnoreCase)) return w.FullName;
-            return book;
-        }
-
-        private bool LinksTo(string formula, string name)
-        {
-            string file = System.IO.Path.GetFileName(name);
-            return External.Matches(formula).Cast<Match>().Any(m => string.Equals(System.IO.Path.GetFileName(m.Groups[1].Value), file, StringComparison.OrdinalIgnoreCase));
-        }
-
-        /// <summary>Every formula linking to Name keeps its computed value instead.</summary>
-        public void BreakLink(string Name, object Type = null)
-        {
-            foreach (var c in All.SelectMany(s => s.Sheet.CellsUsed(x => x.HasFormula)).ToList())
-                if (LinksTo(c.FormulaA1, Name))
-                {
-                    XLCellValue v;
-                    try { v = c.Value; } catch (Exception) { v = Blank.Value; }
-                    c.Value = v;
-                }
-        }
-
-        /// <summary>Points every link to Name at NewName.</summary>
-        public void ChangeLink(string Name, string NewName, object Type = null)
-        {
-            string file = System.IO.Path.GetFileName(Name), to = System.IO.Path.GetFileName(NewName);
-            foreach (var c in All.SelectMany(s => s.Sheet.CellsUsed(x => x.HasFormula)).ToList())
-                if (LinksTo(c.FormulaA1, Name))
-                    c.FormulaA1 = Regex.Replace(c.FormulaA1, @"\[[^\]]*" + Regex.Escape(file) + @"\]", "[" + to + "]", RegexOptions.IgnoreCase);
-        }
-
-        /// <summary>Computes again the formulas that link to Name.</summary>
-        public void UpdateLink(object Name = null, object Type = null)
-        {
-            foreach (var s in All) s.Sheet.RecalculateAllFormulas();
-        }
     }
 
     public partial class Worksheet
@@ -495,9 +441,9 @@ namespace Microsoft.Office.Interop.Excel
                 var last = Ws.LastCellUsed(XLCellsUsedOptions.All);
                 return last == null ? Sub(1, 1, 1, 1) : Sub(last.Address.RowNumber, last.Address.ColumnNumber, last.Address.RowNumber, last.Address.ColumnNumber);
             }
-            Func<IXLCell, bool> f = Type == XlCellType.xlCellTypeFormulas ? (Func<IXLCell, bool>)(c => c.HasFormula)
+            Func<IXLCell, bool> f = Type == XlCellType.xlCellTypeFormulas ? (Func<IXLCell, bool>)(c => Formulaic(c))
                 : Type == XlCellType.xlCellTypeComments ? (Func<IXLCell, bool>)(c => c.HasComment)
-                : c => !c.HasFormula && !c.IsEmpty();
+                : c => !Formulaic(c) && !c.IsEmpty();
             var cells = Area.CellsUsed(XLCellsUsedOptions.All, c => f(c)).Select(c => Tuple.Create(c.Address.RowNumber, c.Address.ColumnNumber)).ToList();
             if (cells.Count == 0) throw new System.Runtime.InteropServices.COMException("No cells were found.", unchecked((int)0x800A03EC));
             return OfCells(Worksheet, cells);
@@ -590,7 +536,7 @@ namespace Microsoft.Office.Interop.Excel
 
         private string Look(IXLCell c, bool formulas)
         {
-            return formulas && c.HasFormula ? "=" + c.FormulaA1 : c.GetFormattedString();
+            return formulas && Formulaic(c) ? Worksheet.External(c) ?? "=" + c.FormulaA1 : c.GetFormattedString();
         }
 
         /// <summary>The first cell after After (row by row or column by column) whose formula or value holds What, or Nothing.</summary>
@@ -656,7 +602,7 @@ namespace Microsoft.Office.Interop.Excel
                 try { v = c.Value; } catch (Exception) { v = Blank.Value; }
                 values.Add(Tuple.Create(c.Address.RowNumber - from.R1, c.Address.ColumnNumber - from.C1, v));
             }
-            foreach (var v in values) Ws.Cell(R1 + v.Item1, C1 + v.Item2).Value = v.Item3;
+            foreach (var v in values) { Ws.Cell(R1 + v.Item1, C1 + v.Item2).Value = v.Item3; Worksheet.SetExternal(Ws.Cell(R1 + v.Item1, C1 + v.Item2), null); }
             return true;
         }
 

@@ -262,6 +262,67 @@ Public Class AuditPaneTests
     End Sub
 
     <Fact>
+    Public Sub LinkManagerListsChangesTheSourceOfAndBreaksAnExternalLink()
+        Dim dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()) & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        For Each f In {"src", "new"}
+            Dim b As Excel.Workbook = h.App.Workbooks.Add()
+            b.Sheets(1).Range("A1").Value = If(f = "src", 4, 10)
+            b.SaveAs(dir & f & ".xlsx")
+            b.Close()
+        Next
+        sh.Parent.Activate()
+        sh.Range("C1").Value = "='" & dir & "[src.xlsx]Sheet1'!A1+1"
+        Assert.Equal(5.0, sh.Range("C1").Value)
+        h.Answering(Sub() Press(p.cmd_Linkmanager))
+        Dim w = Application.OpenForms.OfType(Of ExcelAddIn.usfLinksWizard)().Single()
+        Dim listed = Function() w.DataGridView2.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)))).ToArray()
+        Try
+            Assert.Empty(h.Messages)
+            Assert.Equal({"'Sheet1'!C1|src.xlsx|" & dir}, listed())
+            ' The new source is the file chosen in the open dialog.
+            h.Answering(Sub() Press(w.cmdChangeSource), Sub(f As Form) ChooseFile(f, dir & "new.xlsx"))
+            Assert.Empty(h.Messages)
+            Assert.Equal("='" & dir & "[new.xlsx]Sheet1'!A1+1", sh.Range("C1").Formula)
+            Assert.Equal(11.0, sh.Range("C1").Value)
+            Assert.Equal({"'Sheet1'!C1|new.xlsx|" & dir}, listed())
+            ' Update reads the source file again.
+            Dim nb As Excel.Workbook = h.App.Workbooks.Open(dir & "new.xlsx")
+            nb.Sheets(1).Range("A1").Value = 20
+            nb.Save()
+            nb.Close()
+            sh.Parent.Activate()
+            Press(w.cmdUpdateValues)
+            Assert.Equal(21.0, sh.Range("C1").Value)
+            ' Breaking the links to that file leaves their values.
+            w.cboBooks.SelectedItem = "new.xlsx"
+            w.CmbBreakLink.SelectedIndex = 1
+            h.Answering(Sub() Press(w.btn_break))
+            Assert.StartsWith("All links to the 'new.xlsx' file", Assert.Single(h.Messages))
+            Assert.False(sh.Range("C1").HasFormula)
+            Assert.Equal(21.0, sh.Range("C1").Value)
+            Assert.Empty(listed())
+        Finally
+            w.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Types the file's full name in the open dialog and opens it.</summary>
+    Private Shared Sub ChooseFile(f As Form, file As String)
+        Dim all As New List(Of Control)
+        Dim walk As Action(Of Control) = Sub(c)
+                                             all.Add(c)
+                                             For Each x As Control In c.Controls : walk(x) : Next
+                                         End Sub
+        walk(f)
+        Dim box = all.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+        Dim open = all.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open")
+        If box Is Nothing OrElse open Is Nothing Then Exit Sub
+        box.Text = file
+        open.PerformClick()
+    End Sub
+
+    <Fact>
     Public Sub ToolLaunchersRunTheCompanionMacros()
         Press(p.cmd_troubletest)
         Press(p.cmd_SpreadsheetMap)
