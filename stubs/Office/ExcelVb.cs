@@ -288,6 +288,20 @@ namespace Microsoft.Office.Interop.Excel
 
         public CommentShape ShapeRange { get { return this; } }
         public FillFormat Fill { get { return new FillFormat(comment); } }
+        /// <summary>The font of the text, when the box is the Selection.</summary>
+        public CommentFont Font { get { return new CommentFont(comment); } }
+    }
+
+    public partial class CommentFont
+    {
+        private readonly Comment comment;
+        internal CommentFont(Comment comment) { this.comment = comment; }
+
+        public bool Bold
+        {
+            get { return comment.Xl.Any() && comment.Xl.All(r => r.Bold); }
+            set { comment.Xl.Bold = value; }
+        }
     }
 
     /// <summary>The fill of a comment's box (ClosedXML's comment colours).</summary>

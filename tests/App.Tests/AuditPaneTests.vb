@@ -176,6 +176,9 @@ Public Class AuditPaneTests
         sh.Range("C1").Select()
         Press(p.btn_new)
         Assert.True(sh.Range("C1").Comment.Visible)
+        ' The new comment's box is the Selection: its text is bold, not the cell's.
+        Assert.True(h.App.Selection.Font.Bold)
+        Assert.False(sh.Range("C1").Font.Bold)
         Press(p.btn_find)
         Assert.Equal("C1", p.lwCom.Items(0).Text)
         p.lwCom.Items(0).Selected = True
