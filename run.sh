@@ -41,7 +41,7 @@ case "$1" in
     trap 'kill $srv' EXIT
     # the add-in's install folder (HKCU\Software\XMB_DIR value DIR), which the styles pane reads: the one shipped with it
     csharp -e 'Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\\Software\\XMB_DIR", "DIR", "'"$PWD/005_ExcelAddIn/src/XMB"'");'
-    # the companion add-in "Model Builder for Excel" in Excel's add-in list, installed there: the audit pane opens its resources
+    # the companion XMB add-in in Excel's add-in list, installed there: the audit pane opens its resources
     csharp -e 'Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\\Software\\Microsoft\\Office\\16.0\\Excel\\Add-in Manager", "'"$PWD/005_ExcelAddIn/src/XMB/Model Builder for Excel.xlam"'", "");'
     # the Office host stand-in with the VB add-in (SIT ribbon, audit and styles panes), on the workbook FILE or a new one
     if [ -n "$DISPLAY" ]; then x=; else x="xvfb-run -a"; fi
