@@ -13,7 +13,7 @@ for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   out=$(MONO_REGISTRY_PATH="$tmp/registry" HOME="$tmp/home" timeout 900 xvfb-run -a mono "$RUNNER" "$dll" -noshadow -parallel none 2>&1)
   code=$?
   echo "$out"
-  line=$(echo "$out" | grep -E '^\s*(=== TEST EXECUTION SUMMARY ===|.*Total: [0-9]+)' | grep -E 'Total: [0-9]+' | tail -1)
+  line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
   if [ -n "$line" ]; then
     t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/')
     e=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
@@ -21,9 +21,8 @@ for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
     s=$(echo "$line" | sed -E 's/.*Skipped: ([0-9]+).*/\1/')
     passed=$((passed + t - f - s)); failed=$((failed + f + e))
   else
-    failed=$((failed + 1))
+    failed=$((failed + 1)); echo "runner failed on $dll (exit $code)"
   fi
-  [ $code -ne 0 ] && [ -z "$line" ] && echo "runner failed on $dll"
   rm -rf "$tmp"
 done
 echo "$passed passed, $failed failed"
