@@ -52,12 +52,9 @@ namespace ImagesService
                 var ns = new XmlNamespaceManager(request.NameTable);
                 ns.AddNamespace("soap", SoapNs);
                 ns.AddNamespace("s", ServiceNs);
-                var call = request.SelectSingleNode("/soap:Envelope/soap:Body/s:ReturnImages", ns);
-                if (call == null)
-                    throw new SoapClientException("Server did not recognize the value of HTTP Header SOAPAction: " + context.Request.Headers["SOAPAction"] + ".");
-                var category = call.SelectSingleNode("s:category", ns);
+                var category = request.SelectSingleNode("/soap:Envelope/soap:Body/s:ReturnImages/s:category", ns);
                 if (category == null)
-                    throw new SoapClientException("Server was unable to read request. ---> The category is missing.");
+                    throw new ArgumentException("The request is no ReturnImages call with a category.");
                 body = Envelope(w =>
                 {
                     w.WriteStartElement("ReturnImagesResponse", ServiceNs);
@@ -68,12 +65,11 @@ namespace ImagesService
             }
             catch (Exception ex)
             {
-                var client = ex is SoapClientException || ex is XmlException || ex is FormatException;
                 body = Envelope(w =>
                 {
                     w.WriteStartElement("soap", "Fault", SoapNs);
-                    w.WriteElementString("faultcode", client ? "soap:Client" : "soap:Server");
-                    w.WriteElementString("faultstring", ex is SoapClientException ? ex.Message : "Server was unable to process request. ---> " + ex.Message);
+                    w.WriteElementString("faultcode", "soap:Server");
+                    w.WriteElementString("faultstring", "Server was unable to process request. ---> " + ex.Message);
                     w.WriteElementString("detail", "");
                     w.WriteEndElement();
                 });
@@ -123,11 +119,6 @@ namespace ImagesService
         public void Dispose()
         {
             listener.Close();
-        }
-
-        sealed class SoapClientException : Exception
-        {
-            public SoapClientException(string message) : base(message) { }
         }
     }
 }

@@ -59,6 +59,13 @@ Public Class AddInHost
     End Sub
 End Class
 
+Public Module UserInput
+    ''' <summary>Clicks a control of a pane or form as the user does (also one that is no button).</summary>
+    Public Sub Press(c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+    End Sub
+End Module
+
 <CollectionDefinition("host")>
 Public Class HostCollection
     Implements ICollectionFixture(Of AddInHost)

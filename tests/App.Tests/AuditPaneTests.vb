@@ -1,5 +1,4 @@
 Imports System.Drawing
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Excel = Microsoft.Office.Interop.Excel
 
@@ -23,10 +22,6 @@ Public Class AuditPaneTests
         sh.Range("A2").Value = 2
         sh.Range("A3").Value = "=A1+A2"
         sh.Range("B3").Value = "=A3*2"
-    End Sub
-
-    Private Shared Sub Press(c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
     End Sub
 
     Private Shared Function Items(c As ComboBox) As String()

@@ -1,6 +1,5 @@
 Imports System.Drawing
 Imports System.Drawing.Imaging
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports ClosedXML.Excel
 Imports Microsoft.Win32
@@ -22,7 +21,7 @@ Public Class StylesPanelTests
         uc = CType(h.Pane("Styles - Panel").Control, ExcelAddIn.UserControl1)
         If dir IsNot Nothing Then Return
         dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Dim shipped = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(StylesPanelTests).Assembly.Location), "../../../../../005_ExcelAddIn/src/XMB"))
+        Dim shipped = AddInHost.Xmb
         For Each f In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
             Dim t = dir & f.Substring(shipped.Length)
             Directory.CreateDirectory(Path.GetDirectoryName(t))
@@ -49,7 +48,7 @@ Public Class StylesPanelTests
     ''' <summary>Clicks the control (a button, a style tile, a preview) and returns the macro calls it logged.</summary>
     Private Function Click(name As String) As List(Of String)
         Dim n = h.App.MacroLog.Count
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Find(Of Control)(name), {EventArgs.Empty})
+        Press(Find(Of Control)(name))
         Return h.App.MacroLog.Skip(n).Select(Function(l) l.Substring(l.IndexOf(": ") + 2)).ToList()
     End Function
 

@@ -37,7 +37,7 @@ Partial Public NotInheritable Class ThisAddIn
 End Class
 
 ''' <summary>
-''' The add-in's ribbons, read through Globals.Ribbons.
+''' The add-in's ribbon collection, Globals.Ribbons.
 ''' </summary>
 Partial Friend NotInheritable Class ThisRibbonCollection
     Inherits Microsoft.Office.Tools.Ribbon.RibbonCollectionBase
@@ -45,12 +45,6 @@ Partial Friend NotInheritable Class ThisRibbonCollection
     Friend Sub New(ByVal factory As Microsoft.Office.Tools.Ribbon.RibbonFactory)
         MyBase.New(factory)
     End Sub
-
-    Friend ReadOnly Property Ribbon3() As ExcelAddIn.Ribbon3
-        Get
-            Return Me.GetRibbon(Of ExcelAddIn.Ribbon3)()
-        End Get
-    End Property
 End Class
 
 Partial NotInheritable Class Globals
