@@ -12,8 +12,6 @@ namespace WordAddIn
 
         private static Microsoft.Office.Tools.Word.ApplicationFactory _factory;
 
-        private static ThisRibbonCollection _ThisRibbonCollection;
-
         internal static ThisAddIn ThisAddIn
         {
             get
@@ -49,18 +47,6 @@ namespace WordAddIn
                 {
                     throw new System.NotSupportedException();
                 }
-            }
-        }
-
-        internal static ThisRibbonCollection Ribbons
-        {
-            get
-            {
-                if ((_ThisRibbonCollection == null))
-                {
-                    _ThisRibbonCollection = new ThisRibbonCollection(_factory.GetRibbonFactory());
-                }
-                return _ThisRibbonCollection;
             }
         }
     }

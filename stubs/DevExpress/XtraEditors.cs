@@ -1,4 +1,4 @@
-// Stand-in for DevExpress.XtraEditors (XtraForm, XtraUserControl, XtraMessageBox, SplitContainerControl) over plain WinForms.
+// Stand-in for DevExpress.XtraEditors (XtraForm, XtraMessageBox) over plain WinForms.
 using System.Windows.Forms;
 
 namespace DevExpress.XtraEditors
@@ -7,24 +7,11 @@ namespace DevExpress.XtraEditors
     {
     }
 
-    public class XtraUserControl : UserControl
-    {
-    }
-
-    public class SplitContainerControl : SplitContainer
-    {
-    }
-
     public static class XtraMessageBox
     {
         public static DialogResult Show(string text)
         {
             return MessageBox.Show(text);
-        }
-
-        public static DialogResult Show(string text, string caption)
-        {
-            return MessageBox.Show(text, caption);
         }
 
         public static DialogResult Show(string text, string caption, MessageBoxButtons buttons)

@@ -144,9 +144,6 @@ namespace DevExpress.XtraNavBar.ViewInfo
     {
         public StandardSkinExplorerBarViewInfoRegistrator(string skinName)
         {
-            SkinName = skinName;
         }
-
-        public string SkinName { get; private set; }
     }
 }

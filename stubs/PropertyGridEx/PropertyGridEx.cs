@@ -244,18 +244,12 @@ namespace PropertyGridEx
         public CustomProperty this[int index]
         {
             get { return (CustomProperty)List[index]; }
-            set { List[index] = value; }
-        }
-
-        public int Add(CustomProperty property)
-        {
-            return List.Add(property);
         }
 
         public int Add(string name, string displayName, object value, object defaultValue, bool isReadOnly,
             string category, string description, bool visible)
         {
-            return Add(new CustomProperty(name, displayName, value, defaultValue, isReadOnly, category, description, visible));
+            return List.Add(new CustomProperty(name, displayName, value, defaultValue, isReadOnly, category, description, visible));
         }
 
         public PropertyDescriptorCollection GetProperties(Attribute[] attributes)

@@ -55,18 +55,18 @@ namespace ExcelAddIn1.Tests
 
         private void StartServers()
         {
+            // the report server's shipped data objects (SJY01 产品销售, SJY02 部门人员)
+            string repo = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..");
             Directory.CreateDirectory(Path.Combine(DataDir, "dataobjects"));
-            File.WriteAllText(Path.Combine(DataDir, "dataobjects", "SJY01.xml"),
-                "<dataObject><model-info><title>产品销售</title></model-info><attributions><field SXID=\"CPMC\" MC=\"产品名称\" /><field SXID=\"XSSL\" MC=\"销售数量\" /><field SXID=\"XSJE\" MC=\"销售金额\" /></attributions></dataObject>");
-            File.WriteAllText(Path.Combine(DataDir, "dataobjects", "SJY02.xml"),
-                "<dataObject><model-info><title>部门人员</title></model-info><attributions><field SXID=\"BMMC\" MC=\"部门名称\" /><field SXID=\"RS\" MC=\"人数\" /></attributions></dataObject>");
+            foreach (string f in Directory.GetFiles(Path.Combine(repo, "stubs", "ReportServer", "data", "dataobjects")))
+                File.Copy(f, Path.Combine(DataDir, "dataobjects", Path.GetFileName(f)));
             int http = FreePort(), ftp = FreePort();
             Start("ReportServer.exe", http + " \"" + DataDir + "\"", http);
             Start("FtpServer.exe", ftp + " \"" + FtpDir + "\" report report", ftp);
 
             // the add-in's parameter file as shipped, with the stand-ins' ports of this run
             string shipped = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ComponentsDir", "InitParameter.xml");
-            XElement init = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "005_ExcelAddIn", "src", "ExcelAddIn1", "ComponentsDir", "InitParameter.xml"));
+            XElement init = XElement.Load(Path.Combine(repo, "005_ExcelAddIn", "src", "ExcelAddIn1", "ComponentsDir", "InitParameter.xml"));
             init.Element("ServePort").Value = http.ToString();
             init.Element("FtpIP").Value = "127.0.0.1:" + ftp;
             init.Save(shipped);
@@ -140,7 +140,7 @@ namespace ExcelAddIn1.Tests
         private readonly Form window = new Form { Width = 900, Height = 700 };
 
         /// <summary>Docks the visible task panes in a shown window, as the host does.</summary>
-        public void ShowPanes()
+        private void ShowPanes()
         {
             window.Controls.Clear();
             foreach (Microsoft.Office.Tools.CustomTaskPane pane in AddIn.TaskPanes.Where(p => p.Visible))
@@ -250,17 +250,17 @@ namespace ExcelAddIn1.Tests
             return form => All(form).OfType<Button>().First(b => b.Text == text).PerformClick();
         }
 
-        /// <summary>Types the path into a file dialog's name box and presses Open.</summary>
-        public static Action<Form> Choose(string path)
+        /// <summary>Types the path into a file dialog's name box and presses Open (or Save).</summary>
+        public static Action<Form> Choose(string path, string button = "Open")
         {
             return form =>
             {
                 All(form).OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle != ComboBoxStyle.DropDownList).Text = path;
-                Press("Open")(form);
+                Press(button)(form);
             };
         }
 
-        public static IEnumerable<Control> All(Control parent)
+        private static IEnumerable<Control> All(Control parent)
         {
             return parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
         }

@@ -37,17 +37,20 @@ namespace ExcelAddIn1.Tests
             Assert.Equal(new[] { "产品名称", "销售数量", "销售金额" }, root.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text));
         }
 
+        /// <summary>Chooses 部门人员 in the data source selector.</summary>
+        private static void ChooseTheSecondDataSource(Form form)
+        {
+            DataGridView grid = ((DateSourceSelector)form).DSDataGridView;
+            grid.ClearSelection();
+            grid.Rows[1].Selected = true;
+            Dialogs.Press("确定")(form);
+        }
+
         [Fact]
         public void ADataSourceTheReportHoldsIsNotAddedAgain()
         {
             fixture.NewReport();
-            Dialogs dialogs = fixture.Click("addDataSourcebutton", form =>
-            {
-                DataGridView grid = ((DateSourceSelector)form).DSDataGridView;
-                grid.ClearSelection();
-                grid.Rows[1].Selected = true;
-                Dialogs.Press("确定")(form);
-            });
+            Dialogs dialogs = fixture.Click("addDataSourcebutton", ChooseTheSecondDataSource);
             Assert.Equal(2, fixture.AddIn.vDataUserControl.Rep.DataSources.Count);
             Assert.Contains(dialogs.Texts, t => t.Contains("1个数据源已经存在") && t.Contains("部门人员"));
         }
@@ -62,13 +65,7 @@ namespace ExcelAddIn1.Tests
             Assert.Equal(new[] { "产品销售" }, pane.Rep.DataSources.Select(d => d.SJYMC));
             Assert.Single(pane.treeViewRep.Nodes[0].Nodes);
 
-            fixture.Click("addDataSourcebutton", form =>
-            {
-                DataGridView grid = ((DateSourceSelector)form).DSDataGridView;
-                grid.ClearSelection();
-                grid.Rows[1].Selected = true;
-                Dialogs.Press("确定")(form);
-            });
+            fixture.Click("addDataSourcebutton", ChooseTheSecondDataSource);
             Assert.Equal(new[] { "产品销售", "部门人员" }, pane.treeViewRep.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text));
         }
 

@@ -2,7 +2,6 @@ using System;
 using System.ComponentModel;
 using System.Drawing.Design;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using System.Xml.Linq;
 using ExcelAddIn1.单元格属性类;
@@ -51,7 +50,7 @@ namespace ExcelAddIn1.Tests
 
             // release XML to the report server (then keep the configuration), or saved as a local file
             Dialogs save = local
-                ? fixture.Click("BtnLocalXml", form => { Dialogs.All(form).OfType<ComboBox>().First(c => c.DropDownStyle != ComboBoxStyle.DropDownList).Text = file; Dialogs.Press("Save")(form); })
+                ? fixture.Click("BtnLocalXml", Dialogs.Choose(file, "Save"))
                 : fixture.Click("BtnSaveReportXml", Dialogs.Press("No"));
             Assert.Equal(local ? ": 保存成功" : "交互信息: 报表发布组件XMl格式保存成功\r\n是否需要清除配置文件信息", save.Texts.Last());
 
@@ -83,7 +82,7 @@ namespace ExcelAddIn1.Tests
 
             // the component tree's drag of 统计图 (its drag loop needs a mouse), then the sheet's selection of E6
             DataSourceControl pane = fixture.AddIn.vDataUserControl;
-            TreeView components = (TreeView)pane.GetType().GetField("TvCompoent", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(pane);
+            TreeView components = (TreeView)AddInFixture.Field(pane, "TvCompoent");
             pane.SelectedNode = (DataSourceControl.TreeNodeL)components.Nodes[0].Nodes.Cast<TreeNode>().Single(n => n.Text == "统计图");
             pane.IsDrapCompoent = true;
             fixture.Select("E6");

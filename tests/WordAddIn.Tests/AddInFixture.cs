@@ -5,7 +5,6 @@ using System.Drawing.Imaging;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
-using Microsoft.Office.Tools.Ribbon;
 using OfficeHost;
 using Xunit;
 using Word = Microsoft.Office.Interop.Word;

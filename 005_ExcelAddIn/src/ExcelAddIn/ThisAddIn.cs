@@ -6,24 +6,17 @@ namespace ExcelAddIn
 {
     public partial class ThisAddIn
     {
-        private TaskPaneControl taskPaneControl;
-        private CustomTaskPane taskPane;
-
         /// <summary>
         /// スタンプはんの作業ウィンドウ
         /// </summary>
-        public CustomTaskPane TaskPane
-        {
-            get { return taskPane; }
-        }
+        public CustomTaskPane TaskPane { get; private set; }
 
         private void ThisAddIn_Startup(object sender, System.EventArgs e)
         {
             // 画像フォルダを用意する
             Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Dallalio", "Shutamp", "Image"));
 
-            taskPaneControl = new TaskPaneControl();
-            taskPane = this.CustomTaskPanes.Add(taskPaneControl, "スタンプはん");
+            TaskPane = this.CustomTaskPanes.Add(new TaskPaneControl(), "スタンプはん");
         }
 
         private void ThisAddIn_Shutdown(object sender, System.EventArgs e)

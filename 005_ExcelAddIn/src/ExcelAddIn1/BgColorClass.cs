@@ -33,11 +33,6 @@ namespace ExcelAddIn1
             List.Add(BgColorCls);
         }
 
-        public void Remove(BgColorClass BgColorCls)
-        {
-            List.Remove(BgColorCls);
-        }
-
         public bool Contains(BgColorCollection bgColorCollection, BgColorClass BgColorCls)
         {
             bool vTag = false;
@@ -64,11 +59,6 @@ namespace ExcelAddIn1
                 }
             }
             return mBgColor;
-        }
-
-        public BgColorClass this[int index]
-        {
-            get { return (BgColorClass)List[index]; }
         }
     }
 }

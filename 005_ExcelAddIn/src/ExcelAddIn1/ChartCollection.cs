@@ -25,13 +25,5 @@ namespace ExcelAddIn1
             }
             return ch;
         }
-
-        public Chart this[int index]
-        {
-            get
-            {
-                return (Chart)this.List[index];
-            }
-        }
     }
 }

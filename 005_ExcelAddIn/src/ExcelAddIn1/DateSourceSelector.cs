@@ -56,7 +56,7 @@ namespace ExcelAddIn1
         /// <summary>
         /// 按表格顺序取所选的数据源，一个也没选时为null
         /// </summary>
-        public void SelectRows()
+        private void SelectRows()
         {
             List<DataSource> selected = new List<DataSource>();
             foreach (DataGridViewRow row in DSDataGridView.Rows)

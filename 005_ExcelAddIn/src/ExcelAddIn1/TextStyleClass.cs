@@ -53,11 +53,6 @@ namespace ExcelAddIn1
             List.Add(TxtCls);
         }
 
-        public void Remove(TextStyleClass TxtCls)
-        {
-            List.Remove(TxtCls);
-        }
-
         public bool Contains(TextStyleCollection textStyleCollection, TextStyleClass TxtCls)
         {
             bool vTag = false;
@@ -84,11 +79,6 @@ namespace ExcelAddIn1
                 }
             }
             return mTextStyle;
-        }
-
-        public TextStyleClass this[int index]
-        {
-            get { return (TextStyleClass)List[index]; }
         }
     }
 }

@@ -99,7 +99,7 @@ namespace IChart
         /// <summary>
         /// 新增一个统计图，数据源取所选的数据源（未选时取第一个）
         /// </summary>
-        public Chart AddChart()
+        private void AddChart()
         {
             Chart c = new Chart();
             foreach (PropertyInfo p in typeof(Chart).GetProperties())
@@ -117,7 +117,6 @@ namespace IChart
             charts.Add(c);
             FillList();
             chartList.SelectedItem = c;
-            return c;
         }
 
         private static Axletree NewAxle(string title)
@@ -141,7 +140,7 @@ namespace IChart
         /// <summary>
         /// 写成统计图XML：Element下每个统计图为一组Values(Name,Value)，坐标轴在HZInfo和SZInfo下
         /// </summary>
-        public XElement ToXml()
+        private XElement ToXml()
         {
             XElement element = new XElement("Element");
             foreach (Chart c in charts)

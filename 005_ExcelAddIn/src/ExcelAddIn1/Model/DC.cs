@@ -11,10 +11,6 @@ namespace Model.DataAccess
     }
 }
 
-namespace Model
-{
-}
-
 namespace Model.Configuration
 {
 }

@@ -17,7 +17,7 @@ namespace SchemalAnalyze
         /// <summary>
         /// 新建表单的默认列宽
         /// </summary>
-        public const float DefaultColumnWidth = 8.38f;
+        private const float DefaultColumnWidth = 8.38f;
 
         public void DoWork(string releaseXml)
         {
@@ -33,10 +33,9 @@ namespace SchemalAnalyze
                 SingleTable single = new SingleTable();
                 single.Caption = (string)table.Attribute("Caption") ?? "";
                 single.ColCount = ToInt(table.Attribute("ColCount"), 0);
-                single.RowCount = ToInt(table.Attribute("RowCount"), 0);
                 for (int i = 0; i < single.ColCount; i++)
                 {
-                    single.Columns.Add(new Column { Index = i, Pound = DefaultColumnWidth });
+                    single.Columns.Add(new Column { Pound = DefaultColumnWidth });
                 }
                 foreach (XElement col in table.Elements("Column"))
                 {
@@ -134,10 +133,9 @@ namespace SchemalAnalyze
             {
                 Method method = new Method();
                 method.MapName = (string)map.Attribute("MapMethod") ?? "";
-                method.MethodName = (string)map.Attribute("Method") ?? "";
                 foreach (XElement mv in map.Elements("MethodValue"))
                 {
-                    method.methodValues.Add(new MethodValue((string)mv.Attribute("Name"), (string)mv.Attribute("Type"), (string)mv.Attribute("Value") ?? ""));
+                    method.methodValues.Add(new MethodValue((string)mv.Attribute("Value") ?? ""));
                 }
                 control.MethodMaps.Add(method);
             }
@@ -151,7 +149,6 @@ namespace SchemalAnalyze
             view.FillWay = (string)grid.Attribute("FillWay") == "H" ? GridElement.Way.Horizontal : GridElement.Way.Vertical;
             view.AutoFill = (string)grid.Attribute("AutoFill") == "1";
             view.BodyRowCount = ToInt(grid.Attribute("BodyRowCount"), 0);
-            view.BodyRowHeight = ToFloat(grid.Attribute("BodyRowHeight"), 0f);
             view.ComplexHead = ReadRows(RowsOf(grid, "ComplexHead"));
             view.Fields = ReadRows(RowsOf(grid, "Fields"));
             view.Foot = ReadRows(RowsOf(grid, "Foot"));

@@ -26,7 +26,6 @@ namespace SchemalAnalyze.BaseUnit
         public Way FillWay = Way.Vertical;
         public bool AutoFill;
         public int BodyRowCount;
-        public float BodyRowHeight;
         public List<Row> ComplexHead = new List<Row>();
         public List<Row> Fields = new List<Row>();
         public List<Row> Foot = new List<Row>();

@@ -21,14 +21,12 @@ namespace SchemalAnalyze.PublicUnit
     {
         public string Caption;
         public int ColCount;
-        public int RowCount;
         public List<Column> Columns = new List<Column>();
         public List<Row> Rows = new List<Row>();
     }
 
     public class Column
     {
-        public int Index;
         /// <summary>
         /// 列宽
         /// </summary>
@@ -83,20 +81,15 @@ namespace SchemalAnalyze.PublicUnit
     public class Method
     {
         public string MapName;
-        public string MethodName;
         public List<MethodValue> methodValues = new List<MethodValue>();
     }
 
     public class MethodValue
     {
-        public string name;
-        public string type;
         public object value;
 
-        public MethodValue(string name, string type, object value)
+        public MethodValue(object value)
         {
-            this.name = name;
-            this.type = type;
             this.value = value;
         }
 
