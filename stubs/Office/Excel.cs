@@ -6,7 +6,7 @@
 // - every class is public partial: add members in your own file, grep stubs/Office first.
 // - the host shows Application.ActiveSheet; when the user selects cells it calls
 //   Application.RaiseSheetSelectionChange(range) (sets Selection/ActiveCell, raises SheetSelectionChange);
-//   when the user types, Range.Value = text, then Application.RaiseSheetChange(range).
+//   when the user types, Range.Value = text.
 // - Application.Run writes "workbook!macro(args)" to Application.MacroLog and raises MacroLogged.
 // - Workbooks.Open(path) / Workbooks.Add() make the workbook active; Worksheet.Activate() raises SheetActivate.
 // - A Range is a rectangle of one worksheet (Range.Area, a ClosedXML IXLRange); see ExcelRange.cs.
@@ -20,12 +20,9 @@ using ClosedXML.Excel;
 namespace Microsoft.Office.Interop.Excel
 {
     public delegate void AppEvents_SheetSelectionChangeEventHandler(object Sh, Range Target);
-    public delegate void AppEvents_SheetChangeEventHandler(object Sh, Range Target);
     public delegate void AppEvents_SheetActivateEventHandler(object Sh);
     public delegate void AppEvents_WorkbookOpenEventHandler(Workbook Wb);
-    public delegate void AppEvents_WorkbookActivateEventHandler(Workbook Wb);
     public delegate void AppEvents_WorkbookBeforeCloseEventHandler(Workbook Wb, ref bool Cancel);
-    public delegate void AppEvents_NewWorkbookEventHandler(Workbook Wb);
 
     public partial class Application
     {
@@ -39,12 +36,9 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         public event AppEvents_SheetSelectionChangeEventHandler SheetSelectionChange;
-        public event AppEvents_SheetChangeEventHandler SheetChange;
         public event AppEvents_SheetActivateEventHandler SheetActivate;
         public event AppEvents_WorkbookOpenEventHandler WorkbookOpen;
-        public event AppEvents_WorkbookActivateEventHandler WorkbookActivate;
         public event AppEvents_WorkbookBeforeCloseEventHandler WorkbookBeforeClose;
-        public event AppEvents_NewWorkbookEventHandler NewWorkbook;
 
         /// <summary>Lines written by Run: the host shows them.</summary>
         public readonly List<string> MacroLog = new List<string>();
@@ -72,7 +66,7 @@ namespace Microsoft.Office.Interop.Excel
                 Worksheet sh = ActiveSheet;
                 if (sh == null) return null;
                 if (selection == null || selection.Worksheet != sh) selection = sh.Cells[1, 1];
-                return (object)SelectedPicture() ?? (object)SelectedComment() ?? selection;
+                return SelectedShape() ?? selection;
             }
         }
 
@@ -105,13 +99,6 @@ namespace Microsoft.Office.Interop.Excel
             if (SheetSelectionChange != null && EnableEvents) SheetSelectionChange(Target.Worksheet, Target);
         }
 
-        public void RaiseSheetChange(Range Target)
-        {
-            if (SheetChange != null && EnableEvents) SheetChange(Target.Worksheet, Target);
-        }
-
-        internal void SetSelection(Range Target) { selection = Target; }
-
         internal void OnSheetActivate(Worksheet sh)
         {
             selection = null;
@@ -122,15 +109,12 @@ namespace Microsoft.Office.Interop.Excel
         {
             ActiveWorkbook = wb;
             selection = null;
-            if (WorkbookActivate != null && EnableEvents) WorkbookActivate(wb);
         }
 
         internal void OnWorkbookOpen(Workbook wb, bool isNew)
         {
             OnWorkbookActivate(wb);
-            if (!EnableEvents) return;
-            if (isNew) { if (NewWorkbook != null) NewWorkbook(wb); }
-            else if (WorkbookOpen != null) WorkbookOpen(wb);
+            if (!isNew && WorkbookOpen != null && EnableEvents) WorkbookOpen(wb);
         }
 
         internal bool OnWorkbookBeforeClose(Workbook wb)

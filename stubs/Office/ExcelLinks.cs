@@ -97,7 +97,7 @@ namespace Microsoft.Office.Interop.Excel
         private IEnumerable<Tuple<Worksheet, IXLCell, string>> Links(object Name)
         {
             string file = Name == null || Name is System.Reflection.Missing ? null : System.IO.Path.GetFileName(Convert.ToString(Name));
-            return All.SelectMany(s => s.Externals.ToList().Select(e => Tuple.Create(s, s.Sheet.Cell(e.Key), e.Value)))
+            return Worksheets.List.SelectMany(s => s.Externals.ToList().Select(e => Tuple.Create(s, s.Sheet.Cell(e.Key), e.Value)))
                 .Where(l => file == null || Worksheet.BookRef.Matches(l.Item3).Cast<Match>().Any(m => string.Equals(m.Groups["book"].Value, file, StringComparison.OrdinalIgnoreCase)))
                 .ToList();
         }

@@ -55,10 +55,5 @@ namespace Microsoft.Office.Interop.Excel
             }
             return page;
         }
-
-        internal static void Write(string path, Microsoft.Office.PdfPage[] pages)
-        {
-            Microsoft.Office.PdfWriter.Write(path, pages);
-        }
     }
 }

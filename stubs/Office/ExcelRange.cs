@@ -99,8 +99,6 @@ namespace Microsoft.Office.Interop.Excel
         public Range Cells { get { return new Range(Worksheet, Area); } }
         public Range Rows { get { return new Range(Worksheet, Area, Kind.Rows); } }
         public Range Columns { get { return new Range(Worksheet, Area, Kind.Columns); } }
-        public Range EntireRow { get { return Sub(R1, 1, R2, XLHelper.MaxColumnNumber, Kind.Rows); } }
-        public Range EntireColumn { get { return Sub(1, C1, XLHelper.MaxRowNumber, C2, Kind.Columns); } }
 
         /// <summary>The default member Item: Cells(row, column) relative to this range, Rows(i), Columns(i or "A:C").</summary>
         public dynamic this[object RowIndex, object ColumnIndex = null]
@@ -142,16 +140,12 @@ namespace Microsoft.Office.Interop.Excel
             return Sub(R1 + dr, C1 + dc, R2 + dr, C2 + dc, kind);
         }
 
-        public Range get_Offset(object RowOffset = null, object ColumnOffset = null) { return Offset(RowOffset, ColumnOffset); }
-
         public Range Resize(object RowSize = null, object ColumnSize = null)
         {
             int rows = RowSize == null || RowSize is Missing ? R2 - R1 + 1 : Convert.ToInt32(RowSize);
             int cols = ColumnSize == null || ColumnSize is Missing ? C2 - C1 + 1 : Convert.ToInt32(ColumnSize);
             return Sub(R1, C1, R1 + rows - 1, C1 + cols - 1);
         }
-
-        public Range get_Resize(object RowSize = null, object ColumnSize = null) { return Resize(RowSize, ColumnSize); }
 
         private static int ToInt(object o) { return o == null || o is Missing ? 0 : Convert.ToInt32(o); }
 
@@ -274,17 +268,7 @@ namespace Microsoft.Office.Interop.Excel
             XLCellValue v;
             try { v = c.Value; }
             catch (Exception) { return ErrorCodes[XLError.NameNotRecognized]; }
-            switch (v.Type)
-            {
-                case XLDataType.Blank: return null;
-                case XLDataType.Boolean: return v.GetBoolean();
-                case XLDataType.Number: return v.GetNumber();
-                case XLDataType.Text: return v.GetText();
-                case XLDataType.Error: return ErrorCodes[v.GetError()];
-                case XLDataType.DateTime: return value2 ? (object)v.GetDateTime().ToOADate() : v.GetDateTime();
-                case XLDataType.TimeSpan: return v.GetTimeSpan().TotalDays;
-            }
-            return null;
+            return value2 && v.Type == XLDataType.DateTime ? v.GetDateTime().ToOADate() : FromValue(v);
         }
 
         /// <summary>The cell's value (computed for a formula), or a 1-based object[,] for several cells.</summary>
@@ -293,8 +277,6 @@ namespace Microsoft.Office.Interop.Excel
             get { return Get(c => ToCom(c, false)); }
             set { Set(value); }
         }
-
-        public dynamic get_Value(object RangeValueDataType = null) { return Value; }
 
         public dynamic Value2
         {
@@ -442,7 +424,6 @@ namespace Microsoft.Office.Interop.Excel
 
         public dynamic Clear() { Area.Clear(XLClearOptions.All); return true; }
         public dynamic ClearContents() { Area.Clear(XLClearOptions.Contents); Worksheet.DropExternals(Area); return true; }
-        public dynamic ClearFormats() { Area.Clear(XLClearOptions.AllFormats); return true; }
 
         /// <summary>For Each: the cells (only those in use for whole rows/columns), or the rows/columns.</summary>
         public IEnumerator GetEnumerator()

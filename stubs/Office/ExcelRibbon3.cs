@@ -18,14 +18,21 @@ namespace Microsoft.Office.Interop.Excel
             return Path.DirectorySeparatorChar == '/' ? "/" + p : p;
         }
 
-        /// <summary>Excel reads a workbook by its content whatever its extension; ClosedXML reads other extensions from a stream.</summary>
-        private static XLWorkbook Load(string full)
+        /// <summary>True for the extensions ClosedXML reads and writes by the file's name.</summary>
+        internal static bool ByName(string full)
         {
             switch (Path.GetExtension(full).ToLowerInvariant())
             {
                 case ".xlsx": case ".xlsm": case ".xltx": case ".xltm":
-                    return new XLWorkbook(full);
+                    return true;
             }
+            return false;
+        }
+
+        /// <summary>Excel reads a workbook by its content whatever its extension; ClosedXML reads other extensions from a stream.</summary>
+        private static XLWorkbook Load(string full)
+        {
+            if (ByName(full)) return new XLWorkbook(full);
             // ClosedXML saves a workbook read from a stream on top of that stream: it stays open in memory.
             return new XLWorkbook(new MemoryStream(File.ReadAllBytes(full)));
         }

@@ -124,14 +124,12 @@ namespace Microsoft.Office.Interop.Excel
             if (wasActive) Parent.SetActive(Parent.Worksheets.List[0]);
         }
 
-        public void Calculate() { Sheet.RecalculateAllFormulas(); }
-
         /// <summary>Writes the print area (or the used range) of the sheet as a PDF (one page per sheet) at Filename.</summary>
         public void ExportAsFixedFormat(XlFixedFormatType Type, object Filename = null, object Quality = null, object IncludeDocProperties = null,
             object IgnorePrintAreas = null, object From = null, object To = null, object OpenAfterPublish = null, object FixedFormatExtClassPtr = null)
         {
             bool ignore = IgnorePrintAreas is bool && (bool)IgnorePrintAreas;
-            ExcelPdf.Write((string)Filename, new[] { ExcelPdf.Render(this, ignore) });
+            Microsoft.Office.PdfWriter.Write((string)Filename, new[] { ExcelPdf.Render(this, ignore) });
         }
     }
 
@@ -142,7 +140,7 @@ namespace Microsoft.Office.Interop.Excel
             object IgnorePrintAreas = null, object From = null, object To = null, object OpenAfterPublish = null, object FixedFormatExtClassPtr = null)
         {
             bool ignore = IgnorePrintAreas is bool && (bool)IgnorePrintAreas;
-            ExcelPdf.Write((string)Filename, Worksheets.List.Select(s => ExcelPdf.Render(s, ignore)).ToArray());
+            Microsoft.Office.PdfWriter.Write((string)Filename, Worksheets.List.Select(s => ExcelPdf.Render(s, ignore)).ToArray());
         }
     }
 

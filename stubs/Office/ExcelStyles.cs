@@ -13,11 +13,11 @@ namespace Microsoft.Office.Interop.Excel
         // The picture that Picture.Cut took, waiting for Worksheet.Paste: its file bytes and its size in pixels.
         internal byte[] cutPicture;
         internal int cutWidth, cutHeight;
-        // The pasted picture is the Selection until a range is selected.
-        internal Shape selectedPicture;
-        internal Range pictureOver;
+        // The pasted picture (or a comment's box that was selected) is the Selection until a range is selected.
+        internal object selectedShape;
+        internal Range shapeOver;
 
-        private Shape SelectedPicture() { return selectedPicture != null && pictureOver == selection ? selectedPicture : null; }
+        private object SelectedShape() { return selectedShape != null && shapeOver == selection ? selectedShape : null; }
     }
 
     public partial class Worksheet
@@ -31,8 +31,8 @@ namespace Microsoft.Office.Interop.Excel
             if (app.cutPicture == null) throw new COMException("Paste method of Worksheet class failed", unchecked((int)0x800A03EC));
             Range at = Destination as Range ?? app.ActiveCell;
             var pic = Sheet.AddPicture(new MemoryStream(app.cutPicture)).MoveTo(at.Area.FirstCell()).WithSize(app.cutWidth, app.cutHeight);
-            app.selectedPicture = new Shape(this, pic);
-            app.pictureOver = app.Selection as Range;
+            app.selectedShape = new Shape(this, pic);
+            app.shapeOver = app.Selection as Range;
         }
     }
 
@@ -69,12 +69,7 @@ namespace Microsoft.Office.Interop.Excel
         /// <summary>Excel saves a workbook whatever its extension; ClosedXML writes the other extensions through a stream.</summary>
         private void SaveBook()
         {
-            switch (System.IO.Path.GetExtension(FullName).ToLowerInvariant())
-            {
-                case ".xlsx": case ".xlsm": case ".xltx": case ".xltm":
-                    Book.Save();
-                    return;
-            }
+            if (Workbooks.ByName(FullName)) { Book.Save(); return; }
             using (var s = new MemoryStream())
             {
                 Book.SaveAs(s);

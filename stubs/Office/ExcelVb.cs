@@ -118,9 +118,9 @@ namespace Microsoft.Office.Interop.Excel
 
     /// <summary>
     /// The add-ins Excel knows, by title (file name without extension) or file name: those its Add-in Manager key
-    /// lists (HKCU\Software\Microsoft\Office\16.0\Excel\Add-in Manager, one value a full file name) and those added.
+    /// lists (HKCU\Software\Microsoft\Office\16.0\Excel\Add-in Manager, one value a full file name).
     /// </summary>
-    public partial class AddIns : IEnumerable
+    public partial class AddIns
     {
         private readonly List<AddIn> list = new List<AddIn>();
 
@@ -128,14 +128,7 @@ namespace Microsoft.Office.Interop.Excel
         {
             using (var key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(@"Software\Microsoft\Office\16.0\Excel\Add-in Manager"))
                 if (key != null)
-                    foreach (string name in key.GetValueNames()) list.Add(new AddIn(name) { Installed = true });
-        }
-
-        public AddIn Add(string Filename, object CopyFile = null)
-        {
-            var a = new AddIn(Filename);
-            list.Add(a);
-            return a;
+                    foreach (string name in key.GetValueNames()) list.Add(new AddIn(name));
         }
 
         public AddIn this[object Index]
@@ -149,9 +142,6 @@ namespace Microsoft.Office.Interop.Excel
                 return a;
             }
         }
-
-        public int Count { get { return list.Count; } }
-        public IEnumerator GetEnumerator() { return list.GetEnumerator(); }
     }
 
     public partial class AddIn
@@ -161,7 +151,6 @@ namespace Microsoft.Office.Interop.Excel
         public string Name { get { return System.IO.Path.GetFileName(FullName); } }
         public string Path { get { return System.IO.Path.GetDirectoryName(FullName); } }
         public string Title { get { return System.IO.Path.GetFileNameWithoutExtension(FullName); } }
-        public bool Installed { get; set; }
     }
 
     /// <summary>Windows(caption): one window a workbook, captioned with its name.</summary>
@@ -209,9 +198,6 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         public bool ProtectStructure { get { return Book.LockStructure; } }
-
-        private IEnumerable<Worksheet> All { get { return Worksheets.List; } }
-
     }
 
     public partial class Worksheet
@@ -246,21 +232,10 @@ namespace Microsoft.Office.Interop.Excel
         }
     }
 
-    public partial class Areas : IEnumerable
-    {
-        private readonly List<Range> list;
-        internal Areas(List<Range> list) { this.list = list; }
-        public int Count { get { return list.Count; } }
-        public Range this[object Index] { get { return list[Convert.ToInt32(Index) - 1]; } }
-        public IEnumerator GetEnumerator() { return list.GetEnumerator(); }
-    }
-
     public partial class Comments : IEnumerable
     {
         private readonly List<Comment> list;
         internal Comments(List<Comment> list) { this.list = list; }
-        public int Count { get { return list.Count; } }
-        public Comment this[object Index] { get { return list[Convert.ToInt32(Index) - 1]; } }
         public IEnumerator GetEnumerator() { return list.GetEnumerator(); }
     }
 
@@ -282,8 +257,8 @@ namespace Microsoft.Office.Interop.Excel
         {
             comment.Visible = true;
             Application app = comment.Parent.Application;
-            app.commentOver = app.Selection as Range;
-            app.selectedComment = this;
+            app.shapeOver = app.Selection as Range;
+            app.selectedShape = this;
         }
 
         public CommentShape ShapeRange { get { return this; } }
@@ -338,15 +313,6 @@ namespace Microsoft.Office.Interop.Excel
         }
     }
 
-    public partial class Application
-    {
-        // A comment's box that was selected is the Selection until a range is selected.
-        internal CommentShape selectedComment;
-        internal Range commentOver;
-
-        private CommentShape SelectedComment() { return selectedComment != null && commentOver == selection ? selectedComment : null; }
-    }
-
     public partial class Interior
     {
         /// <summary>xlNone (-4142) takes the fill off; xlSolid (1) fills.</summary>
@@ -357,7 +323,7 @@ namespace Microsoft.Office.Interop.Excel
             {
                 bool none = Convert.ToInt32((object)value) == -4142;
                 Action<IXLStyle> f = s => s.Fill.PatternType = none ? XLFillPatternValues.None : XLFillPatternValues.Solid;
-                range.Style(f);
+                range.ApplyStyle(f);
             }
         }
     }
@@ -389,8 +355,6 @@ namespace Microsoft.Office.Interop.Excel
 
         /// <summary>The areas when the range is more than one rectangle (Union, SpecialCells, precedents); else null.</summary>
         private List<Range> areas;
-
-        public Areas Areas { get { return new Areas(areas ?? new List<Range> { this }); } }
 
         /// <summary>The cells as a range of one sheet: runs of cells in a row, joined down where the runs match.</summary>
         internal static Range OfCells(Worksheet sheet, List<Tuple<int, int>> cells)
@@ -495,7 +459,7 @@ namespace Microsoft.Office.Interop.Excel
 
         private Range Trace(bool precedents, bool direct)
         {
-            var start = Area.Cells().Select(c => Tuple.Create(c.Address.RowNumber, c.Address.ColumnNumber)).ToList();
+            var start = CellsOf(this).ToList();
             var found = new HashSet<Tuple<int, int>>();
             var todo = new Queue<Tuple<int, int>>(start);
             var formulas = precedents ? null : Ws.CellsUsed(c => c.HasFormula).ToList();

@@ -20,7 +20,6 @@
 // A ribbon made with a RibbonFactory registers itself there, so RibbonCollectionBase(factory).GetRibbon<T>() finds it;
 // AddInBase.Ribbons and AddInBase.TaskPanes list what the host shows.
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
@@ -98,12 +97,7 @@ namespace Microsoft.Office.Tools
         {
             this.factory = factory;
             this.serviceProvider = serviceProvider;
-            PrimaryCookie = primaryCookie;
-            Identifier = identifier;
         }
-
-        public string PrimaryCookie { get; }
-        public string Identifier { get; }
 
         /// <summary>The ribbons made for this add-in (for the host).</summary>
         public IList<RibbonBase> Ribbons { get { return ribbons; } }
@@ -175,7 +169,7 @@ namespace Microsoft.Office.Tools
         public AddIn(string primaryCookie, string identifier) : base(null, null, primaryCookie, identifier) { }
     }
 
-    public partial class CustomTaskPaneCollection : IEnumerable<CustomTaskPane>, IDisposable
+    public partial class CustomTaskPaneCollection : IDisposable
     {
         internal readonly List<CustomTaskPane> Panes = new List<CustomTaskPane>();
 
@@ -191,19 +185,6 @@ namespace Microsoft.Office.Tools
             Panes.Add(pane);
             return pane;
         }
-
-        public bool Remove(CustomTaskPane customTaskPane)
-        {
-            customTaskPane.Visible = false;
-            return Panes.Remove(customTaskPane);
-        }
-
-        public int Count { get { return Panes.Count; } }
-
-        public CustomTaskPane this[int index] { get { return Panes[index]; } }
-
-        public IEnumerator<CustomTaskPane> GetEnumerator() { return Panes.GetEnumerator(); }
-        IEnumerator IEnumerable.GetEnumerator() { return GetEnumerator(); }
 
         public void Dispose()
         {

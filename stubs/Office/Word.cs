@@ -250,8 +250,6 @@ namespace Microsoft.Office.Interop.Word
 
         public int Count { get { return shapes.Count; } }
 
-        public Shape this[int index] { get { return shapes[index - 1]; } }
-
         /// <summary>Reads the picture file; a width or height of 0 or less takes the picture's own size (in points).</summary>
         public Shape AddPicture(string FileName, object LinkToFile = null, object SaveWithDocument = null, object Left = null,
             object Top = null, object Width = null, object Height = null, object Anchor = null)
@@ -270,12 +268,6 @@ namespace Microsoft.Office.Interop.Word
             shapes.Add(shape);
             document.OnChanged();
             return shape;
-        }
-
-        internal void Remove(Shape shape)
-        {
-            shapes.Remove(shape);
-            document.OnChanged();
         }
 
         private static float ToSingle(object value, float missing)
@@ -369,12 +361,6 @@ namespace Microsoft.Office.Interop.Word
                 Left += dw;
                 Top += dh;
             }
-        }
-
-        public void Delete()
-        {
-            document.CheckEditable();
-            document.Shapes.Remove(this);
         }
     }
 

@@ -1,6 +1,6 @@
 // Stand-in for Excel's workbook window: the active sheet as a grid (cell texts, column widths, pictures), the sheet
 // tabs below it. Selecting cells sets the selection and raises SheetSelectionChange; typing writes the cell
-// (a number, a formula starting with "=", or text) and raises SheetChange. Not Excel.
+// (a number, a formula starting with "=", or text). Not Excel.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -108,7 +108,6 @@ namespace OfficeHost
                     cell.Value = number;
                 else
                     cell.Value = text;
-                application.RaiseSheetChange(cell);
             }
             catch (Exception ex)
             {
