@@ -161,12 +161,10 @@ namespace FtpServer
                         break;
                     }
                 case "NLST":
-                case "LIST":
                     {
                         string dir = Resolve(arg.StartsWith("-") ? "" : arg);
                         if (dir == null || !Directory.Exists(dir)) { Reply(550, "no such folder"); break; }
-                        string[] names = Directory.GetFileSystemEntries(dir).Select(Path.GetFileName).OrderBy(n => n).ToArray();
-                        string listing = string.Concat(names.Select(n => (cmd == "LIST" ? ListLine(Path.Combine(dir, n)) : n) + "\r\n"));
+                        string listing = string.Concat(Directory.GetFileSystemEntries(dir).Select(Path.GetFileName).OrderBy(n => n).Select(n => n + "\r\n"));
                         Transfer(data => { byte[] b = Encoding.UTF8.GetBytes(listing); data.Write(b, 0, b.Length); });
                         break;
                     }
@@ -178,24 +176,9 @@ namespace FtpServer
                         Reply(257, "\"" + Virtual(dir) + "\" made");
                         break;
                     }
-                case "DELE":
-                    {
-                        string file = Resolve(arg);
-                        if (file == null || !File.Exists(file)) { Reply(550, "no such file"); break; }
-                        File.Delete(file);
-                        Reply(250, "deleted");
-                        break;
-                    }
                 default: Reply(502, "not implemented"); break;
             }
             return true;
-        }
-
-        private static string ListLine(string path)
-        {
-            bool dir = Directory.Exists(path);
-            long size = dir ? 0 : new FileInfo(path).Length;
-            return (dir ? "drwxr-xr-x" : "-rw-r--r--") + " 1 ftp ftp " + size + " " + DateTime.Now.ToString("MMM dd HH:mm", System.Globalization.CultureInfo.InvariantCulture) + " " + Path.GetFileName(path);
         }
 
         private void Transfer(Action<Stream> work)
