@@ -19,7 +19,7 @@ case "$1" in
     mono 001_FaEng64/example/bin/Debug/net48/FaEng64Example.exe ;;
   Xad64)
     build 006_Xad64/example/Xad64Example.vbproj
-    mono 006_Xad64/example/bin/Debug/net48/Xad64Example.exe ;;
+    $x mono 006_Xad64/example/bin/Debug/net48/Xad64Example.exe ;;
   installV)
     build 004_installV/src/installV.vbproj; regserver
     $x mono 004_installV/src/bin/Debug/net48/installV.exe ;;

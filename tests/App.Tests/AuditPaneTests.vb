@@ -161,6 +161,30 @@ Public Class AuditPaneTests
     End Sub
 
     <Fact>
+    Public Sub CellWatcherValueTypedChangesTheInputChoosingAnOutputNone()
+        For Each c In {"A2", "A3"}
+            sh.Range(c).Select()
+            Press(p.refSelectCell1_Button)
+            p.txtShortDescription1.Text = c
+            Press(p.cmdAddCell1)
+        Next
+        Assert.NotEqual(IntPtr.Zero, p.ListView2.Handle)
+        p.ListView2.Items(0).Selected = True
+        ' A value typed in the box goes into the input and the output follows; undo puts it back.
+        p.txtShowValueCell1.Text = "8"
+        Assert.Equal({8.0, 9.0}, {CDbl(sh.Range("A2").Value), CDbl(sh.Range("A3").Value)})
+        Press(p.cmdUndoChanges)
+        Assert.Equal(2.0, sh.Range("A2").Value)
+        ' Choosing an output, with "go to" ticked, writes nothing into an input.
+        sh.Range("A2").Value = 5
+        p.chkGoToReferenceCell.Checked = True
+        Assert.NotEqual(IntPtr.Zero, p.ListView1.Handle)
+        p.ListView1.Items(0).Selected = True
+        p.chkGoToReferenceCell.Checked = False
+        Assert.Equal(5.0, sh.Range("A2").Value)
+    End Sub
+
+    <Fact>
     Public Sub CommentsNewFoundOverwrittenGoneToHiddenAndDeleted()
         ' The list keeps its selection once it has a window, as it has on screen.
         Assert.NotEqual(IntPtr.Zero, p.lwCom.Handle)

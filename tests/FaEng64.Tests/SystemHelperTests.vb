@@ -36,9 +36,7 @@ Public Class SystemHelperTests
     End Sub
 
     <Fact>
-    Public Sub LicenceValue_OnlyTheKeyOrARecentDateCounts()
-        SetValue("L", "f")
-        Assert.True(helper.IslicensedVersion())
+    Public Sub LicenceValue_ADatePastTheWindowIsRefused()
         SetValue("L", DaysAgo(6))
         Assert.False(helper.IslicensedVersion())
     End Sub

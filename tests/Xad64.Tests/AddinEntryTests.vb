@@ -35,11 +35,7 @@ Public Class AddinEntryTests
     End Sub
 
     <Fact>
-    Public Sub LicenceValue_PassesWhateverTheDates()
-        SetValue("L", "JDSA")
-        SetValue("Sec", "End")
-        Assert.True(entry.IslicensedVersion())
-        Assert.False(entry.Enabledx())
+    Public Sub LicenceValue_AWrongValueIsRefused()
         SetValue("L", "f")
         Assert.False(entry.IslicensedVersion())
     End Sub

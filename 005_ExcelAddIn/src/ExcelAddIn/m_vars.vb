@@ -1,7 +1,7 @@
 Namespace ExcelAddIn
 Module m_vars
 
-    Private Const NameAddin As String = "Spreadsheet Image Tools"
+    Public Const NameAddin As String = "Spreadsheet Image Tools"
     Public Const HelpAddin As String = "Spreadsheet Image Tools.CHM"
 End Module
 End Namespace

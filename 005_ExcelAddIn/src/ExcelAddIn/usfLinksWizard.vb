@@ -17,6 +17,7 @@ Public Class usfLinksWizard
     Private Signo() As Object
     Private ArrayValues() As String
     Private PressTheListViewExternal As Boolean
+    Private PressTheListViewInternal As Boolean
     Private ZeroFormulasExternal As Boolean
     Private ZeroFormulasInternal As Boolean
     Private BookName() As String

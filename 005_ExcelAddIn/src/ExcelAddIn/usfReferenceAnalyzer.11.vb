@@ -14,7 +14,8 @@ Partial Public Class usfReferenceAnalyzer
     End Sub
 
     Private Sub txtShowValueCell_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtShowValueCell.TextChanged
-        txtShowValueCell_Change()
+        ' move_lv_out fills this box with the output chosen, while Clickeado: no input changes then.
+        If Not Clickeado Then txtShowValueCell_Change()
     End Sub
 
     Private Sub refSelectCell_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles refSelectCell.Click

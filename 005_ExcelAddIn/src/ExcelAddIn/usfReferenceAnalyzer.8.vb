@@ -150,7 +150,8 @@ Partial Public Class usfReferenceAnalyzer
     End Sub
 
     Private Sub txtShowValueCell1_TextChanged(sender As System.Object, e As System.EventArgs) Handles txtShowValueCell1.TextChanged
-
+        ' A value typed in the box goes into the watched input; the pane's own updates (Clickeado) write nothing.
+        If Not Clickeado Then txtShowValueCell_Change()
     End Sub
 
     Private Sub txtShowValueCell_Change()
