@@ -311,7 +311,7 @@ namespace Microsoft.Office.Interop.Excel
             set
             {
                 double w = Convert.ToDouble(value);
-                if (AllColumns) { Ws.ColumnWidth = w; foreach (var col in Ws.ColumnsUsed(XLCellsUsedOptions.All)) col.Width = w; }
+                if (AllColumns) { Ws.ColumnWidth = w; Ws.Columns().Width = w; }
                 else Ws.Columns(C1, C2).Width = w;
             }
         }
@@ -322,7 +322,7 @@ namespace Microsoft.Office.Interop.Excel
             set
             {
                 double h = Convert.ToDouble(value);
-                if (AllRows) { Ws.RowHeight = h; foreach (var row in Ws.RowsUsed(XLCellsUsedOptions.All)) row.Height = h; }
+                if (AllRows) { Ws.RowHeight = h; Ws.Rows().Height = h; }
                 else Ws.Rows(R1, R2).Height = h;
             }
         }

@@ -127,6 +127,8 @@ namespace ExcelAddIn.Tests
         public void AddSheetGivesTheFormWithItsFormulas(string radio, string title, string amountLabel)
         {
             app.ActiveWorkbook.Worksheets.Add();
+            // the window shows each sheet activated: its grid reads the columns' widths
+            app.SheetActivate += s => Enumerable.Range(1, 26).Select(c => ((Excel.Worksheet)s).Columns[c].ColumnWidth).ToList();
             PaneControl<RadioButton>(radio).Checked = true;
             PaneControl<Button>("button_makeform").PerformClick();
 
@@ -142,6 +144,7 @@ namespace ExcelAddIn.Tests
             Assert.Equal(17400.0, sh.Cells[12, 4].Value);
             Assert.Equal("$A$1:$I$33", sh.PageSetup.PrintArea);
             Assert.Equal(Excel.XlWindowView.xlPageBreakPreview, app.ActiveWindow.View);
+            Assert.Equal(new[] { 2.0, 11, 11, 11, 11, 2, 11, 11, 11 }, Enumerable.Range(1, 9).Select(c => (double)sh.Columns[c].ColumnWidth));
         }
 
         [Fact]
