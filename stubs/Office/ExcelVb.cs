@@ -328,6 +328,20 @@ namespace Microsoft.Office.Interop.Excel
         }
     }
 
+    /// <summary>Range.End's cell as its late-bound callers use it: Offset(RowOffset, ColumnOffset) read (the range) or assigned (its value).</summary>
+    public partial class RangeEnd
+    {
+        private readonly Range cell;
+        internal RangeEnd(Range cell) { this.cell = cell; }
+
+        [System.Runtime.CompilerServices.IndexerName("Offset")]
+        public dynamic this[object RowOffset, object ColumnOffset = null]
+        {
+            get { return cell.Offset(RowOffset, ColumnOffset); }
+            set { cell.Offset(RowOffset, ColumnOffset).Value = value; }
+        }
+    }
+
     public partial class Range
     {
         internal static object FromValue(XLCellValue v)
@@ -387,6 +401,13 @@ namespace Microsoft.Office.Interop.Excel
         public string AddressLocal(object RowAbsolute = null, object ColumnAbsolute = null, object ReferenceStyle = null, object External = null, object RelativeTo = null)
         {
             return Address(RowAbsolute, ColumnAbsolute, ReferenceStyle, External, RelativeTo);
+        }
+
+        /// <summary>Up (xlUp, the direction the callers pass) from an empty cell: the first filled cell above it, else row 1.</summary>
+        public RangeEnd End(object Direction)
+        {
+            var last = R1 == 1 ? null : Ws.Range(1, C1, R1 - 1, C1).LastCellUsed();
+            return new RangeEnd(last == null ? Sub(1, C1, 1, C1) : Sub(last.Address.RowNumber, C1, last.Address.RowNumber, C1));
         }
 
         // ---- regions and special cells ----

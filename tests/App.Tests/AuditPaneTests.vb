@@ -72,6 +72,15 @@ Public Class AuditPaneTests
     End Sub
 
     <Fact>
+    Public Sub TraceOfCellsInTurnListsEachAsAudited()
+        For Each a In {"A3", "B3"}
+            sh.Range(a).Select()
+            Press(p.UseCurrentButton)
+        Next
+        Assert.Subset(New HashSet(Of String)(Items(p.cboLastAuditedCells)), New HashSet(Of String)({"$A$3", "$B$3"}))
+    End Sub
+
+    <Fact>
     Public Sub PrecedentsColouredFromThePalette()
         sh.Range("A3").Select()
         Press(p.UseCurrentButton)
