@@ -257,7 +257,7 @@ namespace Microsoft.Office.Interop.Excel
         {
             comment.Visible = true;
             Application app = comment.Parent.Application;
-            app.shapeOver = app.Selection as Range;
+            app.shapeOver = app.Selection as Range ?? app.shapeOver;
             app.selectedShape = this;
         }
 

@@ -233,6 +233,22 @@ Public Class AuditPaneTests
     End Sub
 
     <Fact>
+    Public Sub CommentGoneToTakesTheColour()
+        sh.Range("B2").AddComment("rate")
+        Assert.NotEqual(IntPtr.Zero, p.lwCom.Handle)
+        p.cbo_book.Text = sh.Parent.Name
+        p.cbo_sheet.Text = sh.Name
+        Press(p.btn_find)
+        p.lwCom.Items(0).Selected = True
+        p.chk_comment.Checked = True
+        p.chk_comment.Checked = False
+        Press(p.btn_Chcolor)
+        Assert.Contains(sh.Range("B2").Comment.Shape.Fill.ForeColor.SchemeColor, {45, 40, 41, 43})
+        ' Three more clicks bring the four-colour cycle back to where the other test expects it.
+        For i = 1 To 3 : Press(p.btn_Chcolor) : Next
+    End Sub
+
+    <Fact>
     Public Sub LinkManagerListsGoesToChangesAndBreaksAnInternalLink()
         Dim other As Excel.Worksheet = sh.Parent.Worksheets.Add(After:=sh)
         other.Range("A1").Value = 4
