@@ -207,7 +207,7 @@ namespace Microsoft.Office.Tools
         {
             Control = control;
             Title = title;
-            Width = control.Width;
+            Width = 200; // the width Office gives a docked pane until it is set, whatever the control's size
             Height = control.Height;
         }
 
