@@ -72,6 +72,15 @@ Public Class AuditPaneTests
     End Sub
 
     <Fact>
+    Public Sub TraceOfCellsInTurnListsEachAsAudited()
+        For Each a In {"A3", "B3"}
+            sh.Range(a).Select()
+            Press(p.UseCurrentButton)
+        Next
+        Assert.Subset(New HashSet(Of String)(Items(p.cboLastAuditedCells)), New HashSet(Of String)({"$A$3", "$B$3"}))
+    End Sub
+
+    <Fact>
     Public Sub PrecedentsColouredFromThePalette()
         sh.Range("A3").Select()
         Press(p.UseCurrentButton)
@@ -245,6 +254,22 @@ Public Class AuditPaneTests
         Dim rep As Excel.Worksheet = h.App.ActiveSheet
         Assert.NotEqual(sh.Name, rep.Name)
         Assert.Equal({"Sheet1", "B2", "rate used"}, {CStr(rep.Range("A7").Value), CStr(rep.Range("B7").Value), CStr(rep.Range("C7").Value)})
+    End Sub
+
+    <Fact>
+    Public Sub CommentGoneToTakesTheColour()
+        sh.Range("B2").AddComment("rate")
+        Assert.NotEqual(IntPtr.Zero, p.lwCom.Handle)
+        p.cbo_book.Text = sh.Parent.Name
+        p.cbo_sheet.Text = sh.Name
+        Press(p.btn_find)
+        p.lwCom.Items(0).Selected = True
+        p.chk_comment.Checked = True
+        p.chk_comment.Checked = False
+        Press(p.btn_Chcolor)
+        Assert.Contains(sh.Range("B2").Comment.Shape.Fill.ForeColor.SchemeColor, {45, 40, 41, 43})
+        ' Three more clicks bring the four-colour cycle back to where the other test expects it.
+        For i = 1 To 3 : Press(p.btn_Chcolor) : Next
     End Sub
 
     <Fact>
