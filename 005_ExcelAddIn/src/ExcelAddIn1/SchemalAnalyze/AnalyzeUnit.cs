@@ -147,7 +147,7 @@ namespace SchemalAnalyze
             GridElement view = new GridElement();
             view.SJY_ID = (string)grid.Attribute("SJY_ID") ?? "";
             view.FillWay = (string)grid.Attribute("FillWay") == "H" ? GridElement.Way.Horizontal : GridElement.Way.Vertical;
-            view.AutoFill = (string)grid.Attribute("AutoFill") == "1";
+            view.AutoFill = (string)grid.Attribute("AutoFill") == "0";
             view.BodyRowCount = ToInt(grid.Attribute("BodyRowCount"), 0);
             view.ComplexHead = ReadRows(RowsOf(grid, "ComplexHead"));
             view.Fields = ReadRows(RowsOf(grid, "Fields"));
