@@ -782,6 +782,10 @@ namespace ExcelAddIn1
                                 if (cell.entityDesc.EntityType == PublicUnit.PublicClass.EntityType.Text)
                                 {
                                     vCell.Value2 = ExcelAddIn1.GongNengHanshu.WrapTextToExcel(cell.entityDesc.Value.ToString());
+                                    if (cell.Formula != "" && cell.Formula != null)
+                                    {
+                                        vCell.Formula = cell.Formula;
+                                    }
                                     vCellsAttribute.Type = "0";
                                 }
                                 vCell.RowHeight = Row.Pound;
