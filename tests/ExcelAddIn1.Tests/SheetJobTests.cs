@@ -6,6 +6,7 @@ using System.Windows.Forms;
 using System.Xml.Linq;
 using ExcelAddIn1.单元格属性类;
 using Xunit;
+using Excel = Microsoft.Office.Interop.Excel;
 
 namespace ExcelAddIn1.Tests
 {
@@ -20,13 +21,19 @@ namespace ExcelAddIn1.Tests
             this.fixture = fixture;
         }
 
-        /// <summary>The values of A1:B2 and the cell attributes of the active sheet.</summary>
+        private static readonly Excel.XlBordersIndex[] Sides =
+            { Excel.XlBordersIndex.xlEdgeLeft, Excel.XlBordersIndex.xlEdgeTop, Excel.XlBordersIndex.xlEdgeRight, Excel.XlBordersIndex.xlEdgeBottom };
+
+        /// <summary>The formulas and border line styles of A1:C7, the field and grid area attributes and the grid areas of the active sheet.</summary>
         private string[] Report()
         {
             string sheet = fixture.Sheet.Name + ",";
-            return new[] { "A1", "B1", "A2", "B2" }.Select(a => a + "=" + (string)fixture.Sheet.get_Range(a).Value2)
-                .Concat(fixture.AddIn.vCellsAttributeCollection.Cast<CellsAttribute>().Where(c => c.ID.StartsWith(sheet))
-                    .Select(c => c.ID.Substring(sheet.Length) + ":" + c.Type + ":" + c.DataSourceField).OrderBy(c => c)).ToArray();
+            return fixture.Sheet.get_Range("A1:C7").Cast<Excel.Range>()
+                .Select(c => c.get_Address(false, false) + "=" + (string)c.Formula + string.Concat(Sides.Select(s => " " + c.Borders[s].LineStyle)))
+                .Concat(fixture.AddIn.vCellsAttributeCollection.Cast<CellsAttribute>().Where(c => c.ID.StartsWith(sheet) && (c.Type == "1" || c.Type == "4"))
+                    .Select(c => c.ID.Substring(sheet.Length) + ":" + c.Type + ":" + c.DataSourceField).OrderBy(c => c))
+                .Concat(fixture.Editor.vGridAreaCollection.Cast<GridArea>().Where(a => a.ID.StartsWith(sheet)).Select(a => string.Join(",", a.ID.Substring(sheet.Length),
+                    a.DatasourceID, a.Fillway, a.Autofill, a.ComplexHead.Hangcount, a.Fields.Starthang, a.Foot.Starthang, a.FreezeFields))).ToArray();
         }
 
         [Theory]
@@ -43,10 +50,32 @@ namespace ExcelAddIn1.Tests
                 fixture.Check("TbtnVertMapping", false);
                 fixture.Drop("产品销售", "产品名称", "A1");
                 fixture.Drop("产品销售", "销售数量", "B1");
-                Assert.Empty(dialogs.Texts);
+                // a framed GridArea A4:C7 filled down with autofill: head rows 4-5, fields row 6, foot row 7
+                fixture.Select("A4:C7");
+                AddInFixture.SetProperty(fixture.CellGrid, "编辑类型", "GridArea");
+                AddInFixture.SetProperty(fixture.CellGrid, "数据源", "产品销售");
+                fixture.Select("A4:C5");
+                fixture.Control("SetHead").PerformClick();
+                fixture.Drop("产品销售", "产品名称", "A5");
+                fixture.Check("NewDataSource", true);
+                fixture.Drop("产品销售", "销售数量", "B6");
+                fixture.Select("A6:C6");
+                fixture.Control("SetFiled").PerformClick();
+                fixture.Sheet.get_Range("B7").Formula = "=SUM(B6)";
+                fixture.Select("A7:C7");
+                fixture.Control("SetFoot").PerformClick();
+                fixture.Select("A6");
+                fixture.Control("SetFerrze").PerformClick();
+                fixture.Select("A4");
+                fixture.Control("AutoFill").PerformClick();
+                Excel.Range area = fixture.Sheet.get_Range("A4:C7");
+                foreach (Excel.XlBordersIndex side in Sides)
+                    area.Borders[side].LineStyle = Excel.XlLineStyle.xlContinuous;
+                Assert.DoesNotContain(dialogs.Texts, t => !t.Contains("成功"));
             }
             string[] saved = Report();
             Assert.Contains("2,2:1:SJY01.XSSL", saved);
+            Assert.Contains("4,1,SJY01,V,True,2,6,7,SJY01.CPMC", saved);
 
             // release XML to the report server (then keep the configuration), or saved as a local file
             Dialogs save = local
@@ -59,7 +88,7 @@ namespace ExcelAddIn1.Tests
             fixture.Sheet.Name = "设计稿";
             fixture.AddIn.IsComplete = true;
             Dialogs open = local ? fixture.Click("BtnOpenLocalReport", Dialogs.Choose(file)) : fixture.Click("BtnOpenSvericeReprot");
-            Assert.Equal("提示: 打开报表成功", open.Texts.Last());
+            Assert.Equal(new[] { "提示: 打开报表成功" }, open.Texts.Skip(local ? 1 : 0));
             Assert.Equal(name, fixture.Sheet.Name);
             Assert.Equal(saved, Report());
         }

@@ -128,6 +128,10 @@ namespace ExcelAddIn1
                         leftborder.Weight = Border.Element("LeftBorder").Attribute("Weight").Value;
                         fourborder.Add(leftborder);
                     }
+                    else
+                    {
+                        fourborder.Add(new BorderClass { Color = "0", LineStyle = "-1", Weight = "1" });
+                    }
                     if (Border.Element("TopBorder") != null)
                     {
                         BorderClass topborder = new BorderClass();
@@ -135,6 +139,10 @@ namespace ExcelAddIn1
                         topborder.LineStyle = Border.Element("TopBorder").Attribute("LineStyle").Value;
                         topborder.Weight = Border.Element("TopBorder").Attribute("Weight").Value;
                         fourborder.Add(topborder);
+                    }
+                    else
+                    {
+                        fourborder.Add(new BorderClass { Color = "0", LineStyle = "-1", Weight = "1" });
                     }
                     if (Border.Element("RightBorder") != null)
                     {
@@ -144,6 +152,10 @@ namespace ExcelAddIn1
                         rightborder.Weight = Border.Element("RightBorder").Attribute("Weight").Value;
                         fourborder.Add(rightborder);
                     }
+                    else
+                    {
+                        fourborder.Add(new BorderClass { Color = "0", LineStyle = "-1", Weight = "1" });
+                    }
                     if (Border.Element("BottomBorder") != null)
                     {
                         BorderClass bottomborder = new BorderClass();
@@ -151,6 +163,10 @@ namespace ExcelAddIn1
                         bottomborder.LineStyle = Border.Element("BottomBorder").Attribute("LineStyle").Value;
                         bottomborder.Weight = Border.Element("BottomBorder").Attribute("Weight").Value;
                         fourborder.Add(bottomborder);
+                    }
+                    else
+                    {
+                        fourborder.Add(new BorderClass { Color = "0", LineStyle = "-1", Weight = "1" });
                     }
                     borders.FourSideBorder = fourborder;
                     bordersCollection.Add(borders);
