@@ -37,6 +37,22 @@ namespace ExcelAddIn1.Tests
             Assert.Equal(new[] { "产品名称", "销售数量", "销售金额" }, root.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text));
         }
 
+        [Fact]
+        public void ModifyingTheReportRootLeavesTheDataSourcesAndTheTree()
+        {
+            fixture.NewReport();
+            DataSourceControl pane = fixture.AddIn.vDataUserControl;
+            pane.treeViewRep.SelectedNode = pane.treeViewRep.Nodes[0];
+            using (Dialogs dialogs = new Dialogs())
+            {
+                ((ToolStripButton)AddInFixture.Field(pane, "toolStripMody")).PerformClick();
+                fixture.Drop("产品销售", "产品名称", "B2");
+                Assert.Empty(dialogs.Texts);
+            }
+            Assert.Equal(new[] { "产品销售", "部门人员" }, pane.Rep.DataSources.Select(d => d.SJYMC));
+            Assert.Equal(new[] { "产品销售", "部门人员" }, pane.treeViewRep.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text));
+        }
+
         /// <summary>Chooses 部门人员 in the data source selector.</summary>
         private static void ChooseTheSecondDataSource(Form form)
         {

@@ -546,7 +546,7 @@ namespace ExcelAddIn1
             {
                 DataSourcesEditor editor = new DataSourcesEditor();
                 String sjyid = (treeViewRep.SelectedNode as TreeNodeL).ID;
-                if (sjyid == "")
+                if (string.IsNullOrEmpty(sjyid))
                 {
                     return;
                 }
