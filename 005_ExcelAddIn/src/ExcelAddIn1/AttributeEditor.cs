@@ -370,7 +370,7 @@ namespace ExcelAddIn1
                 if (name.ToLower() == "jpg" || name.ToLower() == "ico" || name.ToLower() == "bmp"
                     || name.ToLower() == "gif" || name.ToLower() == "png")
                 {
-                    int aa = sourceFile.LastIndexOf('\\');
+                    int aa = sourceFile.LastIndexOfAny(new[] { '\\', '/' });
                     string extendName = sourceFile.Substring(aa + 1, sourceFile.Length - aa - 1);
                     if (sourceFile.Substring(0, aa) == path)
                     {
