@@ -1,4 +1,7 @@
 using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Imaging;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using ExcelAddIn1.单元格属性类;
@@ -51,6 +54,23 @@ namespace ExcelAddIn1.Tests
             }
             Assert.Equal(new[] { "产品销售", "部门人员" }, pane.Rep.DataSources.Select(d => d.SJYMC));
             Assert.Equal(new[] { "产品销售", "部门人员" }, pane.treeViewRep.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text));
+        }
+
+        [Fact]
+        public void TheRibbonsReportIconPlacesThePictureAndRecordsItAsTheReportIcon()
+        {
+            fixture.NewReport();
+            string picture = Path.Combine(fixture.RunDir, "icon.png");
+            using (Bitmap image = new Bitmap(16, 16))
+                image.Save(picture, ImageFormat.Png);
+            fixture.Select("B2");
+            int shapes = fixture.Sheet.Shapes.Count;
+            Dialogs dialogs = fixture.Click("BtnInsertIcon", Dialogs.Choose(picture));
+            string icon = fixture.AddIn.report.SetTuBiao;
+            Assert.Single(dialogs.Texts);
+            Assert.Equal(shapes + 1, fixture.Sheet.Shapes.Count);
+            Assert.Equal(icon, fixture.Sheet.get_Range("B2").ID);
+            Assert.True(File.Exists(Path.Combine(fixture.Excel.Path, "报表图片资源", icon + "-" + Path.GetFileName(picture))));
         }
 
         /// <summary>Chooses 部门人员 in the data source selector.</summary>

@@ -350,7 +350,7 @@ namespace ExcelAddIn1
         /// </summary>
         /// <param name="sender"></param>
         /// <param name="e"></param>
-        private object SetRepIcon(object sender, EventArgs e)
+        internal object SetRepIcon(object sender, EventArgs e)
         {
             OpenFileDialog openFileDialog = new OpenFileDialog();
             string imageID = "";

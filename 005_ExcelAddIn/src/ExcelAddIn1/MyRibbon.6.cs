@@ -41,17 +41,7 @@ namespace ExcelAddIn1
                 {
                     ((Excel.Worksheet)Globals.ThisAddIn.Application.
                         ActiveWorkbook.ActiveSheet).GetVstoObject(); //获取工作表
-                    string img = "";
-                    Image imgg = null;
-                    OpenFileDialog oppImagg = new OpenFileDialog();
-                    oppImagg.Filter = "Ico图标文件(*.ico)|*.ico|jpg(*.jpg)|*.jpg|bmp(*.bmp)|*.bmp";         //设置过滤器
-                    oppImagg.FilterIndex = 1;
-                    oppImagg.RestoreDirectory = true;
-                    if (oppImagg.ShowDialog() == DialogResult.OK)  //选择图片
-                    {
-                        img = oppImagg.FileName;
-                        imgg = Image.FromFile(img);
-                    }
+                    Globals.ThisAddIn.report.SetTuBiao = (string)Globals.ThisAddIn.vDataUserControl.vAttributeEditor.SetRepIcon(sender, e);
                 }
             }
             catch (Exception ex)
