@@ -97,33 +97,40 @@ namespace DevExpress.XtraNavBar
         {
             SuspendLayout();
             Controls.Clear();
-            // Docked controls lay out from the last added, so the groups are added bottom-up.
-            for (int i = groups.Count - 1; i >= 0; i--)
+            // Docked controls lay out from the last added: the open group's container, added first, fills what the
+            // captions leave, those down to the open group's docked at the top and those after it at the bottom.
+            int open = groups.FindIndex(g => g.Expanded && g.ControlContainer != null);
+            if (open >= 0)
             {
-                NavBarGroup group = groups[i];
-                if (group.Expanded && group.ControlContainer != null)
-                {
-                    group.ControlContainer.Dock = DockStyle.Fill;
-                    Controls.Add(group.ControlContainer);
-                }
-                Button header;
-                if (!headers.TryGetValue(group, out header))
-                {
-                    header = new Button();
-                    header.Dock = DockStyle.Top;
-                    header.Height = 24;
-                    header.TextAlign = ContentAlignment.MiddleLeft;
-                    header.ImageAlign = ContentAlignment.MiddleLeft;
-                    header.TextImageRelation = TextImageRelation.ImageBeforeText;
-                    NavBarGroup g = group;
-                    header.Click += delegate { ToggleGroup(g); };
-                    headers.Add(group, header);
-                }
-                header.Text = group.Caption;
-                header.Image = group.SmallImage;
-                Controls.Add(header);
+                groups[open].ControlContainer.Dock = DockStyle.Fill;
+                Controls.Add(groups[open].ControlContainer);
             }
+            int last = open >= 0 ? open : groups.Count - 1;
+            for (int i = last + 1; i < groups.Count; i++)
+                Controls.Add(Header(groups[i], DockStyle.Bottom));
+            for (int i = last; i >= 0; i--)
+                Controls.Add(Header(groups[i], DockStyle.Top));
             ResumeLayout(true);
+        }
+
+        private Button Header(NavBarGroup group, DockStyle dock)
+        {
+            Button header;
+            if (!headers.TryGetValue(group, out header))
+            {
+                header = new Button();
+                header.Height = 24;
+                header.TextAlign = ContentAlignment.MiddleLeft;
+                header.ImageAlign = ContentAlignment.MiddleLeft;
+                header.TextImageRelation = TextImageRelation.ImageBeforeText;
+                NavBarGroup g = group;
+                header.Click += delegate { ToggleGroup(g); };
+                headers.Add(group, header);
+            }
+            header.Dock = dock;
+            header.Text = group.Caption;
+            header.Image = group.SmallImage;
+            return header;
         }
 
         private void ToggleGroup(NavBarGroup group)
