@@ -184,8 +184,8 @@ namespace PropertyGridEx
         {
             internal readonly CustomProperty Property;
 
-            internal Descriptor(CustomProperty property, Attribute[] attributes)
-                : base(property.Name, attributes)
+            internal Descriptor(CustomProperty property, string name, Attribute[] attributes)
+                : base(name, attributes)
             {
                 Property = property;
             }
@@ -258,7 +258,7 @@ namespace PropertyGridEx
             foreach (CustomProperty p in List)
             {
                 if (p.Visible)
-                    result.Add(new CustomProperty.Descriptor(p, attributes));
+                    result.Add(new CustomProperty.Descriptor(p, p.Name + "#" + result.Count, attributes));
             }
             return result;
         }
