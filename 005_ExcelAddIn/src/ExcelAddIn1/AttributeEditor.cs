@@ -350,7 +350,7 @@ namespace ExcelAddIn1
         /// </summary>
         /// <param name="sender"></param>
         /// <param name="e"></param>
-        private object SetRepIcon(object sender, EventArgs e)
+        internal object SetRepIcon(object sender, EventArgs e)
         {
             OpenFileDialog openFileDialog = new OpenFileDialog();
             string imageID = "";
@@ -370,7 +370,7 @@ namespace ExcelAddIn1
                 if (name.ToLower() == "jpg" || name.ToLower() == "ico" || name.ToLower() == "bmp"
                     || name.ToLower() == "gif" || name.ToLower() == "png")
                 {
-                    int aa = sourceFile.LastIndexOf('\\');
+                    int aa = sourceFile.LastIndexOfAny(new[] { '\\', '/' });
                     string extendName = sourceFile.Substring(aa + 1, sourceFile.Length - aa - 1);
                     if (sourceFile.Substring(0, aa) == path)
                     {
