@@ -167,7 +167,7 @@ namespace OfficeHost
             side.Controls.Clear();
             foreach (CustomTaskPane pane in Enumerable.Reverse(panes))
             {
-                Panel frame = new Panel { Dock = panes.Count == 1 ? DockStyle.Fill : DockStyle.Top, Height = Math.Max(pane.Height, 200), AutoScroll = true };
+                Panel frame = new Panel { Dock = panes.Count == 1 ? DockStyle.Fill : DockStyle.Top, Height = Math.Max(pane.Height, 200) };
                 pane.Control.Dock = DockStyle.Fill;
                 frame.Controls.Add(pane.Control);
                 frame.Controls.Add(new Label { Text = pane.Title, Dock = DockStyle.Top, Height = 20, BackColor = SystemColors.ControlDark });
