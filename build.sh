@@ -1,6 +1,7 @@
 #!/bin/bash
 # Builds Enterprise.sln and runs every test project under tests/ with xunit's console runner on Mono.
-# Each test project runs on a fresh temporary registry and home (MONO_REGISTRY_PATH, HOME).
+# Each test project runs on a fresh temporary registry and home (MONO_REGISTRY_PATH, HOME), all under one X server.
+[ -n "$BUILD_XVFB" ] || BUILD_XVFB=1 exec xvfb-run -a "$0" "$@"
 cd "$(dirname "$0")"
 export MONO_IOMAP=all DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1
 dotnet build Enterprise.sln -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
@@ -10,7 +11,7 @@ for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   [ -f "$dll" ] || continue
   tmp=$(mktemp -d)
   mkdir -p "$tmp/home" "$tmp/registry"
-  out=$(MONO_REGISTRY_PATH="$tmp/registry" HOME="$tmp/home" timeout 900 xvfb-run -a mono "$RUNNER" "$dll" -noshadow -parallel none 2>&1)
+  out=$(MONO_REGISTRY_PATH="$tmp/registry" HOME="$tmp/home" timeout 900 mono "$RUNNER" "$dll" -noshadow -parallel none 2>&1)
   code=$?
   echo "$out"
   line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
