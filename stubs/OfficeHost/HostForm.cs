@@ -1,6 +1,7 @@
 // Stand-in for the Office host's main window: the add-in's ribbons as a tool strip (a click raises the control's Click),
 // the document (Word) or the active sheet (Excel), the visible task panes docked at their side, and for Excel the
-// log of macro calls (Application.Run) at the bottom. Closing raises the add-in's Shutdown. Not Office.
+// log of macro calls (Application.Run) at the bottom. The user drags a panes' side wider and shares the height of panes
+// on one side; what the user gave stays while the same panes are shown. Closing raises the add-in's Shutdown. Not Office.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -20,6 +21,8 @@ namespace OfficeHost
         private readonly ToolStrip ribbonStrip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, ImageScalingSize = new Size(24, 24) };
         private readonly Panel rightPanes = new Panel { Dock = DockStyle.Right, Visible = false };
         private readonly Panel leftPanes = new Panel { Dock = DockStyle.Left, Visible = false };
+        private readonly Splitter rightEdge = new Splitter { Dock = DockStyle.Right, Visible = false };
+        private readonly Splitter leftEdge = new Splitter { Dock = DockStyle.Left, Visible = false };
         private readonly Control view;
         private readonly Dictionary<ToolStripItem, RibbonControl> controls = new Dictionary<ToolStripItem, RibbonControl>();
         private readonly HashSet<CustomTaskPane> watched = new HashSet<CustomTaskPane>();
@@ -39,7 +42,9 @@ namespace OfficeHost
                 view = new SheetView(excel) { Dock = DockStyle.Fill };
 
             Controls.Add(view);
+            Controls.Add(rightEdge);
             Controls.Add(rightPanes);
+            Controls.Add(leftEdge);
             Controls.Add(leftPanes);
             if (excel != null)
             {
@@ -157,24 +162,32 @@ namespace OfficeHost
 
         private void LayoutPanes(List<CustomTaskPane> panes)
         {
-            Place(rightPanes, panes.Where(p => p.Visible && p.DockPosition != MsoCTPDockPosition.msoCTPDockPositionLeft).ToList());
-            Place(leftPanes, panes.Where(p => p.Visible && p.DockPosition == MsoCTPDockPosition.msoCTPDockPositionLeft).ToList());
+            Place(rightPanes, rightEdge, panes.Where(p => p.Visible && p.DockPosition != MsoCTPDockPosition.msoCTPDockPositionLeft).ToList());
+            Place(leftPanes, leftEdge, panes.Where(p => p.Visible && p.DockPosition == MsoCTPDockPosition.msoCTPDockPositionLeft).ToList());
         }
 
-        private static void Place(Panel side, List<CustomTaskPane> panes)
+        /// <summary>Stacks the panes on their side, the last filling what the others leave, a splitter after each other.</summary>
+        private static void Place(Panel side, Splitter edge, List<CustomTaskPane> panes)
         {
+            List<CustomTaskPane> shown = side.Tag as List<CustomTaskPane>;
+            if (shown != null && shown.SequenceEqual(panes))
+                return;
+            side.Tag = panes;
             side.SuspendLayout();
             side.Controls.Clear();
             foreach (CustomTaskPane pane in Enumerable.Reverse(panes))
             {
-                Panel frame = new Panel { Dock = panes.Count == 1 ? DockStyle.Fill : DockStyle.Top, Height = Math.Max(pane.Height, 200) };
+                bool last = pane == panes[panes.Count - 1];
+                if (!last)
+                    side.Controls.Add(new Splitter { Dock = DockStyle.Top });
+                Panel frame = new Panel { Dock = last ? DockStyle.Fill : DockStyle.Top, Height = Math.Max(pane.Height, 200) };
                 pane.Control.Dock = DockStyle.Fill;
                 frame.Controls.Add(pane.Control);
                 frame.Controls.Add(new Label { Text = pane.Title, Dock = DockStyle.Top, Height = 20, BackColor = SystemColors.ControlDark });
                 side.Controls.Add(frame);
             }
             side.Width = panes.Count == 0 ? 0 : Math.Max(220, panes.Max(p => p.Width));
-            side.Visible = panes.Count > 0;
+            side.Visible = edge.Visible = panes.Count > 0;
             side.ResumeLayout(true);
         }
 

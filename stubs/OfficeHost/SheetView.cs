@@ -1,6 +1,7 @@
 // Stand-in for Excel's workbook window: the active sheet as a grid (cell texts, column widths, pictures), the sheet
-// tabs below it. Selecting cells sets the selection and raises SheetSelectionChange; typing writes the cell
-// (a number, a formula starting with "=", or text). Not Excel.
+// tabs of its visible sheets below it. Selecting cells sets the selection and raises SheetSelectionChange; typing
+// writes the cell (a number, a formula starting with "=", or text). A selection the add-in makes is shown, and column
+// widths it sets show once its job returns. Not Excel.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -45,6 +46,8 @@ namespace OfficeHost
             Controls.Add(grid);
             Controls.Add(tabs);
             application.SheetActivate += sh => Refresh();
+            application.SheetSelectionChange += (sh, target) => ShowSelection(target);
+            Application.Idle += (s, e) => ShowWidths();
         }
 
         private Excel.Worksheet Sheet { get { return (Excel.Worksheet)application.ActiveSheet; } }
@@ -67,14 +70,16 @@ namespace OfficeHost
                 {
                     grid.Columns[c].HeaderText = XLHelper.GetColumnLetterFromNumber(c + 1);
                     grid.Columns[c].SortMode = DataGridViewColumnSortMode.NotSortable;
-                    grid.Columns[c].Width = Math.Max(20, (int)(ws.Column(c + 1).Width * 7 + 5));
                 }
+                ShowWidths();
                 grid.RowCount = rows;
                 for (int r = 0; r < rows; r++)
                     grid.Rows[r].HeaderCell.Value = (r + 1).ToString(CultureInfo.InvariantCulture);
                 tabs.Items.Clear();
                 foreach (Excel.Worksheet sh in application.ActiveWorkbook.Worksheets)
                 {
+                    if (sh.Visible != Excel.XlSheetVisibility.xlSheetVisible)
+                        continue;
                     Excel.Worksheet target = sh;
                     ToolStripButton tab = new ToolStripButton(sh.Name) { Checked = sh == Sheet };
                     tab.Click += (s, e) => target.Activate();
@@ -87,6 +92,40 @@ namespace OfficeHost
             }
             grid.Invalidate();
             base.Refresh();
+        }
+
+        /// <summary>Gives the columns the sheet's widths (also when idle, so that widths a job set show once it returns).</summary>
+        private void ShowWidths()
+        {
+            if (application.ActiveWorkbook == null)
+                return;
+            IXLWorksheet ws = Sheet.Sheet;
+            for (int c = 0; c < grid.ColumnCount; c++)
+                grid.Columns[c].Width = Math.Max(20, (int)(ws.Column(c + 1).Width * 7 + 5));
+        }
+
+        /// <summary>Selects in the grid the cells selected on the active sheet, without raising SheetSelectionChange again.</summary>
+        private void ShowSelection(Excel.Range target)
+        {
+            if (refreshing || target.Worksheet != Sheet || target.Row > grid.RowCount || target.Column > grid.ColumnCount)
+                return;
+            refreshing = true;
+            try
+            {
+                grid.CurrentCell = grid[target.Column - 1, target.Row - 1];
+                grid.ClearSelection();
+                foreach (string address in target.Address(false, false).Split(','))
+                {
+                    Excel.Range area = target.Worksheet.Range[address];
+                    for (int r = area.Row - 1; r < Math.Min(grid.RowCount, area.Row - 1 + area.Rows.Count); r++)
+                        for (int c = area.Column - 1; c < Math.Min(grid.ColumnCount, area.Column - 1 + area.Columns.Count); c++)
+                            grid[c, r].Selected = true;
+                }
+            }
+            finally
+            {
+                refreshing = false;
+            }
         }
 
         private void Grid_CellValueNeeded(object sender, DataGridViewCellValueEventArgs e)
@@ -124,6 +163,7 @@ namespace OfficeHost
             int r1 = cells.Min(c => c.RowIndex) + 1, r2 = cells.Max(c => c.RowIndex) + 1;
             int c1 = cells.Min(c => c.ColumnIndex) + 1, c2 = cells.Max(c => c.ColumnIndex) + 1;
             Excel.Worksheet sheet = Sheet;
+            refreshing = true;
             try
             {
                 application.RaiseSheetSelectionChange(sheet.Range[sheet.Cells[r1, c1], sheet.Cells[r2, c2]]);
@@ -132,6 +172,10 @@ namespace OfficeHost
             {
                 // Excel goes on when an add-in's event handler fails; the error goes to the console
                 Console.Error.WriteLine(ex);
+            }
+            finally
+            {
+                refreshing = false;
             }
             grid.Invalidate();
         }

@@ -60,6 +60,11 @@ namespace ExcelAddIn1.Tests
         public void TheRibbonsReportIconPlacesThePictureAndRecordsItAsTheReportIcon()
         {
             fixture.NewReport();
+            // the dialog opens on the add-in's picture folder: with a picture of an earlier run in it, Mono's file
+            // dialog draws thumbnails, and pressing Open while it does never returns
+            string folder = Path.Combine(fixture.Excel.Path, "报表图片资源");
+            if (Directory.Exists(folder))
+                Directory.Delete(folder, true);
             string picture = Path.Combine(fixture.RunDir, "icon.png");
             using (Bitmap image = new Bitmap(16, 16))
                 image.Save(picture, ImageFormat.Png);
