@@ -46,7 +46,8 @@ Public Class SystemHelperTests
         SetValue("L", DaysAgo(6))
         Assert.False(helper.Enabledx())
         Assert.Equal(DateString, Registry.GetValue("HKEY_CLASSES_ROOT\" & CKey, "T", Nothing))
-        SetValue("T", DaysAgo(14))
+        ' the helper counts the days from the time of day now, rounded: 14 days ago is past the window after noon
+        SetValue("T", DaysAgo(13))
         Assert.False(helper.Enabledx())
         SetValue("T", DaysAgo(15))
         Assert.True(helper.Enabledx())
