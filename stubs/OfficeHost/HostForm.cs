@@ -1,7 +1,7 @@
 // Stand-in for the Office host's main window: the add-in's ribbons as a tool strip (a click raises the control's Click),
 // the document (Word) or the active sheet (Excel), the visible task panes docked at their side, and for Excel the
-// log of macro calls (Application.Run) at the bottom. The user drags a panes' side wider and shares the height of panes
-// on one side; what the user gave stays while the same panes are shown. Closing raises the add-in's Shutdown. Not Office.
+// log of macro calls (Application.Run) at the bottom. The user drags the inner edge of the panes' side and the edge
+// between two panes on one side; the sizes given stay while the same panes are shown. Closing raises the add-in's Shutdown. Not Office.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -166,7 +166,7 @@ namespace OfficeHost
             Place(leftPanes, leftEdge, panes.Where(p => p.Visible && p.DockPosition == MsoCTPDockPosition.msoCTPDockPositionLeft).ToList());
         }
 
-        /// <summary>Stacks the panes on their side, the last filling what the others leave, a splitter after each other.</summary>
+        /// <summary>Stacks the panes on their side, the last filling what the others leave, a splitter below each of the others.</summary>
         private static void Place(Panel side, Splitter edge, List<CustomTaskPane> panes)
         {
             List<CustomTaskPane> shown = side.Tag as List<CustomTaskPane>;

@@ -21,6 +21,7 @@ namespace OfficeHost
         private readonly DataGridView grid;
         private readonly ToolStrip tabs;
         private readonly Dictionary<Stream, Image> pictures = new Dictionary<Stream, Image>();
+        /// <summary>Set while the view changes the grid itself or raises the selection it has, so neither is taken as new.</summary>
         private bool refreshing;
 
         public SheetView(Excel.Application application)
