@@ -187,7 +187,7 @@ namespace ExcelAddIn
                 sh.Cells[4, 5].Value = "I N V O I C E";
 
                 var rt02 = (Microsoft.Office.Interop.Excel.Range)sh.Cells[8, 2];
-                var nextdt = dt.AddMonths(2).AddDays(-dt.Day - 1);
+                var nextdt = new DateTime(dt.Year, dt.Month, 1).AddMonths(2).AddDays(-1);
                 rt02.Cells.Value = "支払期限：" + nextdt.ToString("D");
                 sh.Cells[10, 2].Value = "下記の通りご請求申し上げます。";
                 sh.Cells[12, 2].Value = "ご請求金額";
@@ -277,7 +277,7 @@ namespace ExcelAddIn
             var r35 = (Microsoft.Office.Interop.Excel.Range)sh.Cells[30, 5];
             r35.Cells.Value = "備考";
 
-            sh.Range[sh.Cells[15, 9], sh.Cells[24, 9]] = "=IF(G15=\"\",\"\",ROUNDUP(G15*H15,0))";
+            sh.Range[sh.Cells[15, 9], sh.Cells[24, 9]].Formula = "=IF(G15=\"\",\"\",ROUNDUP(G15*H15,0))";
 
             var rf01 = (Microsoft.Office.Interop.Excel.Range)sh.Cells[26, 4];
             rf01.Cells.Formula = "=SUMIF(A15:A24,\"\",I15:I24)";
