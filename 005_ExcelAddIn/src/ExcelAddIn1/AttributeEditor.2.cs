@@ -1129,12 +1129,20 @@ namespace ExcelAddIn1
                         }
                         for (int i = 0; i < list.Count; i++)
                         {
-                            foreach (XElement element in sjyids)
+                            bool found = false;
+                            foreach (XElement element in sjyids.ToList())
                             {
 
                                 if (element.Attribute("SJY_ID").Value == list[i].ToString())
                                 {
-                                    element.Remove();
+                                    if (found)
+                                    {
+                                        element.Remove();
+                                    }
+                                    else
+                                    {
+                                        found = true;
+                                    }
                                 }
                             }
                         }
@@ -1181,7 +1189,10 @@ namespace ExcelAddIn1
                         string strPath = A_Excel.Path;
                         //将模板文件保存到客户端
                         SavePath = strPath + "\\" + strText + ".xlsx";
-                        SaveExcel(SavePath);
+                        if (!SaveExcel(SavePath))
+                        {
+                            return;
+                        }
                         closeApplication();
 
                         //上传模板文件
@@ -1204,7 +1215,10 @@ namespace ExcelAddIn1
                         }//FTP服务器中报表文件名和Excel文件打开时候的名称
 
 
-                        SaveExcel(TemplateFile);//保存到本地，服务器文件路径由客户端提供
+                        if (!SaveExcel(TemplateFile))//保存到本地，服务器文件路径由客户端提供
+                        {
+                            return;
+                        }
 
                         string mbPath = "ftp://" + strTmpIP + "/";
 
