@@ -1201,11 +1201,19 @@ namespace ExcelAddIn1
                     }
                     for (int i = 0; i < array.Count; i++)
                     {
-                        foreach (var item in datas)
+                        bool kept = false;
+                        foreach (var item in datas.ToList())
                         {
                             if (item.Attribute("SJY_ID").Value == array[i].ToString())
                             {
-                                item.Remove();
+                                if (kept)
+                                {
+                                    item.Remove();
+                                }
+                                else
+                                {
+                                    kept = true;
+                                }
                             }
                         }
                     }
@@ -1239,7 +1247,10 @@ namespace ExcelAddIn1
                             urlPath = Rep.WJM.Substring(0,p+1);
                             string sn = A_Excel.Path;
                             SavePath = sn + "\\" + strText + ".xlsx";
-                            SaveExcel(SavePath);
+                            if (!SaveExcel(SavePath))
+                            {
+                                return;
+                            }
                             closeApplication();
                             string ftp = "ftp://" + ftpIP + "/";
                             FTPOperator.UpLoad(SavePath, ftpUserName, ftpPassword, ftp);
@@ -1251,6 +1262,7 @@ namespace ExcelAddIn1
                             System.Reflection.Missing.Value, System.Reflection.Missing.Value,
                             System.Reflection.Missing.Value, System.Reflection.Missing.Value,
                             System.Reflection.Missing.Value);
+                            a_Sheet = (Worksheet)Globals.ThisAddIn.Application.ActiveSheet;
                         }
                         else
                         {
@@ -1260,7 +1272,10 @@ namespace ExcelAddIn1
                             {
                                 strText = Rep.WJM.Substring(p+1, jj - p-1);
                             }
-                            SaveExcel(TemplateFile);
+                            if (!SaveExcel(TemplateFile))
+                            {
+                                return;
+                            }
                             string ftp = "ftp://" + ftpIP + "/";
                             closeApplication();
                             FTPOperator.UpLoad(TemplateFile, ftpUserName, ftpPassword, ftp);
@@ -1323,7 +1338,7 @@ namespace ExcelAddIn1
             {
                 if (this.a_Excel != null)
                 {
-                    a_Excel.Workbooks.Close();
+                    ((Microsoft.Office.Interop.Excel._Workbook)A_Sheet.Parent).Close(false, miss, miss);
                 }
             }
             catch (Exception e)
@@ -1571,7 +1586,6 @@ namespace ExcelAddIn1
             {
                 if (SX_cells.IsMerge)
                 {
-                    SX_cells.IsMerge = false;
                     Ranges[] ranges = Ranges.SetBoolRange();
                     this.propertyGECell.Item.Add("a5", "是否合并", SX_cells.IsMerge, Ranges.FindRangText(ranges, SX_cells.IsMerge.ToString()), false,
                     "单元格扩展属性", "是否合并相同字段", true);
