@@ -26,7 +26,7 @@ namespace ExcelAddIn1
         internal static void DownLoad(string p_FileName,String p_UserID, String p_Passwd, String p_FtpServer)
         {
             FtpWebRequest reqFTP = null;
-            FileStream outputStream = new FileStream(p_FileName, FileMode.OpenOrCreate, FileAccess.ReadWrite);
+            FileStream outputStream = new FileStream(p_FileName, FileMode.Create, FileAccess.ReadWrite);
 
             try
             {
@@ -154,10 +154,6 @@ namespace ExcelAddIn1
                 {
                     request.Abort();
                 }
-                if (File.Exists(p_FileName))
-                {
-                    File.Delete(p_FileName);
-                }
                 CommonAttributes.WriteLog("上传文件“" + p_FTPSever + "/" + p_FileName + "”时出错!");
                 CommonAttributes.WriteLog("原因：" + ex.Message);
                 MessageBox.Show(ex.Message);
@@ -260,6 +256,7 @@ namespace ExcelAddIn1
                                 request.KeepAlive = false;
                                 request.Method = WebRequestMethods.Ftp.ListDirectory;
                                 FtpWebResponse response = (FtpWebResponse)request.GetResponse();
+                                response.Close();
                                 flag = true;
                             }
                             catch (Exception ex)
