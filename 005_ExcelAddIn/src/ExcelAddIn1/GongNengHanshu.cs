@@ -77,7 +77,9 @@ namespace ExcelAddIn1
             {
                 byte[] bytes = Convert.FromBase64String(inputStr);
                 Stream s = new System.IO.MemoryStream(bytes);
-                Image result = Image.FromStream(s);
+                Image img = Image.FromStream(s);
+                Image result = new Bitmap(img);
+                img.Dispose();
                 s.Close();
                 return result;
                 
@@ -235,7 +237,7 @@ namespace ExcelAddIn1
                             string aa = strSplit2[j].Substring(0, k);
                             aa = LetterToNum(aa);
                             string bb = strSplit2[j].Substring(k, strSplit2[j].Length - k);
-                            retStr = "(" + aa + "," + bb + "):";
+                            retStr = "(" + aa + "," + bb + ")" + (strSplit2.Length > 1 ? ":" : "");
                             break;
                         }
                         else if (j == 1 && SetStr.Contains(strSplit2[j][k]))
