@@ -44,8 +44,8 @@ namespace ExcelAddIn1
                     ((Excel.Worksheet)Globals.ThisAddIn.Application.Worksheets[k]).Activate();
                     string sheetname = ((Excel.Worksheet)Globals.ThisAddIn.Application.Worksheets[k]).Name;
                     Excel.Worksheet sheet = (Excel.Worksheet)Globals.ThisAddIn.Application.Worksheets[k];
-                    int Rows = ((Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Rows.Count;
-                    int Cols = ((Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Columns.Count;
+                    int Rows = ((Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Row + ((Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Rows.Count - 1;
+                    int Cols = ((Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Column + ((Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Columns.Count - 1;
                     int mySheetHeigh = 0;
                     int mySheetWidth = 0;
                     if (Rows != 1 || Cols != 1)
