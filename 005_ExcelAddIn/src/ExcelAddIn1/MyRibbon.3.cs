@@ -35,8 +35,8 @@ namespace ExcelAddIn1
                 {
                     ((Microsoft.Office.Interop.Excel.Worksheet)Globals.ThisAddIn.Application.Worksheets[i]).Activate(); //激活工作薄
                     string worksheetname = ((Microsoft.Office.Interop.Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).Name; //获取工作表名称
-                    int rowCount = ((Microsoft.Office.Interop.Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Rows.Count;//获取行数
-                    int colCount = ((Microsoft.Office.Interop.Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Columns.Count;//获取列数
+                    int rowCount = ((Microsoft.Office.Interop.Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Row + ((Microsoft.Office.Interop.Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Rows.Count - 1;//获取行数
+                    int colCount = ((Microsoft.Office.Interop.Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Column + ((Microsoft.Office.Interop.Excel.Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Columns.Count - 1;//获取列数
 
                     if (rowCount == 1 && colCount == 1)
                     {
@@ -215,9 +215,8 @@ namespace ExcelAddIn1
                                 #endregion
                                 //3.TextStyle属性
                                 #region TextStyle
-                                Microsoft.Office.Interop.Excel.Style currentStyle = (Microsoft.Office.Interop.Excel.Style)((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[j, w]).Style;
                                 TextStyleClass currentTextStyle = new TextStyleClass();
-                                Microsoft.Office.Interop.Excel.XlHAlign currentHALign = currentStyle.HorizontalAlignment;
+                                Microsoft.Office.Interop.Excel.XlHAlign currentHALign = (Microsoft.Office.Interop.Excel.XlHAlign)((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[j, w]).HorizontalAlignment;
                                 if ((int)currentHALign == -4108)//中
                                 {
                                     currentTextStyle.Align = "C";
@@ -234,7 +233,7 @@ namespace ExcelAddIn1
                                 {
                                     currentTextStyle.Align = "C";
                                 }
-                                Microsoft.Office.Interop.Excel.XlVAlign currentVAling = currentStyle.VerticalAlignment;
+                                Microsoft.Office.Interop.Excel.XlVAlign currentVAling = (Microsoft.Office.Interop.Excel.XlVAlign)((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[j, w]).VerticalAlignment;
                                 if ((int)currentVAling == -4108)//中
                                 {
                                     currentTextStyle.Valign = "C";
@@ -252,7 +251,7 @@ namespace ExcelAddIn1
                                 {
                                     currentTextStyle.Valign = "C";
                                 }
-                                bool wordwrap = currentStyle.WrapText;
+                                bool wordwrap = (bool)((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[j, w]).WrapText;
                                 currentTextStyle.WordWrap = wordwrap.ToString();
                                 currentTextStyle.ID = currentTextStyle.Align + "-" + currentTextStyle.Valign + "-" + currentTextStyle.WordWrap;
                                 if (!textStyleCollection.Contains(textStyleCollection, currentTextStyle))
@@ -263,7 +262,7 @@ namespace ExcelAddIn1
                                 //4.BgColor属性
                                 #region BgColor
                                 BgColorClass bgColor = new BgColorClass();
-                                bgColor.BackgroundColor = currentStyle.Interior.Color.ToString();
+                                bgColor.BackgroundColor = ((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[j, w]).Interior.Color.ToString();
                                 bgColor.ID = bgColor.BackgroundColor;
                                 if (!bgColorCollection.Contains(bgColorCollection, bgColor))
                                 {
