@@ -173,7 +173,7 @@ namespace ExcelAddIn1
                                         {
                                             tempf.Color = f.Color.ToString();
                                         }
-                                        if (tempf.Size == null)
+                                        if (f.Size == null || f.Size == DBNull.Value)
                                         {
                                             tempf.Size = "10";
                                         }
@@ -520,7 +520,7 @@ namespace ExcelAddIn1
                                     {
                                         tempf.Color = f.Color.ToString();
                                     }
-                                    if (tempf.Size == null)
+                                    if (f.Size == null || f.Size == DBNull.Value)
                                     {
                                         tempf.Size = "10";
                                     }
@@ -838,7 +838,7 @@ namespace ExcelAddIn1
                         for (int i = starthang; i < starthang + hangcount; i++)
                         {
                             XElement row = new XElement("Row", new XAttribute("Height", ((Excel.Range)Globals.ThisAddIn.Application.Cells[i, 1]).RowHeight));//<Row Height=32>
-                            for (int j = lie + ga.ComplexHead.Liecount + vGridAreaHangCount; j <= ca.AreaColunms; j++)
+                            for (int j = lie + ga.ComplexHead.Liecount + vGridAreaHangCount; j < lie + ca.AreaColunms; j++)
                             {
                                 XElement cell = null;
 
@@ -867,7 +867,7 @@ namespace ExcelAddIn1
                                     {
                                         tempf.Color = f.Color.ToString();
                                     }
-                                    if (tempf.Size == null)
+                                    if (f.Size == null || f.Size == DBNull.Value)
                                     {
                                         tempf.Size = "10";
                                     }
@@ -1010,9 +1010,7 @@ namespace ExcelAddIn1
                                     TextStyleClass temptxs;
                                     temptxs = new TextStyleClass();
 
-                                    Excel.Style sh = (Excel.Style)((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).Style;
-
-                                    Excel.XlHAlign xh = sh.HorizontalAlignment;
+                                    Excel.XlHAlign xh = (Excel.XlHAlign)((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).HorizontalAlignment;
                                     if ((int)xh == -4108)//居中
                                     {
                                         temptxs.Align = "C";
@@ -1025,7 +1023,7 @@ namespace ExcelAddIn1
                                     {
                                         temptxs.Align = "R";
                                     }
-                                    Excel.XlVAlign xv = sh.VerticalAlignment;
+                                    Excel.XlVAlign xv = (Excel.XlVAlign)((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).VerticalAlignment;
                                     if ((int)xv == -4108)//居中
                                     {
                                         temptxs.Valign = "C";
@@ -1090,7 +1088,7 @@ namespace ExcelAddIn1
                                         if (vType == null)
                                         {
                                             vType = "";
-                                            if (((Excel.Range)Globals.ThisAddIn.Application.Cells[hang, lie]).Value2 != null && ((Excel.Range)Globals.ThisAddIn.Application.Cells[hang, lie]).Value2.ToString() != "" && !(bool)((Excel.Range)Globals.ThisAddIn.Application.Cells[hang, lie]).HasFormula)
+                                            if (((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).Value2 != null && ((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).Value2.ToString() != "" && !(bool)((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).HasFormula)
                                             {
                                                 vType = "0";
                                             }
