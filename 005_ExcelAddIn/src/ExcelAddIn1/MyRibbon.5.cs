@@ -111,7 +111,7 @@ namespace ExcelAddIn1 {
                                 } else {
                                     fo.Color = font.Color.ToString();
                                 }
-                                if (fo.Size == null) {
+                                if ((font.Size == null) || (font.Size == DBNull.Value)) {
                                     fo.Size = "10";
                                 } else {
                                     fo.Size = font.Size.ToString();
@@ -339,7 +339,7 @@ namespace ExcelAddIn1 {
                                 } else {
                                     fo.Color = font.Color.ToString();
                                 }
-                                if (fo.Size == null) {
+                                if ((font.Size == null) || (font.Size == DBNull.Value)) {
                                     fo.Size = "10";
                                 } else {
                                     fo.Size = font.Size.ToString();
@@ -563,7 +563,7 @@ namespace ExcelAddIn1 {
                                 } else {
                                     fo.Color = font.Color.ToString();
                                 }
-                                if (fo.Size == null) {
+                                if ((font.Size == null) || (font.Size == DBNull.Value)) {
                                     fo.Size = "10";
                                 } else {
                                     fo.Size = font.Size.ToString();
@@ -708,7 +708,7 @@ namespace ExcelAddIn1 {
                                     mType = Globals.ThisAddIn.vCellsAttributeCollection.Find(Globals.ThisAddIn.vCellsAttributeCollection, whichsheet + "," + i + "," + j).Type;
                                     if (mType == null) {
                                         mType = "";
-                                        if (((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[hang, lie]).Value2 != null && ((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[hang, lie]).Value2.ToString() != "" && !(bool)((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[hang, lie]).HasFormula) {
+                                        if (((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).Value2 != null && ((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).Value2.ToString() != "" && !(bool)((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).HasFormula) {
                                             mType = "0";
                                         }
                                     }
