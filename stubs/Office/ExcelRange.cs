@@ -122,7 +122,7 @@ namespace Microsoft.Office.Interop.Excel
                 var rel = Parse(Worksheet, s);
                 return Sub(R1 + rel.R1 - 1, C1 + rel.C1 - 1, R1 + rel.R2 - 1, C1 + rel.C2 - 1);
             }
-            int i = RowIndex is Missing ? 1 : Convert.ToInt32(RowIndex); // an omitted row (Cells[Missing.Value, n]): the first
+            int i = Convert.ToInt32(RowIndex);
             if (one)
             {
                 if (kind == Kind.Rows) return Sub(R1 + i - 1, C1, R1 + i - 1, C2, Kind.Rows);

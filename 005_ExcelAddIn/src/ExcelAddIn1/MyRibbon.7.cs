@@ -41,7 +41,7 @@ namespace ExcelAddIn1
                 xl.Worksheet s = (xl.Worksheet)Globals.ThisAddIn.Application.Worksheets[index];
                 for (int i = 1; i <= count; i++)
                 {
-                    var obj = ((xl.Range)s.Cells[System.Reflection.Missing.Value, i]).ColumnWidth;
+                    var obj = ((xl.Range)s.Cells[1, i]).ColumnWidth;
                     float width = Convert.ToSingle(obj);
                     if (width != 8.38f)
                     {
