@@ -42,7 +42,6 @@ namespace ExcelAddIn1.Tests
         public void AReportSavedThenOpenedAgainHasTheSameCellsAndAttributes(bool local)
         {
             string file = System.IO.Path.Combine(fixture.RunDir, "saved.xml");
-            // the save writes the used range's size counted from A1: a report is laid out from A1
             fixture.NewReport();
             using (Dialogs dialogs = new Dialogs())
             {

@@ -49,8 +49,8 @@ namespace ExcelAddIn1
                     ((Worksheet)Globals.ThisAddIn.Application.Worksheets[i]).Activate();
                     string sSheetName = ((Worksheet)Globals.ThisAddIn.Application.Worksheets[i]).Name;
                     Microsoft.Office.Interop.Excel.Worksheet vWorksheet = (Microsoft.Office.Interop.Excel.Worksheet)Globals.ThisAddIn.Application.Worksheets[i];
-                    int iActiveSheetUsedRows = ((Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Rows.Count;
-                    int iActiveSheetSUsedCols = ((Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Columns.Count;
+                    int iActiveSheetUsedRows = ((Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Row + ((Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Rows.Count - 1;
+                    int iActiveSheetSUsedCols = ((Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Column + ((Worksheet)Globals.ThisAddIn.Application.ActiveSheet).UsedRange.Columns.Count - 1;
                     float iSheetHeight = 0f;
                     float iSheetWidth = 0f;
                     if (iActiveSheetUsedRows == 1 && iActiveSheetSUsedCols == 1)
@@ -63,7 +63,7 @@ namespace ExcelAddIn1
                     }
                     for (int n = 1; n <= iActiveSheetSUsedCols; n++)
                     {
-                        iSheetWidth += Convert.ToSingle(((Range)((Worksheet)Globals.ThisAddIn.Application.ActiveSheet).Cells[Missing.Value, n]).Width);
+                        iSheetWidth += Convert.ToSingle(((Range)((Worksheet)Globals.ThisAddIn.Application.ActiveSheet).Cells[1, n]).Width);
                     }
                     Globals.ThisAddIn.sRow = 1;
                     Globals.ThisAddIn.sCol = 1;
@@ -516,6 +516,8 @@ namespace ExcelAddIn1
                                     CellModulXmlElement = MakeGridAreaXml(i5, i6);
                                     if (CellModulXmlElement == null)
                                     {
+                                        ((Form)vWaitDialogForm).Close();
+                                        ((System.ComponentModel.Component)vWaitDialogForm).Dispose();
                                         return;
                                     }
                                 }
@@ -645,12 +647,12 @@ namespace ExcelAddIn1
                 savefile = dc.SaveFile(Globals.ThisAddIn.IP, Globals.ThisAddIn.Service, Globals.ThisAddIn.Port, fileStr);
                 //将字符数组写到报表模型文件中
                 string savabinaryFile = dc.SaveAttributeFile(Globals.ThisAddIn.IP, Globals.ThisAddIn.Service, Globals.ThisAddIn.Port, zyid, bsaveinfo);
-                Globals.ThisAddIn.IsComplete = true;
+                Globals.ThisAddIn.IsComplete = savabinaryFile == "success：保存文件成功";
                 #endregion
                 if (savabinaryFile == "success：保存文件成功")
 
                 {
-                    ReportSaveXml.Save("D:\\ReportSaveXml.xml");
+                    ReportSaveXml.Save(Path.Combine(Path.GetTempPath(), "ReportSaveXml.xml"));
                     DialogResult dialog = XtraMessageBox.Show("报表发布组件XMl格式保存成功\r\n是否需要清除配置文件信息", "交互信息", MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1);
                     if (dialog == DialogResult.Yes)
                     {
@@ -663,6 +665,10 @@ namespace ExcelAddIn1
                     {
                         return;
                     }
+                }
+                else
+                {
+                    XtraMessageBox.Show(savabinaryFile);
                 }
             }
 
