@@ -115,6 +115,10 @@ namespace ExcelAddIn1
 
         private void button3_Click(object sender, RibbonControlEventArgs e)
         {
+            if (!File.Exists(@"D:\ReportSaveXml.xml"))
+            {
+                return;
+            }
             string path1 = Globals.ThisAddIn.Application.Path + "\\报表图片资源";
             if (Directory.Exists(path1))
             {
