@@ -60,6 +60,11 @@ namespace ExcelAddIn1
         private void LstBoxMc_SelectionChanged(object sender, System.Windows.Controls.SelectionChangedEventArgs e)
         {
             int vIntIndex = LstBoxMc.SelectedIndex;
+            if (vIntIndex < 0)
+            {
+                returnvalue = "";
+                return;
+            }
             returnvalue = LstBoxID.Items[vIntIndex].ToString();
         }
 
