@@ -137,6 +137,10 @@ namespace ExcelAddIn.Tests
             Assert.Equal(3, sh.Index);
             Assert.Equal(title, sh.Cells[3, 5].Value);
             Assert.Equal(amountLabel, sh.Cells[12, 2].Value);
+            // an invoice is due on the last day of next month
+            DateTime next = DateTime.Today.AddMonths(1);
+            if (radio == "radioButton_invoice")
+                Assert.Equal("支払期限：" + new DateTime(next.Year, next.Month, DateTime.DaysInMonth(next.Year, next.Month)).ToString("D"), sh.Cells[8, 2].Value);
             Assert.Equal("=IF(G24=\"\",\"\",ROUNDUP(G24*H24,0))", sh.Cells[24, 9].Formula);
             Assert.Equal("=SUMIF(A15:A24,\"<>\",I15:I24)", sh.Cells[26, 5].Formula);
             Assert.Equal(6000.0, sh.Cells[26, 4].Value);
