@@ -69,6 +69,26 @@ namespace ExcelAddIn1.Tests
         }
 
         [Fact]
+        public void ASheetStartingBelowAndRightOfA1IsSavedToItsLastCell()
+        {
+            Excel.Worksheet sheet = fixture.NewSheet();
+            sheet.Cells[2, 2].Value2 = "月报";
+            sheet.Cells[3, 3].Value2 = "合计";
+            Attribute(sheet, 2, 2, "0");
+            Attribute(sheet, 3, 3, "0");
+
+            XElement xml;
+            using (new Dialogs())
+                xml = (XElement)AddInFixture.Call(fixture.Ribbon, "Save");
+            AnalyzeUnit analyze = new AnalyzeUnit();
+            analyze.DoWork(xml.ToString());
+
+            SingleTable table = analyze.MultiTable.Single();
+            Assert.Equal(new[] { 3, 3 }, new[] { table.Rows.Count, table.ColCount });
+            Assert.Equal("合计", table.Rows[2].Cells[2].entityDesc.Value);
+        }
+
+        [Fact]
         public void EachBorderWeightSurvivesLineWeightToIntAndBack()
         {
             OpenXMLReport reader = (OpenXMLReport)System.Runtime.Serialization.FormatterServices.GetUninitializedObject(typeof(OpenXMLReport));
