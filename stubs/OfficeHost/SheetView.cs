@@ -43,6 +43,8 @@ namespace OfficeHost
             grid.SelectionChanged += Grid_SelectionChanged;
             grid.Paint += Grid_Paint;
             grid.CellBeginEdit += (s, e) => { if (Sheet.ProtectContents) e.Cancel = true; };
+            // a column edge the user drags sets the column's width on the sheet
+            grid.ColumnWidthChanged += (s, e) => { if (!refreshing) Sheet.Sheet.Column(e.Column.Index + 1).Width = (e.Column.Width - 5) / 7.0; };
             tabs = new ToolStrip { Dock = DockStyle.Bottom, GripStyle = ToolStripGripStyle.Hidden };
             Controls.Add(grid);
             Controls.Add(tabs);
@@ -101,8 +103,17 @@ namespace OfficeHost
             if (application.ActiveWorkbook == null)
                 return;
             IXLWorksheet ws = Sheet.Sheet;
-            for (int c = 0; c < grid.ColumnCount; c++)
-                grid.Columns[c].Width = Math.Max(20, (int)(ws.Column(c + 1).Width * 7 + 5));
+            bool was = refreshing;
+            refreshing = true;
+            try
+            {
+                for (int c = 0; c < grid.ColumnCount; c++)
+                    grid.Columns[c].Width = Math.Max(20, (int)(ws.Column(c + 1).Width * 7 + 5));
+            }
+            finally
+            {
+                refreshing = was;
+            }
         }
 
         /// <summary>Selects in the grid the cells selected on the active sheet, without raising SheetSelectionChange again.</summary>
