@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Excel = Microsoft.Office.Interop.Excel
 
 ''' <summary>
-''' Issue 9: the audit pane's jobs, each through the pane's own handlers, on a workbook built here.
+''' The audit pane's jobs, each through the pane's own handlers, on a workbook built here.
 ''' </summary>
 <Collection("host")>
 Public Class AuditPaneTests

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Microsoft.Win32
 
 ''' <summary>
-''' Issue 11: the SIT ribbon's commands behind the 15-day trial gate, and the registration form.
+''' The SIT ribbon's commands behind the 15-day trial gate, and the registration form.
 ''' Each test starts on a registry without the add-in's key, as on a first use.
 ''' </summary>
 <Collection("host")>

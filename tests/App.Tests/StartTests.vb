@@ -1,4 +1,4 @@
-''' <summary>Issue 8: the add-in starts in the host with its ribbon and both panes.</summary>
+''' <summary>The add-in starts in the host with its ribbon and both panes.</summary>
 <Collection("host")>
 Public Class StartTests
     Private ReadOnly h As AddInHost

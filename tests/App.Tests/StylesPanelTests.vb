@@ -6,7 +6,7 @@ Imports Microsoft.Win32
 Imports Excel = Microsoft.Office.Interop.Excel
 
 ''' <summary>
-''' Issue 10: the styles and images panel (UserControl1) in the host. The install folder is a copy
+''' The styles and images panel (UserControl1) in the host. The install folder is a copy
 ''' of the one shipped with the add-in (005_ExcelAddIn/src/XMB), named by HKCU\Software\XMB_DIR
 ''' value DIR before the pane is first shown (its Load).
 ''' </summary>
