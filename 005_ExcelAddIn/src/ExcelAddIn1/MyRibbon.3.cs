@@ -217,15 +217,15 @@ namespace ExcelAddIn1
                                 #region TextStyle
                                 TextStyleClass currentTextStyle = new TextStyleClass();
                                 Microsoft.Office.Interop.Excel.XlHAlign currentHALign = (Microsoft.Office.Interop.Excel.XlHAlign)((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[j, w]).HorizontalAlignment;
-                                if ((int)currentHALign == -4108)//中
+                                if (currentHALign == Microsoft.Office.Interop.Excel.XlHAlign.xlHAlignCenter)//中
                                 {
                                     currentTextStyle.Align = "C";
                                 }
-                                else if ((int)currentHALign == -4131)//左
+                                else if (currentHALign == Microsoft.Office.Interop.Excel.XlHAlign.xlHAlignLeft)//左
                                 {
                                     currentTextStyle.Align = "L";
                                 }
-                                else if ((int)currentHALign == -4152)//右
+                                else if (currentHALign == Microsoft.Office.Interop.Excel.XlHAlign.xlHAlignRight)//右
                                 {
                                     currentTextStyle.Align = "R";
                                 }
@@ -234,16 +234,16 @@ namespace ExcelAddIn1
                                     currentTextStyle.Align = "C";
                                 }
                                 Microsoft.Office.Interop.Excel.XlVAlign currentVAling = (Microsoft.Office.Interop.Excel.XlVAlign)((Microsoft.Office.Interop.Excel.Range)Globals.ThisAddIn.Application.Cells[j, w]).VerticalAlignment;
-                                if ((int)currentVAling == -4108)//中
+                                if (currentVAling == Microsoft.Office.Interop.Excel.XlVAlign.xlVAlignCenter)//中
                                 {
                                     currentTextStyle.Valign = "C";
                                 }
-                                else if ((int)currentVAling == -4160)//上
+                                else if (currentVAling == Microsoft.Office.Interop.Excel.XlVAlign.xlVAlignTop)//上
                                 {
 
                                     currentTextStyle.Valign = "T";
                                 }
-                                else if ((int)currentVAling == -4107)//下
+                                else if (currentVAling == Microsoft.Office.Interop.Excel.XlVAlign.xlVAlignBottom)//下
                                 {
                                     currentTextStyle.Valign = "B";
                                 }

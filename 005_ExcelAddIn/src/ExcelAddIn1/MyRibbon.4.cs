@@ -311,28 +311,28 @@ namespace ExcelAddIn1
                                         TextStyleClass temptxs;
                                         temptxs = new TextStyleClass();
                                         Excel.XlHAlign xh = (Excel.XlHAlign)((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).HorizontalAlignment;
-                                        if ((int)xh == -4108)//居中
+                                        if (xh == Excel.XlHAlign.xlHAlignCenter)//居中
                                         {
                                             temptxs.Align = "C";
                                         }
-                                        if ((int)xh == -4131)//左对齐
+                                        if (xh == Excel.XlHAlign.xlHAlignLeft)//左对齐
                                         {
                                             temptxs.Align = "L";
                                         }
-                                        if ((int)xh == -4152)//右对齐
+                                        if (xh == Excel.XlHAlign.xlHAlignRight)//右对齐
                                         {
                                             temptxs.Align = "R";
                                         }
                                         Excel.XlVAlign xv = (Excel.XlVAlign)((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).VerticalAlignment;
-                                        if ((int)xv == -4108)//居中
+                                        if (xv == Excel.XlVAlign.xlVAlignCenter)//居中
                                         {
                                             temptxs.Valign = "C";
                                         }
-                                        if ((int)xv == -4160)//顶端对齐
+                                        if (xv == Excel.XlVAlign.xlVAlignTop)//顶端对齐
                                         {
                                             temptxs.Valign = "T";
                                         }
-                                        if ((int)xv == -4107)//底端对齐
+                                        if (xv == Excel.XlVAlign.xlVAlignBottom)//底端对齐
                                         {
                                             temptxs.Valign = "B";
                                         }
@@ -663,28 +663,28 @@ namespace ExcelAddIn1
                                     TextStyleClass temptxs;
                                     temptxs = new TextStyleClass();
                                     Excel.XlHAlign xh = (Excel.XlHAlign)((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).HorizontalAlignment;
-                                    if ((int)xh == -4108)//居中
+                                    if (xh == Excel.XlHAlign.xlHAlignCenter)//居中
                                     {
                                         temptxs.Align = "C";
                                     }
-                                    if ((int)xh == -4131)//左对齐
+                                    if (xh == Excel.XlHAlign.xlHAlignLeft)//左对齐
                                     {
                                         temptxs.Align = "L";
                                     }
-                                    if ((int)xh == -4152)//右对齐
+                                    if (xh == Excel.XlHAlign.xlHAlignRight)//右对齐
                                     {
                                         temptxs.Align = "R";
                                     }
                                     Excel.XlVAlign xv = (Excel.XlVAlign)((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).VerticalAlignment;
-                                    if ((int)xv == -4108)//居中
+                                    if (xv == Excel.XlVAlign.xlVAlignCenter)//居中
                                     {
                                         temptxs.Valign = "C";
                                     }
-                                    if ((int)xv == -4160)//顶端对齐
+                                    if (xv == Excel.XlVAlign.xlVAlignTop)//顶端对齐
                                     {
                                         temptxs.Valign = "T";
                                     }
-                                    if ((int)xv == -4107)//底端对齐
+                                    if (xv == Excel.XlVAlign.xlVAlignBottom)//底端对齐
                                     {
                                         temptxs.Valign = "B";
                                     }
@@ -1011,28 +1011,28 @@ namespace ExcelAddIn1
                                     temptxs = new TextStyleClass();
 
                                     Excel.XlHAlign xh = (Excel.XlHAlign)((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).HorizontalAlignment;
-                                    if ((int)xh == -4108)//居中
+                                    if (xh == Excel.XlHAlign.xlHAlignCenter)//居中
                                     {
                                         temptxs.Align = "C";
                                     }
-                                    if ((int)xh == -4131)//左对齐
+                                    if (xh == Excel.XlHAlign.xlHAlignLeft)//左对齐
                                     {
                                         temptxs.Align = "L";
                                     }
-                                    if ((int)xh == -4152)//右对齐
+                                    if (xh == Excel.XlHAlign.xlHAlignRight)//右对齐
                                     {
                                         temptxs.Align = "R";
                                     }
                                     Excel.XlVAlign xv = (Excel.XlVAlign)((Excel.Range)Globals.ThisAddIn.Application.Cells[i, j]).VerticalAlignment;
-                                    if ((int)xv == -4108)//居中
+                                    if (xv == Excel.XlVAlign.xlVAlignCenter)//居中
                                     {
                                         temptxs.Valign = "C";
                                     }
-                                    if ((int)xv == -4160)//顶端对齐
+                                    if (xv == Excel.XlVAlign.xlVAlignTop)//顶端对齐
                                     {
                                         temptxs.Valign = "T";
                                     }
-                                    if ((int)xv == -4107)//底端对齐
+                                    if (xv == Excel.XlVAlign.xlVAlignBottom)//底端对齐
                                     {
                                         temptxs.Valign = "B";
                                     }

@@ -338,29 +338,29 @@ namespace ExcelAddIn1
                                 #region 表级属性，文本样式属性及文本样式属性集合
                                 TextStyleClass vTextAlign = new TextStyleClass();
                                 XlHAlign va = (XlHAlign)((Range)Globals.ThisAddIn.Application.Cells[i5, i6]).HorizontalAlignment;
-                                if ((int)va == -4108)
+                                if (va == XlHAlign.xlHAlignCenter)
                                 {
                                     vTextAlign.Align = "C";
                                 }
-                                if ((int)va == -4131)
+                                if (va == XlHAlign.xlHAlignLeft)
                                 {
                                     vTextAlign.Align = "L";
                                 }
-                                if ((int)va == -4152)
+                                if (va == XlHAlign.xlHAlignRight)
                                 {
                                     vTextAlign.Align = "R";
                                 }
                                 XlVAlign vv = (XlVAlign)((Range)Globals.ThisAddIn.Application.Cells[i5, i6]).VerticalAlignment;
                                 //垂直方向
-                                if ((int)vv == -4108)
+                                if (vv == XlVAlign.xlVAlignCenter)
                                 {
                                     vTextAlign.Valign = "C";
                                 }
-                                if ((int)vv == -4160)
+                                if (vv == XlVAlign.xlVAlignTop)
                                 {
                                     vTextAlign.Valign = "T";
                                 }
-                                if ((int)vv == -4107)
+                                if (vv == XlVAlign.xlVAlignBottom)
                                 {
                                     vTextAlign.Valign = "B";
                                 }
