@@ -20,7 +20,6 @@ namespace Microsoft.Office.Interop.Excel
         public dynamic this[object Cell1, object Cell2 = null]
         {
             get { return Range.Make(sheet, Cell1, Cell2); }
-            set { Range.Make(sheet, Cell1, Cell2).Value = value; }
         }
     }
 
