@@ -57,19 +57,24 @@ Public Class DownloadsWS
         End If
 
 
-        Dim content() = ws.ReturnImages(selectedIndex)
-        Dim result As Boolean = SaveFile(content)
-        If result = True Then
-            If ExtractArchive(UnzipImagesIn) Then
-                Timer1.Enabled = False
-                MsgBox("The operation has been finished.", vbInformation, "Download Image's Gallery")
+        Try
+            Dim content() = ws.ReturnImages(selectedIndex)
+            Dim result As Boolean = SaveFile(content)
+            If result = True Then
+                If ExtractArchive(UnzipImagesIn) Then
+                    Timer1.Enabled = False
+                    MsgBox("The operation has been finished.", vbInformation, "Download Image's Gallery")
+                Else
+                    MsgBox("Can't unzip the downloaded files. Please, do it manually. Path:" & PasteZipFileTo, vbInformation, "Download Image's Gallery")
+                End If
             Else
-                MsgBox("Can't unzip the downloaded files. Please, do it manually. Path:" & PasteZipFileTo, vbInformation, "Download Image's Gallery")
+                Timer1.Enabled = False
+                MsgBox("An unexpected error has occured. ", vbInformation, "Download Image's Gallery")
             End If
-        Else
+        Catch ex As Exception
             Timer1.Enabled = False
             MsgBox("An unexpected error has occured. ", vbInformation, "Download Image's Gallery")
-        End If
+        End Try
         End
 
     End Sub
@@ -78,49 +83,53 @@ Public Class DownloadsWS
         Dim numbytes As Integer = 1
         Dim fs As System.IO.FileStream = Nothing
         Dim ZipStream As New ICSharpCode.SharpZipLib.Zip.ZipInputStream(New System.IO.FileStream(PasteZipFileTo, IO.FileMode.Open, IO.FileAccess.Read))
-        Dim TheEntry As ICSharpCode.SharpZipLib.Zip.ZipEntry = ZipStream.GetNextEntry()
+        Dim TheEntry As ICSharpCode.SharpZipLib.Zip.ZipEntry = Nothing
+        Try
+            TheEntry = ZipStream.GetNextEntry()
 
-        IO.Directory.CreateDirectory(ExtractDir)
+            IO.Directory.CreateDirectory(ExtractDir)
 
-        While (Not TheEntry Is Nothing)
+            While (Not TheEntry Is Nothing)
 
-            If TheEntry.IsDirectory Then
-                ' Entries whose resolved path falls outside ExtractDir, such as "..\a.jpg", are
-                ' skipped and not written.
-                If IsInsideFolder(ExtractDir, ExtractDir + "\" + TheEntry.Name) Then
-                    IO.Directory.CreateDirectory(ExtractDir + "\" + TheEntry.Name)
-                End If
-            ElseIf IsInsideFolder(ExtractDir, ExtractDir + "\" + TheEntry.Name) Then
-                ' A file entry can come before any entry for its folder, so the folder is created
-                ' here when needed.
-                If Not IO.Directory.Exists(ExtractDir + "\" + IO.Path.GetDirectoryName(TheEntry.Name)) Then
-                    IO.Directory.CreateDirectory(ExtractDir + "\" + IO.Path.GetDirectoryName(TheEntry.Name))
-                End If
+                If TheEntry.IsDirectory Then
+                    ' Entries whose resolved path falls outside ExtractDir, such as "..\a.jpg", are
+                    ' skipped and not written.
+                    If IsInsideFolder(ExtractDir, ExtractDir + "\" + TheEntry.Name) Then
+                        IO.Directory.CreateDirectory(ExtractDir + "\" + TheEntry.Name)
+                    End If
+                ElseIf IsInsideFolder(ExtractDir, ExtractDir + "\" + TheEntry.Name) Then
+                    ' A file entry can come before any entry for its folder, so the folder is created
+                    ' here when needed.
+                    If Not IO.Directory.Exists(ExtractDir + "\" + IO.Path.GetDirectoryName(TheEntry.Name)) Then
+                        IO.Directory.CreateDirectory(ExtractDir + "\" + IO.Path.GetDirectoryName(TheEntry.Name))
+                    End If
 
-                fs = New System.IO.FileStream(ExtractDir + "\" + TheEntry.Name, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+                    fs = New System.IO.FileStream(ExtractDir + "\" + TheEntry.Name, IO.FileMode.Create, IO.FileAccess.Write)
 
-                Dim bytes(4096) As Byte
-                Dim numbytes2 As Integer
-                numbytes2 = ZipStream.Read(bytes, 0, 4096)
-                While (numbytes2 > 0)
-                    fs.Write(bytes, 0, numbytes2)
+                    Dim bytes(4096) As Byte
+                    Dim numbytes2 As Integer
                     numbytes2 = ZipStream.Read(bytes, 0, 4096)
-                End While
-                fs.Close()
-            End If
-            Try
-                ' A bad entry header ends extraction with False, and the caller then shows the zip
-                ' path for manual unzipping.
-                TheEntry = ZipStream.GetNextEntry()
-            Catch ex As Exception
-                TheEntry = Nothing
-                Return False
-            End Try
-        End While
+                    While (numbytes2 > 0)
+                        fs.Write(bytes, 0, numbytes2)
+                        numbytes2 = ZipStream.Read(bytes, 0, 4096)
+                    End While
+                    fs.Close()
+                End If
+                Try
+                    ' A bad entry header ends extraction with False, and the caller then shows the zip
+                    ' path for manual unzipping.
+                    TheEntry = ZipStream.GetNextEntry()
+                Catch ex As Exception
+                    TheEntry = Nothing
+                    Return False
+                End Try
+            End While
 
-        If Not ZipStream Is Nothing Then ZipStream.Close()
-        If Not fs Is Nothing Then fs.Close()
-        Return True
+            Return True
+        Finally
+            If Not ZipStream Is Nothing Then ZipStream.Close()
+            If Not fs Is Nothing Then fs.Close()
+        End Try
     End Function
 
     Private Function IsInsideFolder(ByVal BaseDir As String, ByVal TargetPath As String) As Boolean

@@ -71,6 +71,14 @@ Public Class DownloadsWSTests
     End Sub
 
     <Fact>
+    Public Sub DownloadWithTheServiceDownShowsTheErrorMessage()
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start() : Dim port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port : probe.Stop()
+        Dim output = RunChild("download", "http://127.0.0.1:" & port & "/ImagesService.asmx", work, "1")
+        Assert.Contains("MSGBOX Download Image's Gallery|An unexpected error has occured. ", output)
+    End Sub
+
+    <Fact>
     Public Sub UnlicensedStartShowsTheLicenceMessageAndEnds()
         Dim output = RunChild("start")
         Assert.Contains("MSGBOX Model Builder for Excel|You need to license the product in order to gain access to this functionality", output)
