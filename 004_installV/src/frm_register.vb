@@ -1,8 +1,9 @@
 Public Class frm_register
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        ' End stops the program as soon as PrcRegister returns, even when validation failed,
+        ' End stops the program as soon as PrcRegister returns, once validation has passed,
         ' without calling Dispose or Finalize on any object.
+        If validations() = False Then Exit Sub
         PrcRegister()
         End
     End Sub

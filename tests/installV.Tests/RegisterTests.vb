@@ -90,9 +90,10 @@ Public Class RegisterTests
 
     <Fact>
     Public Sub ValidEntryReachesServerAndIsRefused()
-        ' The program as started by hand, in a child process since Ok ends it with End. Spaces
-        ' around the address are allowed; the order number goes out with its dashes.
-        Dim start As New Diagnostics.ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" "" ann.lee@mail.example "" ""ORD-12/34#5""",
+        ' The program as started by hand, in a child process since Ok ends it with End. An invalid
+        ' address is refused with the form left open to correct it; spaces around the address are
+        ' allowed; the order number goes out with its dashes.
+        Dim start As New Diagnostics.ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" ""ann@mail"" ""ORD-12/34#5"" "" ann.lee@mail.example "" ""ORD-12/34#5""",
             Path.Combine(Path.GetDirectoryName(GetType(RegisterTests).Assembly.Location), "installV.Child.exe"), RegHost)) With {
             .UseShellExecute = False, .RedirectStandardOutput = True}
         Dim output As String
@@ -106,7 +107,7 @@ Public Class RegisterTests
         Dim req As String() = Requests
         Assert.Single(req)
         Assert.Equal({" ann.lee@mail.example", "ORD-12/34#5", "False"}, req(0).Split(ControlChars.Tab).Skip(1).Take(3))
-        Assert.Equal("MSGBOX Please check your data and communicate with - Support", output.Trim())
+        Assert.Equal({"MSGBOX The email you entered is invalid.", "MSGBOX Please check your data and communicate with - Support"}, output.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries))
         Assert.Null(Microsoft.Win32.Registry.CurrentUser.OpenSubKey(m_reg_new.CKey))
     End Sub
 
