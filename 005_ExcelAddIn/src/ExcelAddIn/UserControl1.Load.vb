@@ -3,9 +3,9 @@ Partial Public Class UserControl1
     Inherits System.Windows.Forms.UserControl
 
     Private Sub UserControl1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Any failing step below is skipped without notice and loading continues, so a failed
-        ' template read can still leave the pane shown.
-        On Error Resume Next
+        ' Any failing step below stops loading and its error is shown in a message, so a failed
+        ' template read is reported to the user.
+        On Error GoTo LoadError
         usc = Me
 
         'create the path of the addins
@@ -64,6 +64,9 @@ Partial Public Class UserControl1
 
         btn_undo.Enabled = False
 
+        Exit Sub
+LoadError:
+        System.Windows.Forms.MessageBox.Show(Err.Description)
     End Sub
 
 End Class
