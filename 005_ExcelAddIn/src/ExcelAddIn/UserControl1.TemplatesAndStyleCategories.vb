@@ -342,6 +342,8 @@ Partial Public Class UserControl1
         ' shown the warning.
         If protect_sht() = False Then
             applys = 2
+        Else
+            Exit Sub
         End If
         If close_dialog() = True Then
             Exit Sub
