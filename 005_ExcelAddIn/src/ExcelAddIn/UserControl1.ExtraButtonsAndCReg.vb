@@ -61,14 +61,15 @@ Public Class CReg
     Shared Function ReadValue(ByVal ParentKey As RegistryKey, ByVal SubKey As String, ByVal ValueName As String, ByRef Value As Object) As Boolean
         Try
             'Abrir la subclave
-            Dim Key As RegistryKey = ParentKey.OpenSubKey(SubKey, True)
-            If (Key Is Nothing) Then
-                Throw New Exception("La Key del registro no existe")
-            End If
-            'Recuperar el valor del parámetro
-            Value = Key.GetValue(ValueName)
-            'Valor recuperado, indicarlo mediante el resultado de la función
-            Return True
+            Using Key As RegistryKey = ParentKey.OpenSubKey(SubKey, True)
+                If (Key Is Nothing) Then
+                    Throw New Exception("La Key del registro no existe")
+                End If
+                'Recuperar el valor del parámetro
+                Value = Key.GetValue(ValueName)
+                'Valor recuperado, indicarlo mediante el resultado de la función
+                Return True
+            End Using
         Catch ex As Exception
             'La función no ha podido recuperar el valor del parámetro. 
             'Puede ser debido a múltiples causas.
