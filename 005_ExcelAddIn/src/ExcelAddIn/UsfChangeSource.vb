@@ -133,7 +133,7 @@ Public Class UsfChangeSource
             xcvcv = XL.Range(CellRange).Parent.Name
             CellRange = XL.Range(CellRange).Address
             Theform = XL.Sheets(xcvcv).Range(CellRange).Formula
-            XL.Sheets(xcvcv).Range(CellRange).Formula = Replace(Theform, SheetInitial, SheetFinal)
+            XL.Sheets(xcvcv).Range(CellRange).Formula = Replace(Theform, SheetInitial & "!", SheetFinal & "!")
         Else
             If TheOption = 2 Then
                 ' SpecialCells limits the replace to formula cells, so constants holding the same
@@ -145,9 +145,16 @@ Public Class UsfChangeSource
                 Exit Sub
             End If
             If TheOption = 3 Then
-                XL.Cells.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
+                For Each wsAll As Worksheet In XL.ActiveWorkbook.Worksheets
+                    wsAll.Cells.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
+                Next
             ElseIf TheOption = 4 Then
-                lolog = XL.Selection.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
+                If XL.Selection.Cells.Count = 1 Then
+                    lolog = Nothing
+                    If XL.Selection.HasFormula Then lolog = XL.Selection.Cells
+                Else
+                    lolog = XL.Selection.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
+                End If
                 lolog.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
             End If
         End If
