@@ -96,7 +96,7 @@ Module audit_block_pre_dep
 
     End Sub
 
-    Public Sub ReformSelection(ByVal X As Integer, ByVal y As Long, ByVal xEnd As Integer, ByVal yEnd As Long)
+    Public Sub ReformSelection(ByRef X As Integer, ByRef y As Long, ByRef xEnd As Integer, ByRef yEnd As Long)
 
         X = XL.Selection.Column
         y = XL.Selection.row
@@ -130,7 +130,7 @@ Module audit_block_pre_dep
 
     End Sub
 
-    Public Sub SayLastCell(ByVal row As Long, ByVal col As Integer)
+    Public Sub SayLastCell(ByRef row As Long, ByRef col As Integer)
 
         Dim BR As Long
 
@@ -144,7 +144,7 @@ Module audit_block_pre_dep
     End Sub
 
     ' This sub gets the string of precedents from a cell
-    Public Sub GetPrecedentsString(ByVal R As Long, ByVal c As Integer, ByVal sPrecedents As String)
+    Public Sub GetPrecedentsString(ByVal R As Long, ByVal c As Integer, ByRef sPrecedents As String)
 
         On Error Resume Next
 
@@ -159,7 +159,7 @@ Module audit_block_pre_dep
 
     'pos lenght restant per mirar
     ' OBTÉ LES DUES REFERÈNCIES DIRECTES. BÉ, UNA O COMETA O UNA SOLA AREA. 
-    Public Sub NextRange(ByVal pos As Integer, ByVal PrecedentsString As String, ByVal newR As Long, ByVal newc As Integer, ByVal newr2 As Long, ByVal newc2 As Integer, ByVal newpos As Integer)
+    Public Sub NextRange(ByVal pos As Integer, ByVal PrecedentsString As String, ByRef newR As Long, ByRef newc As Integer, ByRef newr2 As Long, ByRef newc2 As Integer, ByRef newpos As Integer)
 
         Dim S As String
 
@@ -355,7 +355,7 @@ Module audit_block_pre_dep
     ''' Reads the digits starting at pos. newpos is the first non-digit, and for the last number in
     ''' the string it is one past the end.
     ''' </summary>
-    Public Sub GetNumber(ByVal s As String, ByVal pos As Integer, ByVal Num As Long, ByVal newpos As Integer)
+    Public Sub GetNumber(ByVal s As String, ByVal pos As Integer, ByRef Num As Long, ByRef newpos As Integer)
         Dim myCar As String
         Dim j As Integer
         j = pos
@@ -411,6 +411,7 @@ Module audit_block_pre_dep
         Dim bCol As Boolean
         Dim lbCol As Long
         For Each iCell In myRng.Cells
+            bCol = False
             lbCol = iCell.Interior.Color
             If lbCol = 16777215 Then 'Full sace in white
                 bCol = True
