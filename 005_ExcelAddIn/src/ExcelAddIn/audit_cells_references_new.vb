@@ -5,8 +5,7 @@ Module audit_cells_references_new
 
     Public formulax As String
     ''' <summary>
-    ''' Only ever incremented in this module, so each call to repeticiones adds to the count left by
-    ''' earlier calls.
+    ''' Set to zero at the start of each call to repeticiones, which then counts afresh.
     ''' </summary>
     Public cont As Integer
     Public array_orig() As String
@@ -40,6 +39,7 @@ Module audit_cells_references_new
         Dim hoja As Excel.Worksheet
         Dim caso(4) As String
         On Error Resume Next
+        cont = 0
         caso(0) = "*-*"
         caso(1) = "*+*"
         caso(2) = "*^*"
@@ -71,12 +71,13 @@ Module audit_cells_references_new
         caso(4) = "*=*"
         For i = 1 To cont
             Dim lng As Integer, start As Integer, elem As String
-            ' Takes the first quoted sheet name, quotes included. For "=SUM('A-B'!C1)": start 6,
+            ' Takes the next quoted sheet name, quotes included. For "=SUM('A-B'!C1)": start 6,
             ' "'!" at 10, lng 5, elem "'A-B'".
-            start = InStr(formulax, "'")
-            lng = (InStr(formulax, "'!"))
+            start = InStr(pos1 + 1, formulax, "'")
+            lng = (InStr(start, formulax, "'!"))
             lng = lng - start + 1
             elem = Mid(formulax, start, lng)
+            pos1 = start + lng - 1
             ' Slots are used from index 1; slot 0 stays empty.
             ReDim Preserve array_orig(i)
             ReDim Preserve arrayArrobas(i)
@@ -89,6 +90,7 @@ Module audit_cells_references_new
                     ' Replaces every occurrence of that name, so the next pass finds the next
                     ' quoted name.
                     formulax = Replace(formulax, array_orig(i), arrayArrobas(i))
+                    pos1 = start
                 End If
             End If
         Next
@@ -97,7 +99,7 @@ Module audit_cells_references_new
 
     Sub devolver()
         Dim j As Integer
-        For j = 0 To UBound(array_orig)
+        For j = UBound(array_orig) To 0 Step -1
             formulax = Replace(formulax, ("@" & CStr(j)), array_orig(j))
         Next
     End Sub
