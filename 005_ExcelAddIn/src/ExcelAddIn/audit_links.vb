@@ -130,6 +130,7 @@ Module audit_links
         ' Freezing with A7 active keeps rows 1 to 6 fixed while the list scrolls.
         XL.Cells(7, 1).Select()
         XL.ActiveWindow.FreezePanes = True
+        XL.ScreenUpdating = True
 
         Exit Sub
 err_prcGenerateExternalReport:
