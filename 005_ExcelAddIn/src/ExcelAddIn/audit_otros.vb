@@ -170,8 +170,15 @@ Module audit_otros
     Public Sub prcAuditingToolbar1()
         On Error Resume Next
 
-        ' This call checks no version and leaves exten and procedurex unchanged.
-        XL.Run("'" & NAME_ADDIN & ".xla" & "'!" & "prcAuditingToolbar")
+        If Val(XL.Version) > 11 Then
+            exten = ".xlam"
+            procedurex = "prcAuditingToolbar_debug"
+        Else
+            exten = ".xla"
+            procedurex = "prcAuditingToolbar"
+        End If
+
+        XL.Run("'" & NAME_ADDIN & exten & "'!" & procedurex)
 
     End Sub
 
