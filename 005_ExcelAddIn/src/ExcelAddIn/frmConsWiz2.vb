@@ -265,12 +265,14 @@ L0:
             If Val(audit_general.XL.Version) < 12 Then
                 MsgBox(MSG(2003, 1000, Len(SelectFunctions)), vbOKCancel)
                 Me.Close()
+                Exit Sub
             End If
 
             If Val(audit_general.XL.Version) = 12 Then
 
                 MsgBox(MSG(2007, 8000, Len(SelectFunctions)), vbOKCancel)
                 Me.Close()
+                Exit Sub
             End If
 
 
@@ -297,7 +299,7 @@ L0:
             End If
 
             If HojaWithFormat = "" Then
-                HojaWithFormat = oWSt
+                HojaWithFormat = audit_general.XL.Range(refCellOrRangeToConsolidate).Parent.Name
             End If
 
 
@@ -318,7 +320,10 @@ L0:
         If optValue.Checked Then
             ' Selects the result block, e.g. 10 - 3 + 1 = 8 rows and 4 - 2 + 1 = 3 columns for
             ' B3:D10.
+            CType(audit_general.XL.Workbooks(wbkPasteResults), Excel._Workbook).Activate()
+            audit_general.XL.Sheets(oWSt).Activate()
             audit_general.XL.ActiveCell.Resize(FilaRange - Fila + 1, ColumnaRange - Columna + 1).Select()
+            CType(audit_general.XL.Workbooks(wbkCellOrRangeToConsolidate), Excel._Workbook).Activate()
         End If
 
         ' Text cells of the source overwrite the matching result cells.
@@ -412,7 +417,7 @@ L0:
                 '--------------------------pasteform--------------------------------------------
                 audit_general.XL.Range(destinovalue(iX)).Select()
                 '----------------------------------------------------------------------
-                audit_general.XL.Selection.PasteSpecial(Paste:=-4123, Operation:=-4142, SkipBlanks:=False, Transpose:=False)
+                audit_general.XL.Selection.PasteSpecial(Paste:=-4122, Operation:=-4142, SkipBlanks:=False, Transpose:=False)
             End If
 nextFor:
             iX = iX + 1
@@ -533,7 +538,7 @@ nextFor:
         audit_general.XL.Sheets(HojaWithFormat).Activate()
         r = audit_general.XL.Range(refCellOrRangeToConsolidate)
         For Each c In r.Cells
-            If c Is Nothing Then
+            If c.Value Is Nothing Then
                 ReDim Preserve destinovalue(ix)
                 destinovalue(ix) = y
                 ix = ix + 1
@@ -765,8 +770,7 @@ salir:
             ' A workbook name with no "\" has never been saved. Its row is deleted, the sheet is
             ' deleted too if A1 is then empty (no other model), and the save stops.
             If InStr(arrFilaRegistro(0), "\") = 0 Then
-                audit_general.XL.Rows(iRows & ":" & iRows).Select()
-                audit_general.XL.Selection.Delete(Shift:=-4162)
+                audit_general.XL.Sheets("Consolidator").Rows(primerregistro & ":" & Math.Max(primerregistro, iX + iRows - 1)).Delete(Shift:=-4162)
                 If audit_general.XL.Sheets("Consolidator").Cells(1, 1).Value = "" Then
                     audit_general.XL.Sheets("Consolidator").Select()
                     audit_general.XL.Application.DisplayAlerts = False
@@ -904,7 +908,7 @@ err_1:
         On Error GoTo Err_2
 
         CType(audit_general.XL.Workbooks(wbkPasteResults), Excel._Workbook).Activate()
-        If Not CObj(audit_general.XL).IsEmpty(audit_general.XL.Range(refPasteTheResults.Text)) Then
+        If Not audit_general.XL.Range(refPasteTheResults.Text).Value Is Nothing Then
             If MsgBox("The cell to begin to paste the results is not empty, do you wish overwrite it?", vbQuestion + vbYesNo) = vbNo Then Exit Function
         End If
 
@@ -941,7 +945,7 @@ err_1:
 
         sli_w = ""
         With md_gen.VarfrmConsWiz1
-            For i = 0 To (.lstAll.ListCount - 2)
+            For i = 0 To (.lstAll.ListCount - 1)
                 sli_w = .lstAll.List(i)
 
                 ' A name that is not open is tried again with its extension cut, e.g. "Book.xlsx"
