@@ -77,7 +77,7 @@ Module mod_cw_gral
                 formula = Replace(formula, "=", "")
                 If InStr(formula, " ") <> 0 Then
                     If Mid(formula, 1, 1) <> "'" Then
-                        formula = "'" & XL.Sheets(CELLS_WATCHER).Cells(ctd, 2).Text
+                        formula = "'" & Replace(formula, "!", "'!", 1, 1)
                     End If
                 End If
 
@@ -102,7 +102,7 @@ Module mod_cw_gral
                 formula = Replace(formula, "=", "")
                 If InStr(formula, " ") <> 0 Then
                     If Mid(formula, 1, 1) <> "'" Then
-                        formula = "'" & XL.ActiveWorkbook.Sheets(CELLS_WATCHER).Cells(ctd, 2).Text
+                        formula = "'" & Replace(formula, "!", "'!", 1, 1)
                     End If
                 End If
                 ArrayPuto2((Contador2 - 1), 1) = XL.Range(formula).Text
