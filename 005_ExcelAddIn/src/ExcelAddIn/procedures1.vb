@@ -32,6 +32,7 @@ Module procedures1
         ' Stored before the macro runs, so Main_apply sees the new option through this registry
         ' value.
         SaveSetting("sp_styles", "Iteracion", "Case", opti)
+        On Error GoTo 0
         oxl.run("Main_apply")
     End Sub
 End Module
