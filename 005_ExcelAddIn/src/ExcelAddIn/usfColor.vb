@@ -9,6 +9,8 @@ Public Class usfColor
 
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             btn_moreColors.BackColor = ColorDialog1.Color
+            cmdApplyColor.BackColor = ColorDialog1.Color
+            PressColorButton = True
         End If
 
     End Sub
@@ -280,7 +282,7 @@ Public Class usfColor
     End Sub
 
     Private Sub CB_LightTurquoise_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CB_LightTurquoise.Click
-        Call Assign_RGB(1)
+        Call Assign_RGB(0)
     End Sub
 
     Private Sub CB_PaleBlue_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CB_PaleBlue.Click
