@@ -303,6 +303,8 @@ Public Class AuditPaneTests
             Assert.Equal({"Are you sure to break the selected link?"}, h.Messages)
             Assert.False(sh.Range("C1").HasFormula)
             Assert.Equal(11.0, sh.Range("C1").Value)
+            h.Answering(Sub() Press(w.cmdInternalReport))
+            Assert.True(h.App.DisplayAlerts)
         Finally
             w.Close()
         End Try

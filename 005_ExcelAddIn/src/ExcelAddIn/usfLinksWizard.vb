@@ -145,7 +145,7 @@ Public Class usfLinksWizard
                 ' A cell counts when its formula contains ".xls" anywhere, which covers .xls,
                 ' .xlsx and .xlsm names.
                 If c.Formula Like "*.xls*" Then
-                    If c.Formula Like "[" Then
+                    If c.Formula Like "*[[]*" Then
                         If AllBooks Then
                             ' All the parallel arrays grow together and start at index 1; index 0
                             ' is never filled.
@@ -189,14 +189,15 @@ Public Class usfLinksWizard
 1:
         Next
 
-        ' pos is one flat list of every apostrophe position across all collected formulas, so
-        ' later steps read two entries per formula (k and k + 1 for formula r). For
+        ' pos is one flat list holding the first two apostrophe positions of each collected
+        ' formula, so later steps read two entries per formula (k and k + 1 for formula r). For
         ' ='C:\Data\[Book1.xlsx]Sheet1'!A1 the two entries are 2 and 29.
-        ReDim Preserve pos(n * 2)
+        ReDim pos(n * 2)
         j = 0
         For r = 1 To n
+            j = (r - 1) * 2
             For i = 1 To Len(ArrayFormulas(r))
-                If Mid$(ArrayFormulas(r), i, 1) = "'" Then
+                If Mid$(ArrayFormulas(r), i, 1) = "'" And j < r * 2 Then
                     j = j + 1
                     pos(j) = i
                 End If
@@ -495,8 +496,9 @@ Public Class usfLinksWizard
 10:
                 Next
             Else
-                ' With no formulas on that sheet, the sub returns before AllInternalLinks is
-                ' rebuilt. ZeroFormulasInternal stays True, so callers do not load it.
+                ' With no formulas on that sheet, AllInternalLinks is emptied and the sub
+                ' returns. ZeroFormulasInternal stays True.
+                ReDim AllInternalLinks(0, 2)
                 Exit Sub
             End If
         End If
@@ -856,6 +858,7 @@ XYZ:
         XL.Cells(7, 1).Select()
         XL.ActiveWindow.FreezePanes = True
 
+        XL.DisplayAlerts = True
         Exit Sub
 2:
         Err.Clear()
@@ -881,7 +884,7 @@ XYZ:
         Rr1 = lst_sht.Text
         If Textlst = "" And Rr1 = "" Then Textlst = lst_sht.Items(1).text
         If Mid$(Textlst, Len(Textlst)) = "'" Then
-            Textlst = Mid$(Textlst, Len(Textlst) - 1, 1)
+            Textlst = Mid$(Textlst, 1, Len(Textlst) - 1)
         End If
         If Textlst <> "" And Rr1 = "" Then Rr1 = Textlst
 1:
@@ -1113,7 +1116,7 @@ XYZ:
         Else
             Call prcInternalLinks(False)
         End If
-        DataGridView2.Rows.Clear()
+        DataGridView1.Rows.Clear()
         If ZeroFormulasInternal = False Then
             ChargeInternalLinks()
         End If
@@ -1130,7 +1133,7 @@ XYZ:
             Else
                 Call prcInternalLinks(False)
             End If
-            DataGridView2.Rows.Clear()
+            DataGridView1.Rows.Clear()
             If ZeroFormulasInternal = False Then
                 ChargeInternalLinks()
             End If
@@ -1168,7 +1171,10 @@ XYZ:
             Target = XL.ActiveSheet.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
             Target.Replace(SheetInitial, SheetFinal, XlLookAt.xlPart, XlSearchOrder.xlByRows, False, , False, False)
         ElseIf TheOption = ACTIVE_WORKBOOK Then
-            XL.Cells.Replace(SheetInitial, SheetFinal, XlLookAt.xlPart, XlSearchOrder.xlByRows, False, , False, False)
+            Dim wsh As Worksheet
+            For Each wsh In XL.ActiveWorkbook.Worksheets
+                wsh.Cells.Replace(SheetInitial, SheetFinal, XlLookAt.xlPart, XlSearchOrder.xlByRows, False, , False, False)
+            Next
 
 
         ElseIf TheOption = SELECTED_RANGE Then
@@ -1189,7 +1195,7 @@ XYZ:
         Dim rowSel As Integer
         Dim linksource As String
         Dim initialSource, name_path As String
-        f = XL.GetOpenFilename("Excel files (*.xls),*.xls", , "Change source : " & ArrayFileNames(SelectedGridExt), , False)
+        f = XL.GetOpenFilename("Excel files (*.xls),*.xls", , "Change source : " & ArrayFileNames(CInt(SelectedGridExt) + 1), , False)
         ' GetOpenFilename returns the Boolean False when the dialog is cancelled, which arrives
         ' here as the string "False".
         If f = "False" Then
@@ -1251,7 +1257,7 @@ ext:
     End Function
 
     Private Sub DataGridView1_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.SelectionChanged
-        SelectedGrid = DataGridView1.CurrentRow.Index
+        If DataGridView1.CurrentRow IsNot Nothing Then SelectedGrid = DataGridView1.CurrentRow.Index
     End Sub
 
     Private Sub cmdInternalReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInternalReport.Click
@@ -1485,6 +1491,7 @@ der:
     ''' </summary>
     Sub FindAndBreakLink(ByVal strChain As String)
         Err.Clear()
+        c = Nothing
         On Error GoTo 1
         Do
             XL.Cells.Find(strChain, XL.Cells(1, 1), XlFindLookIn.xlFormulas, XlLookAt.xlPart, XlSearchOrder.xlByRows, _
