@@ -154,6 +154,21 @@ Exitloop_coeficientes:
 
             lstAll.Items.Add(arrayDataNueva)
 
+        Else
+            Erase arrayDataNueva
+            ReDim Preserve arrayDataNueva(1000, 4)
+            If Not arrayData Is Nothing Then
+                For ix1 = 0 To UBound(arrayData)
+                    If arrayData(ix1, 2) = Nothing Then
+                        Exit For
+                    End If
+                    arrayDataNueva(ix1, 0) = arrayData(ix1, 0)
+                    arrayDataNueva(ix1, 1) = arrayData(ix1, 1)
+                    arrayDataNueva(ix1, 2) = arrayData(ix1, 2)
+                    arrayDataNueva(ix1, 3) = arrayData(ix1, 3)
+                    arrayDataNueva(ix1, 4) = arrayData(ix1, 4)
+                Next
+            End If
         End If
         ini_view1()
         Dim flagila As String
@@ -235,7 +250,7 @@ ExitChain4:
         Dim formula1 As String = Nothing
         On Error Resume Next
 
-        For ic = 0 To lwxxx.Items.Count - 1
+        For ic = lwxxx.Items.Count - 1 To 0 Step -1
             flagila = lwxxx.Items(ic).SubItems(2).Text
             If flagila = "" Then
                 lwxxx.Items.Remove(lwxxx.Items(ic))
@@ -246,7 +261,7 @@ ExitChain4:
 
         If lwxxx.Items(1).SubItems(2).Text <> "" Then
             formula1 = lwxxx.Items(1).SubItems(2).Text & lwxxx.Items(1).SubItems(3).Text & _
-            lwxxx.Items(1).SubItems(5).Text
+            lwxxx.Items(1).SubItems(4).Text
 
         End If
         If formula1 = "" Then
