@@ -24,6 +24,7 @@ namespace Microsoft.Office.Interop.Excel
     public enum XlPasteType { xlPasteAll = -4104, xlPasteFormulas = -4123, xlPasteValues = -4163, xlPasteFormats = -4122 }
     public enum XlPasteSpecialOperation { xlPasteSpecialOperationNone = -4142, xlPasteSpecialOperationAdd = 2 }
     public enum XlFindLookIn { xlFormulas = -4123, xlValues = -4163, xlComments = -4144 }
+    public enum XlDirection { xlUp = -4162 }
 
     public partial class Application
     {
@@ -39,7 +40,6 @@ namespace Microsoft.Office.Interop.Excel
         public int xlEdgeRight { get { return 10; } }
         public int xlInsideVertical { get { return 11; } }
         public int xlInsideHorizontal { get { return 12; } }
-        public int xlUp { get { return -4162; } }
         public int xlR1C1 { get { return -4150; } }
         public int xlCellTypeLastCell { get { return 11; } }
         public int msoTrue { get { return -1; } }
@@ -329,19 +329,6 @@ namespace Microsoft.Office.Interop.Excel
     }
 
     /// <summary>Range.End's cell as its late-bound callers use it: Offset(RowOffset, ColumnOffset) read (the range) or assigned (its value).</summary>
-    public partial class RangeEnd
-    {
-        private readonly Range cell;
-        internal RangeEnd(Range cell) { this.cell = cell; }
-
-        [System.Runtime.CompilerServices.IndexerName("Offset")]
-        public dynamic this[object RowOffset, object ColumnOffset = null]
-        {
-            get { return cell.Offset(RowOffset, ColumnOffset); }
-            set { cell.Offset(RowOffset, ColumnOffset).Value = value; }
-        }
-    }
-
     public partial class Range
     {
         internal static object FromValue(XLCellValue v)
@@ -404,10 +391,10 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         /// <summary>Up (xlUp, the direction the callers pass) from an empty cell: the first filled cell above it, else row 1.</summary>
-        public RangeEnd End(object Direction)
+        public Range End(object Direction)
         {
             var last = R1 == 1 ? null : Ws.Range(1, C1, R1 - 1, C1).LastCellUsed();
-            return new RangeEnd(last == null ? Sub(1, C1, 1, C1) : Sub(last.Address.RowNumber, C1, last.Address.RowNumber, C1));
+            return last == null ? Sub(1, C1, 1, C1) : Sub(last.Address.RowNumber, C1, last.Address.RowNumber, C1);
         }
 
         // ---- regions and special cells ----

@@ -56,7 +56,7 @@ Partial Public Class usfReferenceAnalyzer
                 ' Walks back from the "!" to the nearest operator, "(" or "=", so that sheetCita
                 ' starts at the sheet or workbook prefix.
                 Do
-                    If Mid$(Celda, x, 1) = "+" Or Mid$(Celda, x, 1) = "-" Or Mid$(Celda, x, 1) = "*" Or Mid$(Celda, x, 1) = "/" Or Mid$(Celda, x, 1) = "^" Or Mid$(Celda, x, 1) = "(" Or Mid$(Celda, x, 1) = "=" Then
+                    If Mid$(Celda, x, 1) = "+" Or Mid$(Celda, x, 1) = "-" Or Mid$(Celda, x, 1) = "*" Or Mid$(Celda, x, 1) = "/" Or Mid$(Celda, x, 1) = "^" Or Mid$(Celda, x, 1) = "(" Or Mid$(Celda, x, 1) = "=" Or Mid$(Celda, x, 1) = "," Then
                         Exit Do
                     End If
                     x = x - 1
@@ -201,7 +201,7 @@ Partial Public Class usfReferenceAnalyzer
             Next w
 
             ' Appends below the last filled cell, searching upward from row 65536.
-            shAudited.Cells(65536, 1).End(XL.xlUp).Offset(1, 0) = ReferenceBox.Text
+            shAudited.Cells(65536, 1).End(Excel.XlDirection.xlUp).Offset(1, 0).Value = ReferenceBox.Text
         End If
 
 ListCells:
