@@ -110,7 +110,7 @@ Partial Public Class usfReferenceAnalyzer
 
         If lblPreDep.Text = "P" Then
             ' The stored range is what the colour dialog opened at 134 works on. If there are no
-            ' precedents, the error is ignored and the previous range stays.
+            ' precedents, the error leaves the previous range and the dialog is not opened.
             rngPreColor = XL.Range(ReferenceBox.Text).DirectPrecedents
         ElseIf lblPreDep.Text = "D" Then
             rngDepColor = XL.Range(ReferenceBox.Text).DirectDependents
@@ -118,6 +118,7 @@ Partial Public Class usfReferenceAnalyzer
             MsgBox("You should first press the 'Precedents' or 'Dependents' button to evaluate a cell.", MsgBoxStyle.Exclamation)
             Exit Sub
         End If
+        If Err.Number <> 0 Then Exit Sub
         show_usfColor()
         Err.Clear()
     End Sub
@@ -125,6 +126,7 @@ Partial Public Class usfReferenceAnalyzer
 
         Dim usf_Color As New usfColor
         usf_Color.ShowDialog()
+        usf_Color.Dispose()
 
     End Sub
 
@@ -135,12 +137,12 @@ Partial Public Class usfReferenceAnalyzer
 
         On Error Resume Next
 
-        ' Keeps the cell's current formula so that cmd_undo can put it back after the write below.
-        MyformulaUndo = XL.Range(cboLastAuditedCells.Text).Formula
         If Trim(txtFormula.Text) = "" Then Exit Sub
         If lblPreDep.Text <> "P" And lblPreDep.Text <> "D" Then Exit Sub
         ' 7 is the "No" result of the Yes/No box.
         If MsgBox("Do you wish to overwriter the cell's formula?", vbQuestion + vbYesNo) = 7 Then Exit Sub
+        ' Keeps the cell's current formula so that cmd_undo can put it back after the write below.
+        MyformulaUndo = XL.Range(cboLastAuditedCells.Text).Formula
         ' Text starting with "=" assigned to Value is entered by Excel as a formula.
         XL.Range(cboLastAuditedCells.Text).Value = txtFormula.Text
 
@@ -460,7 +462,7 @@ Partial Public Class usfReferenceAnalyzer
         If InStr(refSelectCell.Text, "!") > 0 Then
             Navigator.sCell = refSelectCell.Text
         Else
-            Navigator.sCell = Hoja & "!" & refSelectCell.Text
+            Navigator.sCell = "'" & Replace(Hoja, "'", "''") & "'!" & refSelectCell.Text
         End If
 
         Navigator.sShortDescription = txtShortDescription.Text
