@@ -71,7 +71,7 @@ L0:
         ' Without a selected bookmark there is no row to delete.
         If lstOutput.Text = "" Then Exit Sub
         ' The deletion cannot be undone from the panel, so it asks first.
-        If MsgBox("You want to quit the selected cell of 'Model Navigator'?", vbQuestion + vbYesNo + vbCritical, NAME_ADDIN) = vbNo Then Exit Sub
+        If MsgBox("You want to quit the selected cell of 'Model Navigator'?", vbQuestion + vbYesNo, NAME_ADDIN) = vbNo Then Exit Sub
         textz = lstOutput.Text
         ctr = 1
         ' Jumps to the test first, so row 1 is checked for a sheet name before it is compared; the
@@ -165,7 +165,12 @@ Ver:
 
             ' The window is activated and its sheet selected before Goto, so the jump happens in
             ' the bookmark's own workbook window.
+            Err.Clear()
             XL.Windows(arrWindows(lstOutput.SelectedIndex)).Activate()
+            If Err.Number <> 0 Then
+                Err.Clear()
+                Exit Sub
+            End If
             XL.Sheets(arrworksheets(lstOutput.SelectedIndex)).Select()
             If chkBrowseByTheSheets.Checked = True Then
                 ' With the second argument True, Goto scrolls so the target cell sits at the top
