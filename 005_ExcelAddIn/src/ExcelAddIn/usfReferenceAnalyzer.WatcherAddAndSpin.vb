@@ -79,11 +79,11 @@ Partial Public Class usfReferenceAnalyzer
         XL.Sheets(Sh).Activate()
 
         ' An address that already has a sheet part is kept, otherwise it is prefixed, e.g. "B2" on
-        ' sheet "Data" becomes "Data!B2".
+        ' sheet "Data" becomes "'Data'!B2".
         If InStr(refSelectCell1.Text, "!") > 0 Then
             CWatcher.sCell = refSelectCell1.Text
         Else
-            CWatcher.sCell = Sh & "!" & refSelectCell1.Text
+            CWatcher.sCell = "'" & Replace(Sh, "'", "''") & "'!" & refSelectCell1.Text
         End If
 
         ' Drops absolute markers, e.g. "Data!$B$2" becomes "Data!B2".
@@ -119,7 +119,7 @@ Partial Public Class usfReferenceAnalyzer
             Return "Output"
         End If
 L0:
-        Return "Output"
+        Return "Input"
     End Function
 
     Private Sub sbPlusLess_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sbPlusLess.Click
@@ -191,7 +191,7 @@ L0:
         Dim CellX As String
         If CIndex = -1 Then
             If Indice = 5000 Then Exit Sub
-            CellSel = ListView2.Items(CIndex).SubItems.Item(2).Text
+            CellSel = lstInputAddress.Items(Indice)
             CellX = CellSel
         Else
             CellX = ListView2.Items(CIndex).SubItems.Item(2).Text
@@ -384,6 +384,7 @@ L0:
 
 
             End If
+            If str = Nothing Then str = ListView1.Items.Item(ListView1.SelectedIndices(0)).SubItems.Item(2).Text
             txtShowValueCell.Text = XL.Range(str).Value
 
             txtIncrementCell.Enabled = False
