@@ -156,8 +156,13 @@ Public Class AuditPaneTests
         p.txtIncrementCell.Text = "1"
         p.sbPlusLess.Value = 2
         Assert.Equal({2.0, 4.0}, {CDbl(sh.Range("A1").Value), CDbl(sh.Range("A3").Value)})
+        ' Undo goes to the watched workbook, also with another one active.
+        Dim other As Excel.Workbook = h.App.Workbooks.Add()
         Press(p.cmdUndoChanges)
         Assert.Equal(1.0, sh.Range("A1").Value)
+        Assert.Null(other.Sheets(1).Range("A1").Value)
+        other.Close(False)
+        sh.Parent.Activate()
         ' A change made on the sheet shows in the pane at the next selection.
         sh.Range("A1").Value = 7
         h.App.RaiseSheetSelectionChange(sh.Range("B5"))

@@ -156,7 +156,7 @@ Partial Public Class usfReferenceAnalyzer
 
     Private Sub txtShowValueCell_Change()
         On Error Resume Next
-        Dim selIndex As Integer = ListView2.SelectedIndices(0).ToString
+        Dim selIndex As Integer = If(ListView2.SelectedIndices.Count > 0, ListView2.SelectedIndices(0), -1)
 
 
         If selIndex = -1 Then
@@ -272,14 +272,14 @@ Partial Public Class usfReferenceAnalyzer
         ' instead.
         On Error GoTo salir
 
-        ' The write goes through the cell's parent sheet name and its address without dollar
-        ' signs.
+        ' The write goes to the workbook stored with the edit, through the cell's parent sheet
+        ' name and its address without dollar signs.
         Dim sheetName As String = XL.Range(RangeChange).Parent.Name
         Dim cellAddress As String = XL.Range(RangeChange).Address(False, False)
         ' A saved formula text beginning with "=" is entered as a formula again when assigned to
         ' Value.
-        XL.Sheets(sheetName).Range(cellAddress).Value = LastChange
-        txtShowValueCell1.Text = XL.Range(RangeChange).Value
+        XL.Workbooks(WorkbookChange).Sheets(sheetName).Range(cellAddress).Value = LastChange
+        txtShowValueCell1.Text = XL.Workbooks(WorkbookChange).Sheets(sheetName).Range(cellAddress).Value
 
         cmdRefresh_Click()
 
