@@ -67,7 +67,7 @@ Partial Public Class usfReferenceAnalyzer
 
             Me.cbo_book.Items.Add(wbks.Name)
         Next
-        Dim i As Byte
+        Dim i As Integer
         For i = 0 To Me.cbo_book.Items.Count - 1
             ' Setting SelectedIndex fires cbo_book_SelectedIndexChanged, which loads the sheets of
             ' that book.
@@ -81,7 +81,7 @@ Partial Public Class usfReferenceAnalyzer
 
     Public Sub Load_sht(ByVal wb As String)
         Dim wbk As Workbook
-        Dim sht As Worksheet
+        Dim sht As Object
         wbk = XL.Workbooks(wb)
         ' The book is activated so that ActiveSheet below refers to one of its sheets.
         wbk.Activate()
