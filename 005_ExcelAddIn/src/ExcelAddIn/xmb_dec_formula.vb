@@ -18,7 +18,7 @@ Module xmb_dec_formula
         If Not IsRange(LRange.Address(, , 1)) Then
             MsgBox("Select a single cell.", 48)
         Else
-            TheRange = XL.Range(LRange.Address(, , 1))
+            TheRange = LRange.Worksheet.Range(LRange.Address(, , 1))
         End If
     End Sub
     Private Function IsRange( _
@@ -74,7 +74,12 @@ ErrCh:
         ElseIf Err.Number = 424 Then    'objeto requerido
 
             GoTo ByeLoser
+        Else
+            GoTo ByeLoser
         End If
+        Resume L2
+L2:
+        On Error GoTo ByeLoser
 
         Dim strGlobal As String
         strGlobal = ActRange.Formula
@@ -141,8 +146,9 @@ nowhile:
             ' marks where the sheet reference starts.
             u = narray(m) - 1
 L3:
+            If u = 0 Then GoTo foundu
             If Mid(Celda, u, 1) = "+" Or Mid(Celda, u, 1) = "-" Or Mid(Celda, u, 1) = "*" Or Mid(Celda, u, 1) = "/" Or _
-            Mid(Celda, u, 1) = "^" Or Mid(Celda, u, 1) = "(" Or Mid(Celda, u, 1) = "=" Then
+            Mid(Celda, u, 1) = "^" Or Mid(Celda, u, 1) = "(" Or Mid(Celda, u, 1) = "=" Or Mid(Celda, u, 1) = "," Then
                 GoTo foundu
             End If
 
@@ -162,7 +168,7 @@ foundu:
 L4:
             ' Walk right to an operator, ")" or the end of the text, where Mid returns "".
             If Mid(cell, aa, 1) = "+" Or Mid(cell, aa, 1) = "-" Or Mid(cell, aa, 1) = "*" Or Mid(cell, aa, 1) = "/" Or Mid(cell, aa, 1) = ")" Or Mid(cell, aa, 1) = "" Or _
-                Mid(cell, aa, 1) = "^" Then
+                Mid(cell, aa, 1) = "^" Or Mid(cell, aa, 1) = "," Then
                 GoTo found
             End If
 
@@ -199,7 +205,7 @@ found:
 
             Hoja = Replace(Hoja, "'", "")
 
-            NuevaFormula = Replace(NuevaFormula, myarray(m), XL.ActiveCell.Address(False, False), 1, 1)
+            NuevaFormula = Replace(NuevaFormula, myarray(m), wbCRT.Sheets(Hoja).Cells(Fila, columna).Address(False, False), 1, 1)
             Fila = Fila + 1
             GoTo nowhile
         Next m
@@ -210,14 +216,14 @@ fining:
         ' If nothing was stored, ArrayIndicatore is unallocated, this index raises an error, and
         ' ErrCh ends the sub.
         If Len(ArrayIndicatore(0)) > 0 Then
-            For m = 0 To UBound(ArrayIndicatore)
+            For m = UBound(ArrayIndicatore) To 0 Step -1
                 NuevaFormula = Replace(NuevaFormula, "xxx" & m, ArrayIndicatore(m))
             Next m
         End If
 ErrCh:
 
     End Sub
-    Sub prcValues(Celda As String, Fila As Integer, columna As Integer, Hoja As String, NuevaFormula As String)
+    Sub prcValues(Celda As String, Fila As Integer, columna As Integer, Hoja As String, ByRef NuevaFormula As String)
 
 
         Dim i, a, aa As Integer
@@ -254,7 +260,7 @@ ErrCh:
                 aa = aa + 1
                 wbCRT.Sheets("PreCoe").Range("the_real_range").Cells(aa).Value = Myarray(a)
 
-                NuevaFormula = Replace(NuevaFormula, Myarray(a), XL.ActiveCell.Address(False, False), 1)
+                NuevaFormula = ReplaceToken(NuevaFormula, CStr(Myarray(a)), wbCRT.Sheets("PreCoe").Range("the_real_range").Cells(aa).Address(False, False))
                 Fila = Fila + 1
 
             End If
@@ -263,16 +269,35 @@ ByeLoser:
 
     End Sub
 
+    Private Function ReplaceToken(ByVal Texto As String, ByVal Token As String, ByVal Nuevo As String) As String
+        ' Replaces the first occurrence of Token that stands alone between operators.
+        Const Delims As String = "=+-*/^()"
+        Dim p As Integer = InStr(Texto, Token)
+        Do While p > 0
+            If (p = 1 OrElse InStr(Delims, Mid(Texto, p - 1, 1)) > 0) AndAlso _
+               (p + Len(Token) > Len(Texto) OrElse InStr(Delims, Mid(Texto, p + Len(Token), 1)) > 0) Then
+                Return Left(Texto, p - 1) & Nuevo & Mid(Texto, p + Len(Token))
+            End If
+            p = InStr(p + 1, Texto, Token)
+        Loop
+        Return Texto
+    End Function
+
     Sub erase_not_num()
 
         Dim cell As Excel.Range
+        Dim region As Excel.Range
+        Dim k As Integer
         ' CurrentRegion extends the named range to the surrounding block of non-empty cells.
-        For Each cell In wbCRT.Sheets("PreCoe").Range("the_real_range").CurrentRegion
+        region = wbCRT.Sheets("PreCoe").Range("the_real_range").CurrentRegion
+        ' Walking backwards keeps the cells still to visit in place when a deleted cell shifts others.
+        For k = region.Cells.Count To 1 Step -1
+            cell = region.Cells(k)
             cell.Activate()
             If Not IsNumeric(cell.Value) Then
                 cell.Delete()
             End If
-        Next cell
+        Next k
     End Sub
 End Module
 End Namespace
