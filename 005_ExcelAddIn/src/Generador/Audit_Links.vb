@@ -134,6 +134,7 @@ Module audit_links
         XL.Cells(7, 1).Select()
 
         XL.ActiveWindow.FreezePanes = True
+        XL.ScreenUpdating = True
 
         Exit Sub
 
