@@ -142,6 +142,7 @@ Partial Public Class UserControl2
         On Error Resume Next
         System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
         TIT.Text = "Titles & bullets"
+        T4.Visible = True
         indexSelected = 1
         ruta(indexSelected)
         ' If ArraYIma has fewer than ten entries, each missing index errors and is skipped, so
@@ -232,6 +233,7 @@ Partial Public Class UserControl2
         On Error Resume Next
         System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
         TIT.Text = "Cells format"
+        T4.Visible = True
         indexSelected = 2
         ruta(indexSelected)
         T1.ImageLocation = ArraYIma(1)
@@ -263,6 +265,7 @@ Partial Public Class UserControl2
         On Error Resume Next
         System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
         TIT.Text = "Format range"
+        T4.Visible = True
         indexSelected = 3
         ruta(indexSelected)
         T1.ImageLocation = ArraYIma(1)
@@ -295,10 +298,13 @@ Partial Public Class UserControl2
         T1.ImageLocation = ArraYIma(1)
         T2.ImageLocation = ArraYIma(10)
         T3.ImageLocation = ArraYIma(7)
+        T4.Visible = False
         T5.Visible = False
         T6.Visible = False
         T7.Visible = False
         T8.Visible = False
+        T9.Visible = False
+        T10.Visible = False
         Err.Clear()
     End Sub
 
@@ -315,6 +321,7 @@ Partial Public Class UserControl2
         On Error Resume Next
         System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
         TIT.Text = "Cells comment"
+        T4.Visible = True
         indexSelected = 4
         ruta(indexSelected)
         T1.ImageLocation = ArraYIma(1)
