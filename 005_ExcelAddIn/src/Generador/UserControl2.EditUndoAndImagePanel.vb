@@ -247,9 +247,9 @@ Partial Public Class UserControl2
     Private Sub cmd_next_arrows_Click()
         On Error Resume Next
         Control.CheckForIllegalCrossThreadCalls = False
-        ' Pages hold 25 pictures. CInt rounds, e.g. 60 files give 2 pages and 70 give 3.
+        ' Pages hold 25 pictures and a last partial page counts, e.g. 60 files give 3 pages and 70 give 3.
         Dim paginas As Integer = CInt(numFarrows / 25)
-        If paginas > paginas Then
+        If paginas * 25 < numFarrows Then
             paginas = paginas + 1
         Else
             paginas = paginas
@@ -299,7 +299,10 @@ Partial Public Class UserControl2
             pBoxName = Frame2.Controls("H" & j)
             pictureBx = CType(pBoxName, PictureBox)
             pictureBx.ImageLocation = Nothing
-            pictureBx.Image = System.Drawing.Image.FromStream(MyFileStream)
+            Dim MyMemStream As New System.IO.MemoryStream()
+            MyFileStream.CopyTo(MyMemStream)
+            MyMemStream.Position = 0
+            pictureBx.Image = System.Drawing.Image.FromStream(MyMemStream)
             MyFileStream.Close()
             ReDim Preserve currentpathImagArrow(j)
             currentpathImagArrow(j) = pathImagArrows(i)
@@ -313,13 +316,17 @@ Partial Public Class UserControl2
         myfile = Nothing
         myfile = New System.IO.FileStream(RutaReg & "\resources\image.gif", System.IO.FileMode.Open, IO.FileAccess.Read)
         ' Every PictureBox directly inside Frame2 gets the placeholder image.
-        For Each ctl In Frame2.Controls
-            If TypeName(ctl).ToString = "PictureBox" Then
-                Dim myLabel As PictureBox = ctl
-                myLabel.Image = System.Drawing.Image.FromStream(myfile)
-            End If
-        Next
-        myfile.Close()
+        Try
+            For Each ctl In Frame2.Controls
+                If TypeName(ctl).ToString = "PictureBox" Then
+                    Dim myLabel As PictureBox = ctl
+                    myfile.Position = 0
+                    myLabel.Image = System.Drawing.Image.FromStream(myfile)
+                End If
+            Next
+        Finally
+            myfile.Close()
+        End Try
     End Sub
 
     Private Sub btn_next_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_next.Click
