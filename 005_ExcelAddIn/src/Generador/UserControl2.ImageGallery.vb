@@ -14,10 +14,10 @@ Partial Public Class UserControl2
         ' Assigning the Double result of "/" to an Integer rounds it, and the check below raises
         ' it to a whole page count. Example: 31 / 24 = 1.29 gives 1, then 2; 40 / 24 = 1.67
         ' already rounds to 2.
-        Dim ndiv As Integer = numFarrows / 24
+        Dim ndiv As Integer = (numFarrows - 1) / 24
         Dim img As FileStream
 
-        If numFarrows / 24 > ndiv Then
+        If (numFarrows - 1) / 24 > ndiv Then
             ndiv = ndiv + 1
         Else
             ndiv = ndiv
@@ -56,136 +56,143 @@ Partial Public Class UserControl2
         Dim gg As Byte = g - 1
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 1)
-            H1.Image = Image.FromStream(img)
+            H1.Image = CopyImageFromStream(img)
             img.Close()
         End If
 
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 2)
-            H2.Image = Image.FromStream(img)
+            H2.Image = CopyImageFromStream(img)
             img.Close()
         End If
 
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 3)
-            H3.Image = Image.FromStream(img)
+            H3.Image = CopyImageFromStream(img)
             img.Close()
         End If
 
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 4)
-            H4.Image = Image.FromStream(img)
+            H4.Image = CopyImageFromStream(img)
             img.Close()
         End If
 
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 5)
-            H5.Image = Image.FromStream(img)
+            H5.Image = CopyImageFromStream(img)
             img.Close()
         End If
 
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 6)
-            H6.Image = Image.FromStream(img)
+            H6.Image = CopyImageFromStream(img)
             img.Close()
         End If
 
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 7)
-            H7.Image = Image.FromStream(img)
+            H7.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 8)
-            H8.Image = Image.FromStream(img)
+            H8.Image = CopyImageFromStream(img)
             img.Close()
         End If
 
 
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 9)
-            H9.Image = Image.FromStream(img)
+            H9.Image = CopyImageFromStream(img)
             img.Close()
         End If
 
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 10)
-            H10.Image = Image.FromStream(img)
+            H10.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 11)
-            H11.Image = Image.FromStream(img)
+            H11.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 12)
-            H12.Image = Image.FromStream(img)
+            H12.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 13)
-            H13.Image = Image.FromStream(img)
+            H13.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final <= UBound(arraygifs) Then
             img = functionNewFinal(g, 14)
-            H14.Image = Image.FromStream(img)
+            H14.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final < UBound(arraygifs) Then
             img = functionNewFinal(g, 15)
-            H15.Image = Image.FromStream(img)
+            H15.Image = CopyImageFromStream(img)
             img.Close()
         End If
 
         If final < UBound(arraygifs) Then
             img = functionNewFinal(g, 16)
-            H16.Image = Image.FromStream(img)
+            H16.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final < UBound(arraygifs) Then
             img = functionNewFinal(g, 17)
-            H17.Image = Image.FromStream(img)
+            H17.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final < UBound(arraygifs) Then
             img = functionNewFinal(g, 18)
-            H18.Image = Image.FromStream(img)
+            H18.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final < UBound(arraygifs) Then
             img = functionNewFinal(g, 19)
 
-            H19.Image = Image.FromStream(img)
+            H19.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final < UBound(arraygifs) Then
             img = functionNewFinal(g, 20)
-            H20.Image = Image.FromStream(img)
+            H20.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final < UBound(arraygifs) Then
             img = functionNewFinal(g, 21)
-            H21.Image = Image.FromStream(img)
+            H21.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final < UBound(arraygifs) Then
             img = functionNewFinal(g, 22)
-            H22.Image = Image.FromStream(img)
+            H22.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final < UBound(arraygifs) Then
             img = functionNewFinal(g, 23)
-            H23.Image = Image.FromStream(img)
+            H23.Image = CopyImageFromStream(img)
             img.Close()
         End If
         If final < UBound(arraygifs) Then
             img = functionNewFinal(g, 24)
-            H24.Image = Image.FromStream(img)
+            H24.Image = CopyImageFromStream(img)
             img.Close()
         End If
     End Sub
+
+    Private Function CopyImageFromStream(ByVal fs As FileStream) As Image
+        Dim ms As New MemoryStream()
+        fs.CopyTo(ms)
+        ms.Position = 0
+        Return Image.FromStream(ms)
+    End Function
 
     ''' <summary>
     ''' Maps a page slot to an index in arraygifs and advances the shared counter final. On page 1
@@ -352,7 +359,7 @@ Partial Public Class UserControl2
         aryFi = di.GetFiles("*.png")
         aryFi1 = di.GetFiles("*.emf")
 
-        If aryFi.Length = 0 Then aryFi = di.GetFiles("*.emf")
+        If aryFi.Length = 0 Then aryFi1 = di.GetFiles("*.emf")
 
         numF = 1
 
@@ -476,7 +483,7 @@ Partial Public Class UserControl2
 
         On Error Resume Next
 
-        Dim ind1 As Byte = 0
+        Dim ind1 As Integer = 0
         ' Button 8 is the balloon set; its pictures are inserted by the workbook macro rather than
         ' pasted.
         If Btn = 8 Then
