@@ -105,28 +105,49 @@ Public Class UsfChangeSource
         If InStr(SheetInitial, " ") Then SheetInitial = "'" & SheetInitial & "'"
         If InStr(SheetFinal, " ") Then SheetFinal = "'" & SheetFinal & "'"
 
-        Dim rngf As Excel.Range, a1 As String, fm As String, sheetn As String, rFormulas As String
+        Dim rngf As Excel.Range, a1 As String, fm As String, sheetn As String, rFormulas As String, ws As Excel.Worksheet
         If TheOption = 1 Then 'OPCION por Hipervinculo
             rFormulas = audit_links.Hold
             If rFormulas = "" Then Exit Sub
             sheetn = m_utilidades.XL.Range(rFormulas).Parent.Name 'Hoja que contiene la formula
             a1 = m_utilidades.XL.Range(rFormulas).Address
             fm = m_utilidades.XL.Sheets(sheetn).Range(a1).Formula
-            ' A plain substring replace rewrites every occurrence of the old name in this one
-            ' cell's formula.
-            m_utilidades.XL.Sheets(sheetn).Range(a1).Formula = Replace(fm, SheetInitial, SheetFinal)
+            ' Only references of the form OldName! that are not the tail of a longer sheet name
+            ' are rewritten in this one cell's formula.
+            m_utilidades.XL.Sheets(sheetn).Range(a1).Formula = ReplaceSheetRef(fm, SheetInitial, SheetFinal)
         ElseIf TheOption = 2 Then ' Hoja activa
             ' SpecialCells limits the replace to formula cells. When there are none it raises an
             ' error, On Error Resume Next skips it, and nothing changes.
             rngf = m_utilidades.XL.ActiveSheet.Cells.SpecialCells(Excel.XlCellType.xlCellTypeFormulas)
             rngf.Replace(SheetInitial, SheetFinal, Excel.XlLookAt.xlPart, Excel.XlSearchOrder.xlByRows, False)
         ElseIf TheOption = 3 Then ' Libro activo
-            m_utilidades.XL.Cells.Replace(SheetInitial, SheetFinal, Excel.XlLookAt.xlPart, Excel.XlSearchOrder.xlByRows, False)
+            For Each ws In m_utilidades.XL.ActiveWorkbook.Worksheets
+                rngf = Nothing
+                rngf = ws.Cells.SpecialCells(Excel.XlCellType.xlCellTypeFormulas)
+                If Not rngf Is Nothing Then rngf.Replace(SheetInitial, SheetFinal, Excel.XlLookAt.xlPart, Excel.XlSearchOrder.xlByRows, False)
+            Next
         ElseIf TheOption = 4 Then
-            rngf = m_utilidades.XL.Selection.Cells.SpecialCells(Excel.XlCellType.xlCellTypeFormulas)
-            rngf.Replace(SheetInitial, SheetFinal, Excel.XlLookAt.xlPart, Excel.XlSearchOrder.xlByRows, False)
+            If m_utilidades.XL.Selection.Cells.Count = 1 Then
+                If m_utilidades.XL.Selection.HasFormula Then m_utilidades.XL.Selection.Formula = Replace(CStr(m_utilidades.XL.Selection.Formula), SheetInitial, SheetFinal)
+            Else
+                rngf = m_utilidades.XL.Selection.Cells.SpecialCells(Excel.XlCellType.xlCellTypeFormulas)
+                rngf.Replace(SheetInitial, SheetFinal, Excel.XlLookAt.xlPart, Excel.XlSearchOrder.xlByRows, False)
+            End If
         End If
     End Sub
+
+    Private Function ReplaceSheetRef(ByVal fm As String, ByVal oldRef As String, ByVal newRef As String) As String
+        Dim p As Integer = InStr(fm, oldRef & "!")
+        Do While p > 0
+            If p = 1 OrElse Not (Char.IsLetterOrDigit(fm(p - 2)) OrElse fm(p - 2) = "_"c OrElse fm(p - 2) = "."c) Then
+                fm = Left(fm, p - 1) & newRef & Mid(fm, p + Len(oldRef))
+                p = InStr(p + Len(newRef), fm, oldRef & "!")
+            Else
+                p = InStr(p + 1, fm, oldRef & "!")
+            End If
+        Loop
+        Return fm
+    End Function
 
 End Class
 End Namespace
