@@ -49,6 +49,7 @@ Module audit_block_pre_dep
         ' Begin by initializing the CurrentColor
 
         CurrentColor = RGB(51, 153, 204)
+        Counter = 0
 
         rangestring = vbNullString
 
@@ -94,7 +95,7 @@ Module audit_block_pre_dep
         Err.Clear()
     End Sub
 
-    Public Sub ReformSelection(ByVal X As Integer, ByVal y As Long, ByVal xEnd As Integer, ByVal yEnd As Long)
+    Public Sub ReformSelection(ByRef X As Integer, ByRef y As Long, ByRef xEnd As Integer, ByRef yEnd As Long)
         Dim lastrow As Long
         Dim lastcol As Integer
 
@@ -125,7 +126,7 @@ Module audit_block_pre_dep
         XL.Range(XL.Cells(y, X), XL.Cells(yEnd, xEnd)).Select()
     End Sub
 
-    Public Sub SayLastCell(ByVal row As Long, ByVal col As Integer)
+    Public Sub SayLastCell(ByRef row As Long, ByRef col As Integer)
         Dim LastRow As Long
 
         LastRow = XL.ActiveSheet.UsedRange.Rows.Count
@@ -133,7 +134,7 @@ Module audit_block_pre_dep
         col = XL.ActiveSheet.Cells.SpecialCells(XL.xlCellTypeLastCell).Column
 
     End Sub
-    Public Sub GetPrecedentsString(ByVal R As Long, ByVal c As Integer, ByVal sprecedents As String)
+    Public Sub GetPrecedentsString(ByVal R As Long, ByVal c As Integer, ByRef sprecedents As String)
         On Error Resume Next
 
         sprecedents = ""
@@ -144,7 +145,7 @@ Module audit_block_pre_dep
         sprecedents = XL.Cells(R, c).DirectPrecedents.Address(, , XL.xlR1C1)
         Err.Clear()
     End Sub
-    Public Sub NextRange(ByVal pos As Integer, ByVal PrecedentsString As String, ByVal newr As Long, ByVal newc As Integer, ByVal newr2 As Long, ByVal newc2 As Integer, ByVal newpos As Integer)
+    Public Sub NextRange(ByVal pos As Integer, ByVal PrecedentsString As String, ByRef newr As Long, ByRef newc As Integer, ByRef newr2 As Long, ByRef newc2 As Integer, ByRef newpos As Integer)
         newr = 0
         newr2 = 0
         Dim i, stringLen, numEnd As Integer
@@ -299,7 +300,7 @@ Module audit_block_pre_dep
         InSelection = True
 
     End Function
-    Public Sub GetNumber(ByVal s As String, ByVal pos As Integer, ByVal Num As Long, ByVal newpos As Integer)
+    Public Sub GetNumber(ByVal s As String, ByVal pos As Integer, ByRef Num As Long, ByRef newpos As Integer)
         Dim c As Integer
         Dim substr As String
 
@@ -355,7 +356,7 @@ Module audit_block_pre_dep
             ' The colour is read before the fill pattern is set to none (-4142), because that step
             ' changes it. 16777215 is white.
             color = rng.Interior.Color
-            If color = 16777215 Then removableWhite = True
+            removableWhite = (color = 16777215)
             rng.Interior.Pattern = -4142
             If color >= 0 Then
                 If Not removableWhite Then rng.Interior.Color = color
