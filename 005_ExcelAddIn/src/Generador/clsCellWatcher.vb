@@ -6,7 +6,7 @@ Public Class clsCellWatcher
     ''' <summary>
     ''' Keeps EnableEvents unchanged while Clickeado is set; otherwise turns it back on.
     ''' </summary>
-    Public Sub CellWatcher_SheetSelectionChange()
+    Public Sub CellWatcher_SheetSelectionChange() Handles CellWatcher.SheetSelectionChange
         On Error Resume Next
         If Clickeado Then Exit Sub
         XL.EnableEvents = True
