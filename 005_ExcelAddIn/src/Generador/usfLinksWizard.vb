@@ -171,7 +171,7 @@ Saltos:
                 For Each rango In MyRng
                     ' "*.xls*" also matches .xlsx and .xlsm names.
                     If rango.Formula Like "*.xls*" Then
-                        If rango.Formula Like "[" Then
+                        If rango.Formula Like "*[[]*" Then
                             Cont = Cont + 1
                             ' The parallel arrays are 1-based and grow together, so index Cont
                             ' refers to the same cell in each.
@@ -206,7 +206,7 @@ Saltos:
                 If MyRng Is Nothing Then Continue For
                 For Each rango In MyRng
                     If (rango.Formula Like "*.xls*") Then
-                        If rango.Formula Like "[" Then
+                        If rango.Formula Like "*[[]*" Then
                             ' Only formulas whose text contains the name chosen in cboBooks are
                             ' kept.
                             If InStr(rango.Formula, cboBooks.Text) Then
@@ -240,8 +240,11 @@ Saltos:
         ReDim Preserve pos(Cont * 2)
         Counter = 0
         For dim1x = 1 To Cont
+            Counter = dim1x * 2 - 2
+            pos(Counter + 1) = InStr(ArrayFormulas(dim1x), "[") - 1
+            pos(Counter + 2) = InStr(ArrayFormulas(dim1x), "!") - 1
             For dim1y = 1 To Len(ArrayFormulas(dim1x))
-                If Mid(ArrayFormulas(dim1x), dim1y, 1) = "'" Then
+                If Mid(ArrayFormulas(dim1x), dim1y, 1) = "'" And Counter < dim1x * 2 Then
                     Counter = Counter + 1
                     pos(Counter) = dim1y
                 End If
@@ -416,7 +419,7 @@ Saltos:
 
         ' The Workbooks collection is 1-based, hence i + 1.
         For i = 0 To XL.Workbooks.Count - 1
-            ReDim Preserve ArrayWorkbooksOpen(XL.Workbooks.Count)
+            ReDim Preserve ArrayWorkbooksOpen(XL.Workbooks.Count - 1)
             ArrayWorkbooksOpen(i) = XL.Workbooks(i + 1).Name
         Next i
 
@@ -428,7 +431,7 @@ Saltos:
         Dim i As Integer, Shit As Excel.Worksheet
         On Error Resume Next
         cboSheet.Items.Clear()
-        ReDim Me.SheetName(XL.Sheets.Count)
+        ReDim Me.SheetName(XL.Worksheets.Count - 1)
 
         For Each Shit In XL.Worksheets
             Me.SheetName(i) = Shit.Name
@@ -760,7 +763,7 @@ Sigo:
         XL.ScreenUpdating = False
         Dim OldMode As Object = Nothing
         OldMode = XL.Calculation
-        XL.Calculation = XL.xlCalculationManual
+        XL.Calculation = Excel.XlCalculation.xlCalculationManual
         ' Cleared so ChargeInternalLinks rebuilds it with "All worksheets" first.
         lst_sht.Items.Clear()
 
@@ -934,6 +937,7 @@ Saltos:
         XL.Cells(7, 1).Select()
         XL.ActiveWindow.FreezePanes = True
 
+        XL.DisplayAlerts = True
         Exit Sub
 
 fin:
@@ -971,7 +975,8 @@ fin:
         End If
 
         If Mid(Textlst, Len(Textlst)) = "'" Then
-            Textlst = Mid(Textlst, Len(Textlst) - 1, 1)
+            Textlst = Mid(Textlst, 1, Len(Textlst) - 1)
+            If Mid(Textlst, 1, 1) = "'" Then Textlst = Mid(Textlst, 2)
         End If
 
         If Textlst <> "" And item = "" Then
@@ -1008,7 +1013,7 @@ TheLoop:
                 sumador = sumador + 1
                 ' Stepping back re-examines the row that moved into index i after the removal.
                 i = i - 1
-                If shtName = Nothing Or sumador > DataGridView1.Rows.Count Then
+                If shtName = Nothing Or i + 1 >= DataGridView1.Rows.Count Then
                     Exit Sub
                 End If
                 If Err.Number <> 0 Then GoTo TheLoop
@@ -1243,7 +1248,7 @@ Saltos:
         Else
             Call prcInternalLinks(False)
         End If
-        Me.DataGridView2.Rows.Clear()
+        Me.DataGridView1.Rows.Clear()
 
         If ZeroFormulasInternal = True Then
             GoTo fin
@@ -1319,7 +1324,10 @@ Saltos:
 
         ElseIf TheOption = 3 Then
 
-            XL.Cells.Replace(SheetInitial, SheetFinal, 2, 1, False, , False, False)
+            Dim sh As Excel.Worksheet
+            For Each sh In XL.ActiveWorkbook.Worksheets
+                sh.Cells.Replace(SheetInitial, SheetFinal, 2, 1, False, , False, False)
+            Next sh
 
         ElseIf TheOption = 4 Then
 
@@ -1344,7 +1352,7 @@ Saltos:
         Dim OpenFileName As String
 
         ' GetOpenFilename returns False when cancelled, which arrives here as the string "False".
-        OpenFileName = XL.GetOpenFilename("Excel files (*.xls),*.xls", , "Change source : " & ArrayFileNames(SelectedGridExt), , False)
+        OpenFileName = XL.GetOpenFilename("Excel files (*.xls),*.xls", , "Change source : " & ArrayFileNames(CInt(SelectedGridExt) + 1), , False)
 
         If OpenFileName = "False" Then Exit Sub
 
@@ -1693,7 +1701,7 @@ Saltos:
             ' FindAndBreakLink searches XL.Cells, which is the active sheet, so each sheet is
             ' selected first.
             sheet.Select()
-            FindAndBreakLink(".xls")
+            FindAndBreakLink("[*.xls*]")
             ' Alternating the label colour shows progress sheet by sheet.
             If Me.lblExternalLink.ForeColor = Color.Red Then
                 Me.lblExternalLink.ForeColor = Color.DarkOrange
@@ -1724,9 +1732,10 @@ Saltos:
     Public Sub FindAndBreakLink(ByVal strChain As String)
         Err.Clear()
         On Error GoTo moveon2
+        c = Nothing
 
         Do
-            ' xlPart matches strChain anywhere in the formula, so ".xls" also hits .xlsx and .xlsm
+            ' xlPart matches strChain anywhere in the formula, so ".xls*" also hits .xlsx and .xlsm
             ' references.
             XL.Cells.Find(strChain, XL.Cells(1, 1), Excel.XlFindLookIn.xlFormulas, Excel.XlLookAt.xlPart, Excel.XlSearchOrder.xlByRows, Excel.XlSearchDirection.xlNext, False, , False).Activate()
 
