@@ -119,9 +119,9 @@ Partial Public Class usfReferenceAnalyzer
                 Posicx = arr(i) - 1
 
                 ' A formula always starts with "=", so this backward scan from the character
-                ' before "!" stops at the latest operator, "(" or "=" in front of the
-                ' sheet-qualified reference. A comma is not a stop here.
-                Do Until Mid(Celda, Posicx, 1) = "+" Or Mid(Celda, Posicx, 1) = "-" Or Mid(Celda, Posicx, 1) = "*" Or Mid(Celda, Posicx, 1) = "/" Or Mid(Celda, Posicx, 1) = "^" Or Mid(Celda, Posicx, 1) = "(" Or Mid(Celda, Posicx, 1) = "="
+                ' before "!" stops at the latest operator, "(", "," or "=" in front of the
+                ' sheet-qualified reference.
+                Do Until Mid(Celda, Posicx, 1) = "+" Or Mid(Celda, Posicx, 1) = "-" Or Mid(Celda, Posicx, 1) = "*" Or Mid(Celda, Posicx, 1) = "/" Or Mid(Celda, Posicx, 1) = "^" Or Mid(Celda, Posicx, 1) = "(" Or Mid(Celda, Posicx, 1) = "," Or Mid(Celda, Posicx, 1) = "="
                     Posicx = Posicx - 1
                 Loop
                 DireccionCelda = Mid(Celda, Posicx + 1)
@@ -205,12 +205,14 @@ Partial Public Class usfReferenceAnalyzer
 
                 End If
 
+                Rng = Nothing
                 Rng = XL.Range(DireccionCelda)
                 ' Preserve on a two-dimensional array can only resize the last dimension, so rows
                 ' stay fixed at 0 to 1000. Rows past 1000 fail and are swallowed by On Error
                 ' Resume Next.
                 ReDim Preserve arrayData(1000, 4)
 
+                If Rng IsNot Nothing Then
                 For Each cel As excel.Range In Rng
                     ' Row layout: 0 text, 1 "F" (formula) or "I", 2 address, 3 sheet, 4 workbook.
                     ' It matches the SubItems indexes that Goto_cell and move_lv read.
@@ -221,6 +223,7 @@ Partial Public Class usfReferenceAnalyzer
                     arrayData(audit_general.kk, 4) = IIf(report = True, workb & "  (closed)", cel.Parent.Parent.Name)
                     audit_general.kk = audit_general.kk + 1
                 Next cel
+                End If
 
             Next i
         End If
@@ -268,7 +271,7 @@ Partial Public Class usfReferenceAnalyzer
             Next
             ' End(xlUp) from row 65536 finds the last filled cell in column A, so the new entry
             ' goes just below it.
-            sheetAudited.Cells(65536, 1).End(XL.xlUp).Offset(1, 0) = ReferenceBox.Text
+            sheetAudited.Cells(65536, 1).End(XlDirection.xlUp).Offset(1, 0).Value = ReferenceBox.Text
         End If
 
 ListCells:
