@@ -479,7 +479,7 @@ Partial Public Class usfReferenceAnalyzer
         If InStr(refSelectCell.Text, "!") > 0 Then
             sCell = refSelectCell.Text
         Else
-            sCell = NameSheet & "!" & refSelectCell.Text
+            sCell = "'" & NameSheet & "'!" & refSelectCell.Text
         End If
 
         sShortDescription = txtShortDescription.Text
