@@ -17,13 +17,13 @@ Partial Public Class usfReferenceAnalyzer
         If CeldaVacia = 1 Then Exit Sub
         If XL.ActiveWorkbook.Sheets("Model Navigator").Cells(1, 1).text = "" Then Exit Sub
         If lstOutput.Text = "" Then Exit Sub
-        If MsgBox("You want to quit the selected cell of 'Model Navigator'?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, NAME_ADDIN) = vbNo Then Exit Sub
+        If MsgBox("You want to quit the selected cell of 'Model Navigator'?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, NAME_ADDIN) = vbNo Then Exit Sub
         CeldaActiva = lstOutput.Text
         fila = 1
-        ' Scans until column 2 is empty and deletes only the first row whose column 4 text equals
-        ' the selected label. If no row matches, nothing changes.
+        ' Scans until column 2 is empty and deletes only the row of the selected entry, provided
+        ' its column 4 text equals the selected label. If no row matches, nothing changes.
         Do While XL.Sheets("Model Navigator").Cells(fila, 2).Value <> ""
-            If CeldaActiva = XL.Sheets("Model Navigator").Cells(fila, 4).text Then
+            If CeldaActiva = XL.Sheets("Model Navigator").Cells(fila, 4).text And fila = lstOutput.SelectedIndex + 1 Then
                 XL.Sheets("Model Navigator").Rows(fila & ":" & fila).Delete
                 txtcomments.Text = ""
                 reinicia_forms()
@@ -234,10 +234,10 @@ Partial Public Class usfReferenceAnalyzer
         'añado los datos guardados el array al listview
         Dim LstViewItem2 As Object
         ' Each row takes its text from lstInput and its subitems from lstInput_copy and
-        ' lstInputAddress at the same index. A value equal to the one just added ends the fill, so
-        ' later rows are not shown.
+        ' lstInputAddress at the same index. The fill ends at the first index past the end of
+        ' lstInput.
         For j = 0 To lstInput.Items.Count
-            If list_view_item2 = lstInput.Items(j).ToString Then
+            If list_view_item2 = lstInput.Items(j).ToString And lstInput.Items(j).ToString = Nothing Then
                 Exit Sub
             Else
                 list_view_item2 = lstInput.Items(j).ToString
@@ -311,11 +311,12 @@ Partial Public Class usfReferenceAnalyzer
 seguir1:
 
                 Next
-                ' The address list skips rows on its own condition. It stays index-aligned with
-                ' lstInput only when both loops skip the same rows.
+                ' The address list skips the same rows as the loop above, so it stays
+                ' index-aligned with lstInput.
                 For iFila1 = 0 To UBound(ArrayPuto1x)
                     Item = ArrayPuto11x(iFila1, 1)
-                    If Item = Nothing Then GoTo seguir2
+                    If ArrayPuto1x(iFila1, 0) = Nothing Then GoTo seguir2
+                    If Item = Nothing Then Item = 0
                     lstInputAddress.Items.Add(Item)
 seguir2:
                 Next
