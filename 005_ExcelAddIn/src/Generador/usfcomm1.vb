@@ -136,8 +136,9 @@ Public Class usfcomm1
         ' rows 1 to 4, because row 5 is empty.
         sht.Cells(7, 1).CurrentRegion.Select()
         Casillas()
-        sht.Cells(6, 1).Select() 'nos pone en el lugar de la cabecera sobre el que se trabajará 
+        sht.Cells(7, 1).Select() 'nos pone justo debajo de la cabecera sobre la que se trabajará 
         XL.ActiveWindow.FreezePanes = True 'inmoviliza los títulos de las columas para que no salgan en el resto de hojas del libro
+        XL.ScreenUpdating = True
         Exit Sub
 KO:
         Err.Clear()
