@@ -15,8 +15,8 @@ Module xmb_dec_formula
     Public ArrayIndicatore() As String
 
     Public Sub click_io()
-        Dim SelectedCell As Excel.Range = audit_general.wbCRT.Sheets("PreCoe").Range("A1")
-        If Not IsRange(SelectedCell.Address) Then 'Check that a single cell is selected
+        Dim SelectedCell As Excel.Range = TryCast(XL.Selection, Excel.Range)
+        If SelectedCell Is Nothing OrElse SelectedCell.Cells.CountLarge <> 1 OrElse Not IsRange(SelectedCell.Address) Then 'Check that a single cell is selected
             MsgBox("Select a single cell.", vbExclamation)
             Exit Sub
         End If
@@ -88,6 +88,8 @@ InternernalLinks:
                     GoTo err_prcDecomposeFormula
                 End If
             End If
+            On Error GoTo -1
+            On Error GoTo err_prcDecomposeFormula
             'Fórmulas con enlaces internos
             LengthFormula = ActiveCell.Formula
             prcInternalLinks(LengthFormula, the_rows, the_col, the_sheet, strFormulaAux)
@@ -216,7 +218,7 @@ SearchLinksAgain:  'Flag para buscar nuevos links internos
         On Error GoTo SalirReplaceInternalLinks
         ' If ArrayIndicatore was never sized, this index raises an error and the handler exits.
         If Len(ArrayIndicatore(0)) > 0 Then
-            For I = 0 To UBound(ArrayIndicatore)
+            For I = UBound(ArrayIndicatore) To 0 Step -1
                 NuevaFormula = Replace(NuevaFormula, "xxx" & I, ArrayIndicatore(I))
             Next
         End If
@@ -283,7 +285,9 @@ SalirReplaceInternalLinks:
         Dim values As Excel.Range
 
         values = audit_general.wbCRT.Sheets("PreCoe").Range("the_real_range").CurrentRegion
-        For Each cell In values
+        Dim idx As Integer
+        For idx = values.Cells.Count To 1 Step -1
+            cell = values.Cells(idx)
             cell.Activate()
             If Not IsNumeric(cell.Value) Then
                 cell.Delete()
