@@ -41,7 +41,6 @@ Public Class AddinEntry
 
 
     Public Sub MoveBook(ByVal FileToMove As String, ByVal MoveLocation As String)
-        On Error Resume Next
         System.IO.File.Move(FileToMove, MoveLocation)
     End Sub
     Public Function ScreenHeight()

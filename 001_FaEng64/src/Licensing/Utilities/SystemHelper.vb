@@ -61,7 +61,6 @@ Public Class SystemHelper
         IO.File.Delete(Thepath)
     End Sub
     Public Sub MoveBook(ByVal FileToMove As String, ByVal MoveLocation As String)
-        On Error Resume Next
         IO.File.Move(FileToMove, MoveLocation)
 
     End Sub
