@@ -120,9 +120,11 @@ Public Class usf_comm
 
         Casillas()
 
-        sht.Cells(6, 1).Select()
-        ' With A6 selected, rows 1 to 5 stay frozen and no columns are frozen.
+        sht.Cells(7, 1).Select()
+        ' With A7 selected, rows 1 to 6, the headers among them, stay frozen and no columns are
+        ' frozen.
         XL.ActiveWindow.FreezePanes = True
+        XL.ScreenUpdating = True
         Exit Sub
 vvv:
         Err.Clear()
