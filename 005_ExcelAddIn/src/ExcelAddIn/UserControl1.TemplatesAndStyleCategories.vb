@@ -120,6 +120,7 @@ Partial Public Class UserControl1
         On Error Resume Next
         Control.CheckForIllegalCrossThreadCalls = False
         TIT.Text = "Titles & bullets"
+        T4.Visible = True
         indexSelected = 1
         ruta(indexSelected)
         ' Indexes 1 to 10 of ArraYIma are used. A missing entry raises an error that is skipped,
@@ -215,6 +216,7 @@ Partial Public Class UserControl1
         On Error Resume Next
         Control.CheckForIllegalCrossThreadCalls = False
         TIT.Text = "Cells format"
+        T4.Visible = True
         indexSelected = 2
         ruta(indexSelected)
 
@@ -245,6 +247,7 @@ Partial Public Class UserControl1
         On Error Resume Next
         Control.CheckForIllegalCrossThreadCalls = False
         TIT.Text = "Format range"
+        T4.Visible = True
         indexSelected = 3
         ruta(indexSelected)
 
@@ -279,10 +282,13 @@ Partial Public Class UserControl1
         T2.ImageLocation = ArraYIma(10)
         T3.ImageLocation = ArraYIma(7)
 
+        T4.Visible = False
         T5.Visible = False
         T6.Visible = False
         T7.Visible = False
         T8.Visible = False
+        T9.Visible = False
+        T10.Visible = False
         Err.Clear()
     End Sub
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
@@ -297,6 +303,7 @@ Partial Public Class UserControl1
         On Error Resume Next
         Control.CheckForIllegalCrossThreadCalls = False
         TIT.Text = "Cells comment"
+        T4.Visible = True
         indexSelected = 4
         ruta(indexSelected)
         T1.ImageLocation = ArraYIma(1)
