@@ -54,10 +54,11 @@ Partial Public Class UserControl1
         Dim v As Integer
         Dim m1 As Integer
         Dim D As Integer
-        ' Rounds to nearest, ties to even: numFarrows 38 gives 1.52, so 2 pages of 25.
+        ' Rounds to nearest, ties to even, and a last partial page counts: numFarrows 30 gives 1.2,
+        ' so 2 pages of 25.
         v = (numFarrows / 25)
 
-        If v > v Then
+        If v * 25 < numFarrows Then
             v = v + 1
         Else
             v = v
@@ -139,14 +140,17 @@ Partial Public Class UserControl1
         x = RutaReg & "\resources\image.gif"
         fs = New IO.FileStream(x, IO.FileMode.Open, IO.FileAccess.Read)
 
-        For Each c In Me.Frame2.Controls
-            If TypeName(c).ToString = "PictureBox" Then
-                Dim U2 As PictureBox = DirectCast(c, PictureBox)
-                U2.Image = Image.FromStream(fs)
-            End If
-        Next
-
-        fs.Close()
+        Try
+            For Each c In Me.Frame2.Controls
+                If TypeName(c).ToString = "PictureBox" Then
+                    Dim U2 As PictureBox = DirectCast(c, PictureBox)
+                    fs.Position = 0
+                    U2.Image = CopyImageFromStream(fs)
+                End If
+            Next
+        Finally
+            fs.Close()
+        End Try
     End Sub
     Private Sub btn_next_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_next.Click
 
@@ -172,83 +176,83 @@ Partial Public Class UserControl1
         Dim fs As IO.FileStream = Nothing
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\1.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H1.Image = Image.FromStream(fs)
+        H1.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\2.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H2.Image = Image.FromStream(fs)
+        H2.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\3.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H3.Image = Image.FromStream(fs)
+        H3.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\4.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H4.Image = Image.FromStream(fs)
+        H4.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\5.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H5.Image = Image.FromStream(fs)
+        H5.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\6.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H6.Image = Image.FromStream(fs)
+        H6.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\7.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H7.Image = Image.FromStream(fs)
+        H7.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\8.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H8.Image = Image.FromStream(fs)
+        H8.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\9.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H9.Image = Image.FromStream(fs)
+        H9.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\10.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H10.Image = Image.FromStream(fs)
+        H10.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\11.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H11.Image = Image.FromStream(fs)
+        H11.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\12.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H12.Image = Image.FromStream(fs)
+        H12.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\13.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H13.Image = Image.FromStream(fs)
+        H13.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\14.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H14.Image = Image.FromStream(fs)
+        H14.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\15.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H15.Image = Image.FromStream(fs)
+        H15.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\16.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H16.Image = Image.FromStream(fs)
+        H16.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\17.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H17.Image = Image.FromStream(fs)
+        H17.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\18.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H18.Image = Image.FromStream(fs)
+        H18.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\19.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H19.Image = Image.FromStream(fs)
+        H19.Image = CopyImageFromStream(fs)
         fs.Close()
 
         fs = New IO.FileStream(RutaReg & "\resources\ballons\20.gif", IO.FileMode.Open, IO.FileAccess.Read)
-        H20.Image = Image.FromStream(fs)
+        H20.Image = CopyImageFromStream(fs)
         fs.Close()
 
 
@@ -262,11 +266,12 @@ Partial Public Class UserControl1
         Dim v As Integer
         Dim m1 As Integer
 
-        ' Assigning the Double quotient to an Integer rounds to nearest, ties to even; a quotient
-        ' above the rounded count adds the last, partial page: numFarrows 31 gives 1.29, so 2 pages.
-        v = (numFarrows / 24)
+        ' numFarrows is one above the file count. Assigning the Double quotient to an Integer rounds
+        ' to nearest, ties to even; a quotient above the rounded count adds the last, partial page:
+        ' 31 files give 1.29, so 2 pages.
+        v = ((numFarrows - 1) / 24)
 
-        If numFarrows / 24 > v Then
+        If (numFarrows - 1) / 24 > v Then
             v = v + 1
         Else
             v = v
@@ -320,20 +325,20 @@ Partial Public Class UserControl1
         If final <= UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 1)
-            H1.Image = Image.FromStream(fs)
+            H1.Image = CopyImageFromStream(fs)
             fs.Close()
         End If
 
         If final <= UBound(arraygifs) Then
             fs = functionNewFinal(g, 2)
-            H2.Image = Image.FromStream(fs)
+            H2.Image = CopyImageFromStream(fs)
             fs.Close()
         End If
 
 
         If final <= UBound(arraygifs) Then
             fs = functionNewFinal(g, 3)
-            H3.Image = Image.FromStream(fs)
+            H3.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -341,7 +346,7 @@ Partial Public Class UserControl1
         If final <= UBound(arraygifs) Then
             fs = functionNewFinal(g, 4)
 
-            H4.Image = Image.FromStream(fs)
+            H4.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -349,7 +354,7 @@ Partial Public Class UserControl1
         If final <= UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 5)
-            H5.Image = Image.FromStream(fs)
+            H5.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -357,7 +362,7 @@ Partial Public Class UserControl1
         If final <= UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 6)
-            H6.Image = Image.FromStream(fs)
+            H6.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -365,7 +370,7 @@ Partial Public Class UserControl1
         If final <= UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 7)
-            H7.Image = Image.FromStream(fs)
+            H7.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -374,7 +379,7 @@ Partial Public Class UserControl1
 
 
             fs = functionNewFinal(g, 8)
-            H8.Image = Image.FromStream(fs)
+            H8.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -383,7 +388,7 @@ Partial Public Class UserControl1
         If final <= UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 9)
-            H9.Image = Image.FromStream(fs)
+            H9.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -392,7 +397,7 @@ Partial Public Class UserControl1
 
 
             fs = functionNewFinal(g, 10)
-            H10.Image = Image.FromStream(fs)
+            H10.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -402,7 +407,7 @@ Partial Public Class UserControl1
 
 
             fs = functionNewFinal(g, 11)
-            H11.Image = Image.FromStream(fs)
+            H11.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -412,7 +417,7 @@ Partial Public Class UserControl1
 
 
             fs = functionNewFinal(g, 12)
-            H12.Image = Image.FromStream(fs)
+            H12.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -421,7 +426,7 @@ Partial Public Class UserControl1
         If final <= UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 13)
-            H13.Image = Image.FromStream(fs)
+            H13.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -429,7 +434,7 @@ Partial Public Class UserControl1
         If final <= UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 14)
-            H14.Image = Image.FromStream(fs)
+            H14.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -439,7 +444,7 @@ Partial Public Class UserControl1
         If final < UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 15)
-            H15.Image = Image.FromStream(fs)
+            H15.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -447,7 +452,7 @@ Partial Public Class UserControl1
         If final < UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 16)
-            H16.Image = Image.FromStream(fs)
+            H16.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -455,7 +460,7 @@ Partial Public Class UserControl1
         If final < UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 17)
-            H17.Image = Image.FromStream(fs)
+            H17.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -463,7 +468,7 @@ Partial Public Class UserControl1
         If final < UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 18)
-            H18.Image = Image.FromStream(fs)
+            H18.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -472,7 +477,7 @@ Partial Public Class UserControl1
         If final < UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 19)
-            H19.Image = Image.FromStream(fs)
+            H19.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -480,7 +485,7 @@ Partial Public Class UserControl1
         If final < UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 20)
-            H20.Image = Image.FromStream(fs)
+            H20.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -489,7 +494,7 @@ Partial Public Class UserControl1
         If final < UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 21)
-            H21.Image = Image.FromStream(fs)
+            H21.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -498,7 +503,7 @@ Partial Public Class UserControl1
 
 
             fs = functionNewFinal(g, 22)
-            H22.Image = Image.FromStream(fs)
+            H22.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -506,7 +511,7 @@ Partial Public Class UserControl1
         If final < UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 23)
-            H23.Image = Image.FromStream(fs)
+            H23.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
@@ -514,13 +519,20 @@ Partial Public Class UserControl1
         If final < UBound(arraygifs) Then
 
             fs = functionNewFinal(g, 24)
-            H24.Image = Image.FromStream(fs)
+            H24.Image = CopyImageFromStream(fs)
             fs.Close()
 
         End If
 
 
     End Sub
+
+    Private Function CopyImageFromStream(ByVal fs As IO.FileStream) As Image
+        Dim ms As New IO.MemoryStream()
+        fs.CopyTo(ms)
+        ms.Position = 0
+        Return Image.FromStream(ms)
+    End Function
 
     ''' <summary>
     ''' Pages continue from where the last one stopped. On page 1, final is set to the slot number,
@@ -676,7 +688,7 @@ Partial Public Class UserControl1
         Dim files1() As System.IO.FileInfo = dir.GetFiles("*.emf")
         If files.Length = 0 Then
 
-            files = dir.GetFiles("*.emf")
+            files1 = dir.GetFiles("*.emf")
         End If
         numF = 1
         For Each file As IO.FileInfo In files

@@ -63,7 +63,7 @@ Partial Public Class UserControl1
     End Sub
     Sub MPasteI(ByVal ind As Byte)
         On Error Resume Next
-        Dim idx As Byte
+        Dim idx As Integer
 
         idx = 0
         ' Btn 8 is the balloon set; those tags go to a workbook macro instead of pasting a
@@ -149,7 +149,7 @@ Partial Public Class UserControl1
 
     End Sub
 
-    Sub paste_insheet_arrow(ByVal tagx As Byte)
+    Sub paste_insheet_arrow(ByVal tagx As Integer)
         On Error Resume Next
         ' Clearing Excel's copy mode and the Windows clipboard first means the Paste below can
         ' only take the picture just cut.
