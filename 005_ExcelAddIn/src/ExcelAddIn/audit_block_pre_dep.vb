@@ -52,6 +52,7 @@ Module audit_block_pre_dep
         Call ReformSelection(topr, r, botC, botr)
 
         CurrentColor = RGB(51, 153, 204)
+        Counter = 0
 
         myS = vbNullString
 
