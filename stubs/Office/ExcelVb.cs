@@ -514,10 +514,12 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         // ---- find, replace, copy, delete ----
+        /// <summary>* and ? in what stand for any text and any one character, as in Excel's Find.</summary>
         private static bool Matches(string text, string what, bool whole, bool matchCase)
         {
-            var cmp = matchCase ? StringComparison.Ordinal : StringComparison.OrdinalIgnoreCase;
-            return whole ? string.Equals(text, what, cmp) : text.IndexOf(what, cmp) >= 0;
+            string pattern = Regex.Escape(what).Replace(@"\*", ".*").Replace(@"\?", ".");
+            if (whole) pattern = "^" + pattern + "$";
+            return Regex.IsMatch(text, pattern, (matchCase ? RegexOptions.None : RegexOptions.IgnoreCase) | RegexOptions.Singleline);
         }
 
         private string Look(IXLCell c, bool formulas)

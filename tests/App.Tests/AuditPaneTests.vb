@@ -361,6 +361,29 @@ Public Class AuditPaneTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub LinkManagerBreakingAllExternalLinksLeavesOtherFormulasNamingAWorkbook()
+        Dim file = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".xlsx")
+        Dim b As Excel.Workbook = h.App.Workbooks.Add()
+        b.Sheets(1).Range("A1").Value = 4
+        b.SaveAs(file)
+        b.Close()
+        sh.Parent.Activate()
+        sh.Range("C1").Value = "='" & Path.GetDirectoryName(file) & Path.DirectorySeparatorChar & "[" & Path.GetFileName(file) & "]Sheet1'!A1+1"
+        sh.Range("D1").Value = "=LEN(""a.xls"")"
+        h.Answering(Sub() Press(p.cmd_Linkmanager))
+        Dim w = Application.OpenForms.OfType(Of ExcelAddIn.usfLinksWizard)().Single()
+        Try
+            w.CmbBreakLink.SelectedIndex = 2
+            h.Answering(Sub() Press(w.btn_break))
+            Assert.False(sh.Range("C1").HasFormula)
+            Assert.Equal(5.0, sh.Range("C1").Value)
+            Assert.True(sh.Range("D1").HasFormula)
+        Finally
+            w.Close()
+        End Try
+    End Sub
+
     ''' <summary>Types the file's full name in the open dialog and opens it.</summary>
     Private Shared Sub ChooseFile(f As Form, file As String)
         Dim all As New List(Of Control)

@@ -84,6 +84,7 @@ Public Class usfLinksWizard
         If HaveTooManyWbksOpened() Then
             If MsgBox("Be sure that all of links to external files are recognized, closing all rest of workbooks." & vbCrLf & "Do you desire to continue, anyway?", vbQuestion + vbYesNo) = vbNo Then
                 Me.Close()
+                Exit Sub
             End If
         End If
         InitView1()
@@ -381,7 +382,7 @@ Public Class usfLinksWizard
         Dim book() As String = Nothing
         Dim i As Integer
         For i = 0 To (XL.Workbooks.Count - 1)
-            ReDim Preserve book(0 To XL.Workbooks.Count)
+            ReDim Preserve book(0 To XL.Workbooks.Count - 1)
             book(i) = XL.Workbooks(i + 1).Name
 
         Next
@@ -396,7 +397,7 @@ Public Class usfLinksWizard
         Dim sht As Worksheet
         On Error Resume Next
         cboSheet.Items.Clear()
-        ReDim SheetName(XL.Sheets.Count - 1)
+        ReDim SheetName(XL.Worksheets.Count - 1)
         For Each sht In XL.Worksheets
             SheetName(h) = sht.Name
             h = h + 1
@@ -885,6 +886,7 @@ XYZ:
         If Textlst = "" And Rr1 = "" Then Textlst = lst_sht.Items(1).text
         If Mid$(Textlst, Len(Textlst)) = "'" Then
             Textlst = Mid$(Textlst, 1, Len(Textlst) - 1)
+            If Mid$(Textlst, 1, 1) = "'" Then Textlst = Mid$(Textlst, 2)
         End If
         If Textlst <> "" And Rr1 = "" Then Rr1 = Textlst
 1:
@@ -913,7 +915,7 @@ XYZ:
                 ' Stepping the index back makes the loop test the row that moved up into the
                 ' removed row's place.
                 su_indice = su_indice - 1
-                If new_array = Nothing Or yy > DataGridView1.Rows.Count Then Exit Sub
+                If new_array = Nothing Or su_indice + 1 >= DataGridView1.Rows.Count Then Exit Sub
                 If Err.Number Then GoTo 1
             End If
 
@@ -1290,7 +1292,7 @@ ext:
         Err.Clear()
     End Sub
     Private Sub DataGridView2_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView2.SelectionChanged
-        SelectedGridExt = DataGridView2.CurrentRow.Index
+        If DataGridView2.CurrentRow IsNot Nothing Then SelectedGridExt = DataGridView2.CurrentRow.Index
     End Sub
     Private Sub cmdOpenLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOpenLink.Click
         cmdOpenLink_Click()
@@ -1461,7 +1463,7 @@ der:
         ' Each sheet is selected in turn because FindAndBreakLink searches the active sheet only.
         For Each NewSheet In XL.Sheets
             NewSheet.Select()
-            FindAndBreakLink(".xls")
+            FindAndBreakLink("[*.xls*]")
             ' The label colour alternates per sheet to show progress.
             If lblExternalLink.ForeColor = Color.Red Then
                 lblExternalLink.ForeColor = Color.DarkOrange
