@@ -78,9 +78,9 @@ L0:
         ' scan ends at the first row whose column 2 is empty.
         GoTo Ver
 Reinicia:
-        ' Only the first row whose column 4 text matches the selected name is deleted; a later
-        ' duplicate stays.
-        If textz = XL.Sheets("Model Navigator").Cells(ctr, 4).text Then
+        ' Only the selected entry's row is deleted, provided its column 4 text matches the
+        ' selected name.
+        If textz = XL.Sheets("Model Navigator").Cells(ctr, 4).text And ctr = lstOutput.SelectedIndex + 1 Then
             ' Deleting the whole row shifts later bookmarks up, so rows 1 to CeldaVacia - 1 stay
             ' contiguous and the lists rebuilt just after stay aligned with sheet rows.
             XL.Sheets("Model Navigator").Rows(CStr(ctr) & ":" & CStr(ctr)).Delete
@@ -269,9 +269,8 @@ Ver:
         Dim ctr0 As Integer
         For ctr0 = 0 To lstInput.Items.Count
 
-            ' A name equal to the previous one ends the fill, so of two adjacent watches with the
-            ' same name only the first is shown.
-            If texto = lstInput.Items(ctr0).ToString Then Exit Sub
+            ' The fill ends at the first index past the end of lstInput.
+            If texto = lstInput.Items(ctr0).ToString And lstInput.Items(ctr0).ToString = Nothing Then Exit Sub
             texto = lstInput.Items(ctr0).ToString
 
             LI = ListView2.Items.Add(texto)
@@ -343,12 +342,13 @@ Ver:
 Salta1:
             Next Ctr
 
-            ' This loop skips its own empty entries independently, so input addresses line up with
-            ' lstInput only where both arrays are empty in the same rows.
+            ' This loop skips the same rows as the loop above, so input addresses line up with
+            ' lstInput.
             For Ctr = 0 To UBound(ArrayPuto1x)
                 Dim v As String
                 v = ArrayPuto11x(Ctr, 1)
-                If v = Nothing Then GoTo Salta11
+                If ArrayPuto1x(Ctr, 0) = Nothing Then GoTo Salta11
+                If v = Nothing Then v = CStr(0)
                 lstInputAddress.Items.Add(v)
 Salta11:
             Next Ctr
@@ -440,7 +440,8 @@ Salta1:
             For Ctr = 0 To UBound(ArrayPuto1x)
                 Dim v As String
                 v = ArrayPuto11x(Ctr, 1)
-                If v = Nothing Then GoTo Salta11
+                If ArrayPuto1x(Ctr, 0) = Nothing Then GoTo Salta11
+                If v = Nothing Then v = CStr(0)
                 lstInputAddress.Items.Add(v)
 Salta11:
             Next Ctr

@@ -136,11 +136,13 @@ Partial Public Class usfReferenceAnalyzer
                     End If
                 Next ixxx
 
+                rng = Nothing
                 rng = XL.Range(sheetCita)
                 ' arrayData always keeps 1001 rows by 5 columns, and kk is the next row to fill.
                 ' Writes past row 1000 fail, and On Error Resume Next drops them silently.
                 ReDim Preserve arrayData(1000, 4)
 
+                If rng IsNot Nothing Then
                 For Each cel In rng
                     ' Columns hold: 0 the shown text, 1 "F" for a formula or "I" for an input, 2
                     ' the relative A1 address, 3 the sheet, 4 the workbook. Goto_cell and move_lv
@@ -152,6 +154,7 @@ Partial Public Class usfReferenceAnalyzer
                     arrayData(kk, 4) = IIf(xpar, AD & "  (closed)", cel.Parent.Parent.Name)
                     kk = kk + 1
                 Next cel
+                End If
 
             Next i
         End If
