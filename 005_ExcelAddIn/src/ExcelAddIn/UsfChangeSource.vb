@@ -133,7 +133,7 @@ Public Class UsfChangeSource
             xcvcv = XL.Range(CellRange).Parent.Name
             CellRange = XL.Range(CellRange).Address
             Theform = XL.Sheets(xcvcv).Range(CellRange).Formula
-            XL.Sheets(xcvcv).Range(CellRange).Formula = Replace(Theform, SheetInitial & "!", SheetFinal & "!")
+            XL.Sheets(xcvcv).Range(CellRange).Formula = ReplaceSheetRef(Theform, SheetInitial, SheetFinal)
         Else
             If TheOption = 2 Then
                 ' SpecialCells limits the replace to formula cells, so constants holding the same
@@ -146,7 +146,9 @@ Public Class UsfChangeSource
             End If
             If TheOption = 3 Then
                 For Each wsAll As Worksheet In XL.ActiveWorkbook.Worksheets
-                    wsAll.Cells.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
+                    lolog = Nothing
+                    lolog = wsAll.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
+                    If Not lolog Is Nothing Then lolog.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
                 Next
             ElseIf TheOption = 4 Then
                 If XL.Selection.Cells.Count = 1 Then
@@ -159,5 +161,20 @@ Public Class UsfChangeSource
             End If
         End If
     End Sub
+
+    Private Function ReplaceSheetRef(ByVal fm As String, ByVal oldRef As String, ByVal newRef As String) As String
+        ' Only references of the form OldName! that are not the tail of a longer sheet name are
+        ' rewritten.
+        Dim p As Integer = InStr(fm, oldRef & "!")
+        Do While p > 0
+            If p = 1 OrElse Not (Char.IsLetterOrDigit(fm(p - 2)) OrElse fm(p - 2) = "_"c OrElse fm(p - 2) = "."c) Then
+                fm = Mid(fm, 1, p - 1) & newRef & Mid(fm, p + Len(oldRef))
+                p = InStr(p + Len(newRef), fm, oldRef & "!")
+            Else
+                p = InStr(p + 1, fm, oldRef & "!")
+            End If
+        Loop
+        Return fm
+    End Function
 End Class
 End Namespace
