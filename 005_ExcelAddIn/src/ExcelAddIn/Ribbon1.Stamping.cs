@@ -38,6 +38,7 @@ namespace ExcelAddIn
                             button_seal.Image = new Bitmap(fs);
                             Form1 showInformation = new Form1();
                             showInformation.ShowDialog("電子印鑑ファイルを読み込みました", button_seal.Image);
+                            showInformation.Dispose();
                         }
                     }
                 }
@@ -75,6 +76,7 @@ namespace ExcelAddIn
                             Bitmap stemp = new Bitmap(fs);
                             Form2 showInformation = new Form2();
                             showInformation.ShowDialog("電子サインファイルを読み込みました", stemp);
+                            showInformation.Dispose();
                         }
                     }
                 }

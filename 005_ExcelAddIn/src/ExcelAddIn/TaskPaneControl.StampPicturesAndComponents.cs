@@ -71,6 +71,7 @@ namespace ExcelAddIn
                             Bitmap img = new Bitmap(fs);
                             Form1 f1 = new Form1();
                             f1.ShowDialog("電子印鑑ファイルを読み込みました", img);
+                            f1.Dispose();
 
                             var p = 0.8;
                             int width = (int)(img.Width * p);
@@ -136,6 +137,7 @@ namespace ExcelAddIn
 
                             Form2 f2 = new Form2();
                             f2.ShowDialog("電子サインファイルを読み込みました", img);
+                            f2.Dispose();
 
                             //描画する画像の高さを20にする
                             var height = 20;

@@ -29,6 +29,7 @@ Module audit_links
         Formulario = New usfLinksWizard
         ' ShowDialog blocks until the wizard closes.
         Formulario.ShowDialog()
+        Formulario.Dispose()
         Formulario = Nothing
     End Sub
 

@@ -999,7 +999,7 @@ err_1:
         reddAux = audit_general.XL.Range(OtroSaleAddress)
         redd2 = audit_general.XL.Intersect(redd, reddAux)
         If Not redd2 Is Nothing Then
-            If MsgBox("Perhaps the chosen range to paste the results will cause circular reference. Do you wish to proceed anyway?", vbQuestion + vbYesNo + vbCritical) = vbNo Then
+            If MsgBox("Perhaps the chosen range to paste the results will cause circular reference. Do you wish to proceed anyway?", vbQuestion + vbYesNo) = vbNo Then
                 MsgBox("Select the upper-left cell to begin to paste the results.", vbInformation)
                 refPasteTheResults.Text = ""
                 refPasteTheResults.Select()
