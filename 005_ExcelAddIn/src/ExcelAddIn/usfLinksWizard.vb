@@ -875,7 +875,6 @@ XYZ:
     ''' </summary>
     Public Sub selecte_list_hojas()
 
-        Dim yy As Integer
         Dim su_indice As Object
         su_indice = Nothing
         Dim new_array As String
@@ -911,7 +910,6 @@ XYZ:
                 DataGridView1.Rows.Remove(DataGridView1.Rows.Item(su_indice))
                 Me.DataGridView1.Refresh()
                 Me.DataGridView1.Update()
-                yy = yy + 1
                 ' Stepping the index back makes the loop test the row that moved up into the
                 ' removed row's place.
                 su_indice = su_indice - 1
