@@ -109,8 +109,8 @@ Partial Public Class usfReferenceAnalyzer
         On Error Resume Next
 
         If lblPreDep.Text = "P" Then
-            ' The stored range is what the colour dialog opened at 134 works on. If there are no
-            ' precedents, the error leaves the previous range and the dialog is not opened.
+            ' The stored range is what the colour dialog of show_usfColor works on. If there are
+            ' no precedents, the error leaves the previous range and the dialog is not opened.
             rngPreColor = XL.Range(ReferenceBox.Text).DirectPrecedents
         ElseIf lblPreDep.Text = "D" Then
             rngDepColor = XL.Range(ReferenceBox.Text).DirectDependents
