@@ -93,9 +93,9 @@ Public Class UsfChangeSource
         If SheetInitial = SheetFinal Then
             Exit Sub
         Else
-            Dim uljk As MsgBoxResult
-            uljk = MsgBox("Are you sure to want to change the internal link(s)?", MsgBoxStyle.YesNo + MsgBoxStyle.Question)
-            If uljk = MsgBoxResult.No Then
+            Dim answer As MsgBoxResult
+            answer = MsgBox("Are you sure to want to change the internal link(s)?", MsgBoxStyle.YesNo + MsgBoxStyle.Question)
+            If answer = MsgBoxResult.No Then
                 Exit Sub
             End If
         End If
@@ -111,9 +111,8 @@ Public Class UsfChangeSource
     Public Sub ReplaceFormulas(ByVal SheetInitial As String, ByVal SheetFinal As String, ByVal TheOption As Byte)
         On Error Resume Next
         Dim Theform As String
-        Dim xcvcv As String
-        Dim bnmbmn As Integer
-        Dim lolog As Range
+        Dim sheetName As String
+        Dim formulaCells As Range
         ' Excel writes a sheet name that contains spaces in quotes, so "Q1 Data" becomes "'Q1
         ' Data'" to match the formula text, such as 'Q1 Data'!A1.
         If InStr(SheetInitial, " ") <> 0 Then
@@ -130,34 +129,34 @@ Public Class UsfChangeSource
             End If
             ' Hold is an address string, and its parent sheet decides which sheet gets the
             ' rewritten formula.
-            xcvcv = XL.Range(CellRange).Parent.Name
+            sheetName = XL.Range(CellRange).Parent.Name
             CellRange = XL.Range(CellRange).Address
-            Theform = XL.Sheets(xcvcv).Range(CellRange).Formula
-            XL.Sheets(xcvcv).Range(CellRange).Formula = ReplaceSheetRef(Theform, SheetInitial, SheetFinal)
+            Theform = XL.Sheets(sheetName).Range(CellRange).Formula
+            XL.Sheets(sheetName).Range(CellRange).Formula = ReplaceSheetRef(Theform, SheetInitial, SheetFinal)
         Else
             If TheOption = 2 Then
                 ' SpecialCells limits the replace to formula cells, so constants holding the same
                 ' text stay as they are.
-                lolog = XL.ActiveSheet.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
+                formulaCells = XL.ActiveSheet.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
                 ' Lookat 2 is xlPart, so the sheet name is replaced wherever it appears inside the
                 ' formula text, not only when it is the whole cell.
-                lolog.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
+                formulaCells.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
                 Exit Sub
             End If
             If TheOption = 3 Then
                 For Each wsAll As Worksheet In XL.ActiveWorkbook.Worksheets
-                    lolog = Nothing
-                    lolog = wsAll.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
-                    If Not lolog Is Nothing Then lolog.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
+                    formulaCells = Nothing
+                    formulaCells = wsAll.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
+                    If Not formulaCells Is Nothing Then formulaCells.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
                 Next
             ElseIf TheOption = 4 Then
                 If XL.Selection.Cells.Count = 1 Then
-                    lolog = Nothing
-                    If XL.Selection.HasFormula Then lolog = XL.Selection.Cells
+                    formulaCells = Nothing
+                    If XL.Selection.HasFormula Then formulaCells = XL.Selection.Cells
                 Else
-                    lolog = XL.Selection.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
+                    formulaCells = XL.Selection.Cells.SpecialCells(XlCellType.xlCellTypeFormulas)
                 End If
-                lolog.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
+                formulaCells.Replace(What:=SheetInitial, Replacement:=SheetFinal, Lookat:=2, SearchOrder:=1, MatchCase:=False, SearchFormat:=False, ReplaceFormat:=False)
             End If
         End If
     End Sub
