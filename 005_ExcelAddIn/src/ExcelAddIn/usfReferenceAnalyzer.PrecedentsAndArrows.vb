@@ -121,20 +121,20 @@ Partial Public Class usfReferenceAnalyzer
                     sheetCita = tmp
                 End If
 
-                Dim ixxx As Integer
-                Dim tmpxxx As String
-                Dim tmpyyy As String
+                Dim markIndex As Integer
+                Dim cellPart As String
+                Dim markedRef As String
 
 
                 ' Matches on everything from the "!" onward. Entries from index 1 of arrayArrobas
                 ' are swapped for the same entry of array_orig, and entry 0 is never compared.
-                tmpxxx = Mid$(sheetCita, InStr(sheetCita, "!"), Len(sheetCita))
-                For ixxx = 1 To UBound(arrayArrobas)
-                    tmpyyy = arrayArrobas(ixxx) & tmpxxx
-                    If sheetCita = tmpyyy Then
-                        sheetCita = array_orig(ixxx) & tmpxxx
+                cellPart = Mid$(sheetCita, InStr(sheetCita, "!"), Len(sheetCita))
+                For markIndex = 1 To UBound(arrayArrobas)
+                    markedRef = arrayArrobas(markIndex) & cellPart
+                    If sheetCita = markedRef Then
+                        sheetCita = array_orig(markIndex) & cellPart
                     End If
-                Next ixxx
+                Next markIndex
 
                 rng = Nothing
                 rng = XL.Range(sheetCita)
