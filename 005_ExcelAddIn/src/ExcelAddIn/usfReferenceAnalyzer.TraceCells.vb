@@ -99,6 +99,25 @@ Partial Public Class usfReferenceAnalyzer
             prcDecomposeFormula_suplente()    'Extraer referencias de bloque de formula
         End If
 
+        ' Erase followed by ReDim gives a fresh empty 1001 by 5 array each run.
+        Erase arrayDataNueva
+        ReDim Preserve arrayDataNueva(1000, 4)
+        If Not arrayData Is Nothing Then
+
+            For ix1 = 0 To UBound(arrayData)    'todos los bloques anteriores
+                If arrayData(ix1, 2) = Nothing Then
+                    Exit For
+                End If
+                arrayDataNueva(ix1, 0) = arrayData(ix1, 0)
+
+                arrayDataNueva(ix1, 1) = arrayData(ix1, 1)
+                arrayDataNueva(ix1, 2) = arrayData(ix1, 2)
+                arrayDataNueva(ix1, 3) = arrayData(ix1, 3)
+                arrayDataNueva(ix1, 4) = arrayData(ix1, 4)
+
+            Next
+        End If
+
         If chk_include_coeficientes.Checked = True Then
             ix4 = lstAll.Items.Count
             ' Counts the cells in the block around A1 of PreCoe. A count of 1 means the block has
@@ -108,24 +127,6 @@ Partial Public Class usfReferenceAnalyzer
                 ix4 = i2
             End If
             rgodata = wbCRT.Sheets("Precoe").Cells(1).CurrentRegion
-            ' Erase followed by ReDim gives a fresh empty 1001 by 5 array each run.
-            Erase arrayDataNueva
-            ReDim Preserve arrayDataNueva(1000, 4)
-            If Not arrayData Is Nothing Then
-
-                For ix1 = 0 To UBound(arrayData)    'todos los bloques anteriores
-                    If arrayData(ix1, 2) = Nothing Then
-                        Exit For
-                    End If
-                    arrayDataNueva(ix1, 0) = arrayData(ix1, 0)
-
-                    arrayDataNueva(ix1, 1) = arrayData(ix1, 1)
-                    arrayDataNueva(ix1, 2) = arrayData(ix1, 2)
-                    arrayDataNueva(ix1, 3) = arrayData(ix1, 3)
-                    arrayDataNueva(ix1, 4) = arrayData(ix1, 4)
-
-                Next
-            End If
 
             ' Coefficients are appended only when tracing precedents.
             If lblPreDep.Text = "D" Then
@@ -154,21 +155,6 @@ Exitloop_coeficientes:
 
             lstAll.Items.Add(arrayDataNueva)
 
-        Else
-            Erase arrayDataNueva
-            ReDim Preserve arrayDataNueva(1000, 4)
-            If Not arrayData Is Nothing Then
-                For ix1 = 0 To UBound(arrayData)
-                    If arrayData(ix1, 2) = Nothing Then
-                        Exit For
-                    End If
-                    arrayDataNueva(ix1, 0) = arrayData(ix1, 0)
-                    arrayDataNueva(ix1, 1) = arrayData(ix1, 1)
-                    arrayDataNueva(ix1, 2) = arrayData(ix1, 2)
-                    arrayDataNueva(ix1, 3) = arrayData(ix1, 3)
-                    arrayDataNueva(ix1, 4) = arrayData(ix1, 4)
-                Next
-            End If
         End If
         ini_view1()
         Dim flagila As String
