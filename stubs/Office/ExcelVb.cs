@@ -328,7 +328,6 @@ namespace Microsoft.Office.Interop.Excel
         }
     }
 
-    /// <summary>Range.End's cell as its late-bound callers use it: Offset(RowOffset, ColumnOffset) read (the range) or assigned (its value).</summary>
     public partial class Range
     {
         internal static object FromValue(XLCellValue v)
