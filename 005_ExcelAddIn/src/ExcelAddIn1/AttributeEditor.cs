@@ -315,7 +315,7 @@ namespace ExcelAddIn1
             }
             if (report.WJM == null)
             {
-                report.WJM = "ftp://" + Globals.ThisAddIn.FtpIP + "/" + Globals.ThisAddIn.FtpUser + "/" + Globals.ThisAddIn.FtpPwd + "/" + report.BBMC + ".xlsx";
+                report.WJM = "ftp://" + Globals.ThisAddIn.FtpIP + "/" + report.BBMC + ".xlsx";
                 this.propertyGridExRep.Item.Add("a2", "文件名称", report.WJM, report.WJM, false,
                   "报表的基本信息", "模板文件名称", true);
             }

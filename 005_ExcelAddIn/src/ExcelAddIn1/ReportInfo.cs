@@ -71,20 +71,9 @@ namespace ExcelAddIn1
                             throw new Exception("模版文件名无效");
                         }
 
-                        //获取url不包含文件名得地址
-                        string url1 = url.Substring(0, m);
-
-                        int l = url1.LastIndexOf("/");
-                        string userName = url1.Substring(l + 1);
-
-                        string url2 = url.Substring(0, l);
-                        int k = url2.LastIndexOf("/");
-                        string userpwd = url2.Substring(k + 1);//Ftp服务器的密码
-
-
-                        string url3 = url.Substring(0, k);
-                        int j = url3.LastIndexOf("/");
-                        string ftpIp = url3.Substring(j + 1);//获取Ftp服务器IP
+                        string userName = Globals.ThisAddIn.FtpUser;
+                        string userpwd = Globals.ThisAddIn.FtpPwd;//Ftp服务器的密码
+                        string ftpIp = Globals.ThisAddIn.FtpIP;//获取Ftp服务器IP
                         savePath = Globals.ThisAddIn.Application.Path + "\\" + strText;
                         Globals.ThisAddIn.savePath = savePath;
                         if (File.Exists(savePath))
@@ -92,7 +81,7 @@ namespace ExcelAddIn1
                             File.Delete(savePath);
                         }
                         string strPath = "ftp://" + ftpIp + "/" + strText;
-                        FTPOperator.DownLoad(savePath, userpwd, userName, strPath);
+                        FTPOperator.DownLoad(savePath, userName, userpwd, strPath);
 
 
                         LoadTemplateFile(savePath);
