@@ -762,7 +762,7 @@ namespace ExcelAddIn1
                                             PublicUnit.Method method = cell.entityDesc.EntityControl.MethodMaps[m];
                                             if (method.MapName == "InitializeByXml")
                                             {
-                                                Globals.ThisAddIn.ComopentCollection.Add(vCellsAttribute.ID, XElement.Parse(method.methodValues[0].ToString()));
+                                                Globals.ThisAddIn.ComopentCollection.Add(vCellsAttribute.ID, XElement.Parse(method.methodValues[0].value.ToString()));
                                             }
                                         }
                                     }
@@ -974,7 +974,7 @@ namespace ExcelAddIn1
                                     gridFoot.ID = worksheetindex + "," + footHang.ToString() + "," + (cell.ColumnIndex + 1).ToString();
                                     gridFoot.Starthang = Row.RowIndex + 1;
                                     gridFoot.Liecount = cell.GridView.Foot[0].Cells.Count;
-                                    gridFoot.Startlie = cell.GridView.BodyRowCount + gridHead.Liecount + gridFoot.Liecount;
+                                    gridFoot.Startlie = cell.ColumnIndex + 1 + cell.GridView.BodyRowCount + gridHead.Liecount;
                                     gridFoot.Hangcount = cell.GridView.Foot.Count;
                                     gridArea.Foot = gridFoot;
                                 }

@@ -92,10 +92,5 @@ namespace SchemalAnalyze.PublicUnit
         {
             this.value = value;
         }
-
-        public override string ToString()
-        {
-            return value == null ? "" : value.ToString();
-        }
     }
 }
