@@ -186,8 +186,8 @@ namespace ExcelAddIn1
 
                             }
                             ShowAttribute.Item.Add("a" + i.ToString(), att.Attribute("name").Value, att.Attribute("value").Value, name, false, "设计属性", att.Attribute("description").Value, true); ;
-                            ShowAttribute.Item[ShowAttribute.Item.Count - 1].ValueMember = "Value";
-                            ShowAttribute.Item[ShowAttribute.Item.Count - 1].DisplayMember = "Text";
+                            ShowAttribute.Item[ShowAttribute.Item.Count - 1].ValueMember = "ID";
+                            ShowAttribute.Item[ShowAttribute.Item.Count - 1].DisplayMember = "Name";
                             ShowAttribute.Item[ShowAttribute.Item.Count - 1].Datasource = d;
 
                         }
@@ -346,6 +346,7 @@ namespace ExcelAddIn1
         private List<IChart.Chart> XmlToChart(string id)
         {
             List<IChart.Chart> result = new List<IChart.Chart>();
+            xml = null;
             if (Globals.ThisAddIn.ComopentCollection.ContainsKey(id))
             {
                 Globals.ThisAddIn.ComopentCollection.TryGetValue(id, out xml);
