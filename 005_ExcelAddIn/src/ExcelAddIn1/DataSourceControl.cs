@@ -395,7 +395,7 @@ namespace ExcelAddIn1
             SelectedNode.SelectedImageIndex = 1;
 
 
-            SelectedNode.ID = Globals.ThisAddIn.sRow+","+Globals.ThisAddIn.sCol;//记录数据源的位置 用来在指定删除之前的位置
+            SelectedNode.WeiZhi = Globals.ThisAddIn.sRow+","+Globals.ThisAddIn.sCol;//记录数据源的位置 用来在指定删除之前的位置
 
         }
         #endregion
@@ -415,9 +415,9 @@ namespace ExcelAddIn1
         {
             foreach (TreeNodeL val in tn.Nodes)
             {
-                if (val.ID != null)
+                if (val.WeiZhi != null)
                 {
-                    if (val.ID == id)
+                    if (val.WeiZhi == id)
                     {
                         //设置当前节点的图标
                         val.SelectedImageIndex = 0;
@@ -618,6 +618,7 @@ namespace ExcelAddIn1
             public string Report;
             public string DataSource;
             public string ID;
+            public string WeiZhi;
 
             public TreeNodeL()
             {
