@@ -50,7 +50,7 @@ case "$1" in
     build stubs/ReportServer/ReportServer.csproj; build stubs/FtpServer/FtpServer.csproj
     # report server (8731) and FTP (8732, user/password report) stand-ins on the ports that the add-in's
     # ComponentsDir/InitParameter.xml names, each on a fresh copy of its data; the parameter file as shipped
-    d=$(mktemp -d); cp -r stubs/ReportServer/data "$d/server"; mkdir -p "$d/ftp" "$d/D:"
+    d=$(mktemp -d); cp -r stubs/ReportServer/data "$d/server"; mkdir -p "$d/ftp"
     cp 005_ExcelAddIn/src/ExcelAddIn1/ComponentsDir/InitParameter.xml 005_ExcelAddIn/src/ExcelAddIn1/bin/Debug/net48/ComponentsDir/
     mono stubs/ReportServer/bin/Debug/net48/ReportServer.exe 8731 "$d/server" & rsrv=$!
     mono stubs/FtpServer/bin/Debug/net48/FtpServer.exe 8732 "$d/ftp" report report & fsrv=$!

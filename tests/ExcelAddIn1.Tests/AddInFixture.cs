@@ -70,7 +70,6 @@ namespace ExcelAddIn1.Tests
             init.Element("ServePort").Value = http.ToString();
             init.Element("FtpIP").Value = "127.0.0.1:" + ftp;
             init.Save(shipped);
-            Directory.CreateDirectory(Path.Combine(RunDir, "D:"));
             Environment.CurrentDirectory = RunDir;
         }
 

@@ -3,6 +3,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Imaging;
+using System.IO;
 using System.Xml.Linq;
 using System.Linq;
 using System.Windows.Forms;
@@ -454,7 +455,7 @@ namespace ExcelAddIn1
 					ReportSaveXml.Add(GetBorderXml());
 					ReportSaveXml.Add(GetBgColorXml());
 					ReportSaveXml.Add(GetStylesXml());
-					ReportSaveXml.Save(@"D:\ReportSaveXml.xml");
+					ReportSaveXml.Save(Path.Combine(Path.GetTempPath(), "ReportSaveXml.xml"));
 
                 #endregion
             }

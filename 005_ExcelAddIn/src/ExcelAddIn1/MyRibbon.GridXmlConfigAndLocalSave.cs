@@ -115,7 +115,7 @@ namespace ExcelAddIn1
 
         private void button3_Click(object sender, RibbonControlEventArgs e)
         {
-            if (!File.Exists(@"D:\ReportSaveXml.xml"))
+            if (!File.Exists(Path.Combine(Path.GetTempPath(), "ReportSaveXml.xml")))
             {
                 return;
             }
@@ -127,7 +127,7 @@ namespace ExcelAddIn1
             }
 
 
-            string FileName = @"D:\ReportSaveXml.xml";
+            string FileName = Path.Combine(Path.GetTempPath(), "ReportSaveXml.xml");
             XmlDocument doc = new XmlDocument();
             doc.Load(FileName);
 
