@@ -116,8 +116,7 @@ Partial Public Class UserControl1
             U = DirectCast(e, PictureBox)
             U.ImageLocation = Nothing
 
-            H1.Image = Image.FromStream(fs)
-            H2.Image = Image.FromStream(fs)
+            U.Image = CopyImageFromStream(fs)
             fs.Close()
 
             ' Slot D keeps its source path at index D; index 0 stays empty.
