@@ -29,17 +29,6 @@ namespace Microsoft.Office.Interop.Excel
     public partial class Application
     {
         // Constants the add-in reads as members of the Application.
-        public int xlAutomatic { get { return -4105; } }
-        public int xlThin { get { return 2; } }
-        public int xlContinuous { get { return 1; } }
-        public int xlDiagonalDown { get { return 5; } }
-        public int xlDiagonalUp { get { return 6; } }
-        public int xlEdgeLeft { get { return 7; } }
-        public int xlEdgeTop { get { return 8; } }
-        public int xlEdgeBottom { get { return 9; } }
-        public int xlEdgeRight { get { return 10; } }
-        public int xlInsideVertical { get { return 11; } }
-        public int xlInsideHorizontal { get { return 12; } }
         public int xlR1C1 { get { return -4150; } }
         public int xlCellTypeLastCell { get { return 11; } }
         public int msoTrue { get { return -1; } }

@@ -187,37 +187,37 @@ vvv:
     ''' </summary>
     Sub Casillas()
        
-            XL.Selection.Borders(XL.xlDiagonalDown).LineStyle = Excel.XlLineStyle.xlLineStyleNone
-            XL.Selection.Borders(XL.xlDiagonalUp).LineStyle = Excel.XlLineStyle.xlLineStyleNone
-            With XL.Selection.Borders(XL.xlEdgeLeft)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalDown).LineStyle = Excel.XlLineStyle.xlLineStyleNone
+            XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalUp).LineStyle = Excel.XlLineStyle.xlLineStyleNone
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeLeft)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
-            With XL.Selection.Borders(XL.xlEdgeTop)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeTop)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
-            With XL.Selection.Borders(XL.xlEdgeBottom)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeBottom)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
-            With XL.Selection.Borders(XL.xlEdgeRight)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeRight)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
-            With XL.Selection.Borders(XL.xlInsideVertical)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlInsideVertical)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
-            With XL.Selection.Borders(XL.xlInsideHorizontal)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlInsideHorizontal)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
        
     End Sub
@@ -231,84 +231,84 @@ vvv:
         ' row position untouched.
         Dim i As Integer
         XL.Range(rng).Select()
-        XL.Selection.Borders(XL.xlDiagonalDown).LineStyle = Excel.XlLineStyle.xlLineStyleNone
-        XL.Selection.Borders(XL.xlDiagonalUp).LineStyle = Excel.XlLineStyle.xlLineStyleNone
-        With XL.Selection.Borders(XL.xlEdgeLeft)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalDown).LineStyle = Excel.XlLineStyle.xlLineStyleNone
+        XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalUp).LineStyle = Excel.XlLineStyle.xlLineStyleNone
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeLeft)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
-        With XL.Selection.Borders(XL.xlEdgeTop)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeTop)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
-        With XL.Selection.Borders(XL.xlEdgeBottom)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeBottom)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
-        With XL.Selection.Borders(XL.xlEdgeRight)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeRight)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
-        XL.Selection.Borders(XL.xlInsideVertical).LineStyle = Excel.XlLineStyle.xlLineStyleNone
-        XL.Selection.Borders(XL.xlInsideHorizontal).LineStyle = Excel.XlLineStyle.xlLineStyleNone
+        XL.Selection.Borders(Excel.XlBordersIndex.xlInsideVertical).LineStyle = Excel.XlLineStyle.xlLineStyleNone
+        XL.Selection.Borders(Excel.XlBordersIndex.xlInsideHorizontal).LineStyle = Excel.XlLineStyle.xlLineStyleNone
         XL.Range(rng).Select()
-        XL.Selection.Borders(XL.xlDiagonalDown).LineStyle = Excel.XlLineStyle.xlLineStyleNone
-        XL.Selection.Borders(XL.xlDiagonalUp).LineStyle = Excel.XlLineStyle.xlLineStyleNone
-        With XL.Selection.Borders(XL.xlEdgeLeft)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalDown).LineStyle = Excel.XlLineStyle.xlLineStyleNone
+        XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalUp).LineStyle = Excel.XlLineStyle.xlLineStyleNone
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeLeft)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
-        With XL.Selection.Borders(XL.xlEdgeTop)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeTop)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
-        With XL.Selection.Borders(XL.xlEdgeBottom)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeBottom)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
-        With XL.Selection.Borders(XL.xlEdgeRight)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeRight)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
         If Cols = 1 Then
             XL.Range(rng).Select()
         Else
             XL.ActiveCell.CurrentRegion.Select()
         End If
-        XL.Selection.Borders(XL.xlInsideVertical).LineStyle = Excel.XlLineStyle.xlLineStyleNone
+        XL.Selection.Borders(Excel.XlBordersIndex.xlInsideVertical).LineStyle = Excel.XlLineStyle.xlLineStyleNone
         If Not Cols = 1 Then
             For i = 1 To Cols
                 XL.ActiveCell.CurrentRegion.Select()
                 XL.Selection.Columns(i).Select()
-                XL.Selection.Borders(XL.xlDiagonalDown).LineStyle = Excel.XlLineStyle.xlLineStyleNone
-                XL.Selection.Borders(XL.xlDiagonalUp).LineStyle = Excel.XlLineStyle.xlLineStyleNone
-                With XL.Selection.Borders(XL.xlEdgeLeft)
-                    .LineStyle = XL.xlContinuous
-                    .Weight = XL.xlThin
-                    .ColorIndex = XL.xlAutomatic
+                XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalDown).LineStyle = Excel.XlLineStyle.xlLineStyleNone
+                XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalUp).LineStyle = Excel.XlLineStyle.xlLineStyleNone
+                With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeLeft)
+                    .LineStyle = Excel.XlLineStyle.xlContinuous
+                    .Weight = Excel.XlBorderWeight.xlThin
+                    .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
                 End With
-                With XL.Selection.Borders(XL.xlEdgeTop)
-                    .LineStyle = XL.xlContinuous
-                    .Weight = XL.xlThin
-                    .ColorIndex = XL.xlAutomatic
+                With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeTop)
+                    .LineStyle = Excel.XlLineStyle.xlContinuous
+                    .Weight = Excel.XlBorderWeight.xlThin
+                    .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
                 End With
-                With XL.Selection.Borders(XL.xlEdgeBottom)
-                    .LineStyle = XL.xlContinuous
-                    .Weight = XL.xlThin
-                    .ColorIndex = XL.xlAutomatic
+                With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeBottom)
+                    .LineStyle = Excel.XlLineStyle.xlContinuous
+                    .Weight = Excel.XlBorderWeight.xlThin
+                    .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
                 End With
-                With XL.Selection.Borders(XL.xlEdgeRight)
-                    .LineStyle = XL.xlContinuous
-                    .Weight = XL.xlThin
-                    .ColorIndex = XL.xlAutomatic
+                With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeRight)
+                    .LineStyle = Excel.XlLineStyle.xlContinuous
+                    .Weight = Excel.XlBorderWeight.xlThin
+                    .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
                 End With
             Next
         End If

@@ -213,48 +213,48 @@ KO:
     ''' </summary>
     Sub Casillas()
 
-        With XL.Selection.Borders(XL.xlDiagonalDown)
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalDown)
             .LineStyle = Excel.XlLineStyle.xlLineStyleNone
         End With
 
-        With XL.Selection.Borders(XL.xlDiagonalUp)
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalUp)
             .LineStyle = Excel.XlLineStyle.xlLineStyleNone
         End With
 
-        With XL.Selection.Borders(XL.xlEdgeLeft)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeLeft)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
 
-        With XL.Selection.Borders(XL.xlEdgeTop)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeTop)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
 
-        With XL.Selection.Borders(XL.xlEdgeBottom)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeBottom)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
 
-        With XL.Selection.Borders(XL.xlEdgeRight)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeRight)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
 
-        With XL.Selection.Borders(XL.xlInsideVertical)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlInsideVertical)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
 
-        With XL.Selection.Borders(XL.xlInsideHorizontal)
-            .LineStyle = XL.xlContinuous
-            .Weight = XL.xlThin
-            .ColorIndex = XL.xlAutomatic
+        With XL.Selection.Borders(Excel.XlBordersIndex.xlInsideHorizontal)
+            .LineStyle = Excel.XlLineStyle.xlContinuous
+            .Weight = Excel.XlBorderWeight.xlThin
+            .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
         End With
 
 
@@ -277,80 +277,80 @@ KO:
 
             .Range(rng).Select()
 
-            With XL.Selection.Borders(XL.xlDiagonalDown)
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalDown)
                 .LineStyle = Excel.XlLineStyle.xlLineStyleNone
             End With
 
-            With XL.Selection.Borders(XL.xlDiagonalUp)
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalUp)
                 .LineStyle = Excel.XlLineStyle.xlLineStyleNone
             End With
 
-            With XL.Selection.Borders(XL.xlEdgeLeft)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeLeft)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
 
-            With XL.Selection.Borders(XL.xlEdgeTop)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
-            End With
-
-
-            With XL.Selection.Borders(XL.xlEdgeBottom)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeTop)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
 
 
-            With XL.Selection.Borders(XL.xlEdgeRight)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeBottom)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
 
 
-            With XL.Selection.Borders(XL.xlInsideVertical)
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeRight)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
+            End With
+
+
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlInsideVertical)
                 .LineStyle = Excel.XlLineStyle.xlLineStyleNone
             End With
 
-            With XL.Selection.Borders(XL.xlInsideHorizontal)
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlInsideHorizontal)
                 .LineStyle = Excel.XlLineStyle.xlLineStyleNone
             End With
 
             .Range(rng).Select()
-            With XL.Selection.Borders(XL.xlDiagonalDown)
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalDown)
                 .LineStyle = Excel.XlLineStyle.xlLineStyleNone
             End With
 
-            With XL.Selection.Borders(XL.xlDiagonalUp)
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalUp)
                 .LineStyle = Excel.XlLineStyle.xlLineStyleNone
             End With
 
-            With XL.Selection.Borders(XL.xlEdgeLeft)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeLeft)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
 
-            With XL.Selection.Borders(XL.xlEdgeTop)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeTop)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
 
-            With XL.Selection.Borders(XL.xlEdgeBottom)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeBottom)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
 
-            With XL.Selection.Borders(XL.xlEdgeRight)
-                .LineStyle = XL.xlContinuous
-                .Weight = XL.xlThin
-                .ColorIndex = XL.xlAutomatic
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeRight)
+                .LineStyle = Excel.XlLineStyle.xlContinuous
+                .Weight = Excel.XlBorderWeight.xlThin
+                .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
             End With
 
             If Cols = 1 Then
@@ -360,7 +360,7 @@ KO:
                 ' there.
                 .ActiveCell.CurrentRegion.Select()
             End If
-            With XL.Selection.Borders(XL.xlInsideVertical)
+            With XL.Selection.Borders(Excel.XlBordersIndex.xlInsideVertical)
                 .LineStyle = Excel.XlLineStyle.xlLineStyleNone
             End With
 
@@ -370,38 +370,38 @@ KO:
                     .Selection.Columns(i).Select()
 
 
-                    With XL.Selection.Borders(XL.xlDiagonalDown)
+                    With XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalDown)
                         .LineStyle = Excel.XlLineStyle.xlLineStyleNone
                     End With
 
-                    With XL.Selection.Borders(XL.xlDiagonalUp)
+                    With XL.Selection.Borders(Excel.XlBordersIndex.xlDiagonalUp)
                         .LineStyle = Excel.XlLineStyle.xlLineStyleNone
                     End With
 
-                    With XL.Selection.Borders(XL.xlEdgeLeft)
-                        .LineStyle = XL.xlContinuous
-                        .Weight = XL.xlThin
-                        .ColorIndex = XL.xlAutomatic
+                    With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeLeft)
+                        .LineStyle = Excel.XlLineStyle.xlContinuous
+                        .Weight = Excel.XlBorderWeight.xlThin
+                        .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
                     End With
 
-                    With XL.Selection.Borders(XL.xlEdgeTop)
-                        .LineStyle = XL.xlContinuous
-                        .Weight = XL.xlThin
-                        .ColorIndex = XL.xlAutomatic
-                    End With
-
-
-                    With XL.Selection.Borders(XL.xlEdgeBottom)
-                        .LineStyle = XL.xlContinuous
-                        .Weight = XL.xlThin
-                        .ColorIndex = XL.xlAutomatic
+                    With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeTop)
+                        .LineStyle = Excel.XlLineStyle.xlContinuous
+                        .Weight = Excel.XlBorderWeight.xlThin
+                        .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
                     End With
 
 
-                    With XL.Selection.Borders(XL.xlEdgeRight)
-                        .LineStyle = XL.xlContinuous
-                        .Weight = XL.xlThin
-                        .ColorIndex = XL.xlAutomatic
+                    With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeBottom)
+                        .LineStyle = Excel.XlLineStyle.xlContinuous
+                        .Weight = Excel.XlBorderWeight.xlThin
+                        .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
+                    End With
+
+
+                    With XL.Selection.Borders(Excel.XlBordersIndex.xlEdgeRight)
+                        .LineStyle = Excel.XlLineStyle.xlContinuous
+                        .Weight = Excel.XlBorderWeight.xlThin
+                        .ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
                     End With
 
                 Next
