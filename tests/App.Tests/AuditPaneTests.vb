@@ -281,6 +281,7 @@ Public Class AuditPaneTests
     Public Sub LinkManagerListsGoesToChangesAndBreaksAnInternalLink()
         Dim other As Excel.Worksheet = sh.Parent.Worksheets.Add(After:=sh)
         other.Range("A1").Value = 4
+        other.Range("B1").Value = "=" & sh.Name & "!A1"
         sh.Activate()
         sh.Range("C1").Value = "=" & other.Name & "!A1+1"
         h.Answering(Sub() Press(p.cmd_Linkmanager))
@@ -304,12 +305,16 @@ Public Class AuditPaneTests
             Assert.Equal({"Are you sure to want to change the internal link(s)?"}, h.Messages)
             Assert.Equal("=" & third.Name & "!A1+1", sh.Range("C1").Formula)
             h.Messages.Clear()
+            ' Typed into the sheet box, "All worksheets" lists every sheet's links once the grid is read again.
+            w.cboSheet.Text = "All worksheets"
             h.Answering(Sub() Press(w.cmdInternalBreak))
             Assert.Equal({"Are you sure to break the selected link?"}, h.Messages)
             Assert.False(sh.Range("C1").HasFormula)
             Assert.Equal(11.0, sh.Range("C1").Value)
             h.Answering(Sub() Press(w.cmdInternalReport))
             Assert.True(h.App.DisplayAlerts)
+            ' The report names each link's own sheet.
+            Assert.Equal({other.Name, "B1"}, {h.App.ActiveSheet.Range("A7").Value, h.App.ActiveSheet.Range("B7").Value})
         Finally
             w.Close()
         End Try

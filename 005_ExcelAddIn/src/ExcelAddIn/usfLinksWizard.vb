@@ -841,8 +841,9 @@ XYZ:
 
         ' Data starts at row 7 under the headers in row 6. Grid rows start at 0, hence i - 1.
         For i = 1 To TotalData
-            shtActive.Cells(6 + i, 1).value = cboSheet.Text
             RowSelected = DataGridView1.Rows(i - 1).Cells(0).Value
+            ' The sheet between the quotes before "!", for example Sheet 2 from 'Sheet 2'!B3.
+            shtActive.Cells(6 + i, 1).value = Mid(RowSelected, 2, InStr(RowSelected, "!") - 3)
             ' Keeps only the cell part after "!", for example B3 from 'Sheet 2'!B3.
             shtActive.Cells(6 + i, 2).value = Mid(RowSelected, InStr(RowSelected, "!") + 1, Len(RowSelected))
             shtActive.Cells(6 + i, 3).value = DataGridView1.Rows(i - 1).Cells(1).Value

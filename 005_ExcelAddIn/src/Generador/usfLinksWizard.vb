@@ -918,8 +918,9 @@ Saltos:
         For Rec = 1 To Me.DataGridView1.Rows.Count
             ' Data starts at row 7, under the headers in row 6; grid row Rec - 1 fills sheet row 6
             ' + Rec.
-            NewSheet.Cells(6 + Rec, 1).value = cboSheet.Text
             dim1y = Me.DataGridView1.Rows(Rec - 1).Cells(0).Value
+            ' The sheet between the quotes before "!", e.g. "'Sheet1'!B3" gives "Sheet1".
+            NewSheet.Cells(6 + Rec, 1).value = Mid(dim1y, 2, InStr(dim1y, "!") - 3)
             ' Keeps the part after "!", e.g. "'Sheet1'!B3" gives "B3".
             NewSheet.Cells(6 + Rec, 2).value = Mid(dim1y, InStr(dim1y, "!") + 1, Len(dim1y))
             NewSheet.Cells(6 + Rec, 3).value = (Me.DataGridView1.Rows(Rec - 1).Cells(1).Value)
