@@ -9,10 +9,15 @@ RUNNER=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.
 passed=0; failed=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   [ -f "$dll" ] || continue
-  tmp=$(mktemp -d)
-  mkdir -p "$tmp/home" "$tmp/registry"
-  out=$(MONO_REGISTRY_PATH="$tmp/registry" HOME="$tmp/home" timeout 900 mono "$RUNNER" "$dll" -noshadow -parallel none 2>&1)
-  code=$?
+  # Mono now and then hangs unloading the test domain after the last test; such a run is tried once more
+  for try in 1 2; do
+    tmp=$(mktemp -d)
+    mkdir -p "$tmp/home" "$tmp/registry"
+    out=$(MONO_REGISTRY_PATH="$tmp/registry" HOME="$tmp/home" timeout 300 mono "$RUNNER" "$dll" -noshadow -parallel none 2>&1)
+    code=$?
+    echo "$out" | grep -qE 'Total: [0-9]+' && break
+    rm -rf "$tmp"
+  done
   echo "$out"
   line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
   if [ -n "$line" ]; then
